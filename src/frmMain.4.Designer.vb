@@ -1,0 +1,50 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents StealthToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents InzDrawToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem14 As ToolStripSeparator
+    Friend WithEvents mnuStartDraw As ToolStripMenuItem
+    Friend WithEvents mnuCircle As ToolStripMenuItem
+    Friend WithEvents tbbCircle As ToolStripButton
+    Friend WithEvents mnuJageGap As ToolStripMenuItem
+    Friend WithEvents mnuHomepage As ToolStripMenuItem
+    Friend WithEvents mnuRepaint As ToolStripMenuItem
+    Friend WithEvents mnuClearScreen As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem15 As ToolStripSeparator
+    Friend WithEvents LoopToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents mnuDemo As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem16 As ToolStripSeparator
+    Friend WithEvents EditToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem18 As ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem17 As ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem19 As ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem20 As ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem21 As ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem22 As ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem23 As ToolStripSeparator
+    Friend WithEvents ToolStripMenuItem24 As ToolStripSeparator
+    Friend WithEvents stsMain As StatusStrip
+    Friend WithEvents stsP1 As ToolStripStatusLabel
+    Friend WithEvents stsP2 As ToolStripStatusLabel
+    Friend WithEvents stsProgressInfo As ToolStripStatusLabel
+    Friend WithEvents stsProgressBar As ToolStripProgressBar
+    Friend WithEvents stsCount As ToolStripStatusLabel
+    Friend WithEvents ColorTestToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ProcessListToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents PosSizeToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents MoveWindowToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ModeChangeToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents NormalToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ExtendedToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents tbbExt As ToolStripButton
+    Friend WithEvents tbbUndo As ToolStripButton
+    Friend WithEvents mnuRedo As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem3 As ToolStripSeparator
+    Friend WithEvents GetWinToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As ToolStripSeparator
+    Friend WithEvents ToolStripSeparator3 As ToolStripSeparator
+    Friend WithEvents mnuExt As ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem2 As ToolStripSeparator
+    Friend WithEvents mnuExtTrans As ToolStripMenuItem
+End Class

@@ -28,6 +28,17 @@ Module CM
     Public Const DEBOUT_NOTHING As UInteger = &H0UI
 
     Public DEBUG_MASK As UInteger = 0
+    ' Levels by message kind ([ERR], [INF], [DEB])
+    Public Const DP_ERR As UInteger = LVL_ERR
+    Public Const DP_INF As UInteger = LVL_INFO
+    Public Const DP_DEB_USER As UInteger = LVL_DEBUG
+    Public Const D_ERR As UInteger = LVL_ERR
+    Public Const D_INF As UInteger = LVL_INFO
+    Public Enum DebugFlag As UInteger
+        debERR = LVL_ERR
+        debINF = LVL_INFO
+        DEB_KEY = LVL_DEBUG
+    End Enum
     Public DEBOUT_FILTER As String = ""
 
     ' Units
@@ -47,11 +58,11 @@ Module CM
 
 #If DEBUG Then
     ' Nothing
-    Public Sub DebOut(msg As String, lvl As UInteger)
+    Public Sub DebOut(msg As String, Optional lvl As UInteger = LVL_DEBUG)
     End Sub
 #Else
     ' Nothing
-    Public Sub DebOut(msg As String, lvl As UInteger)
+    Public Sub DebOut(msg As String, Optional lvl As UInteger = LVL_DEBUG)
     End Sub
 #End If
 

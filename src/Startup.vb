@@ -2,15 +2,11 @@ Imports SCRIPTAUTO.Commands
 
 Module Startup
     Public DpiModeSetResult As Boolean
-    Public DpiModeAfterSet As HighDpiMode
 
     <STAThread>
     Public Sub Main()
 
-        ' Must run before any window is created. The result and the mode actually in effect are
-        ' kept for later inspection.
-        DpiModeSetResult = Application.SetHighDpiMode(HighDpiMode.PerMonitorV2)
-        DpiModeAfterSet = Application.HighDpiMode
+        ' DPI awareness (PerMonitorV2) is set in App.config on .NET Framework.
         Application.EnableVisualStyles()
         ' Must come before the first window is created, or Windows Forms throws.
         Application.SetCompatibleTextRenderingDefault(False)

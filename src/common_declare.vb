@@ -98,6 +98,21 @@ Public Module common_declare
 	Public Const IMAGE_MDOE_CENTER = 2     '画像は伸縮されず、中央に配置
 	Public Const IMAGE_MODE_ZOOM = 3       '画像はアスペクトを維持し、ウィンドウ内にピッタリに配置
 
+	Public Const ZERO = 0
+	Public Const EMPTY As String = ""
+	''' <summary>
+	''' Status text for a shape that ends without being drawn.
+	''' </summary>
+	Public Const ED As String = ""
+	Public Const ANGLE_ZERO = 0
+	Public Const ANGLE_90 = 90
+	Public Const ANGLE_MINUS_1 = -1
+	''' <summary>
+	''' goLine's tflg: 1 records the drawn line in the trace; a replay passes -1.
+	''' </summary>
+	Public Const TRACE_LINE_ADD = 1
+	Public Const WM_HOTKEY = &H312
+
 	Public Const P2PMODE_FULL = 0
 	Public Const P2PMODE_SHORT = 1  'BeterModeはダメだった、最短の線を引く
 #End Region
@@ -232,6 +247,33 @@ Public Module common_declare
 		Public target As T_POSSIZE
 		Public tgl As T_POSSIZE
 	End Structure
+
+	''' <summary>
+	''' One fixed guide (center cross, edge, margin, mesh): flg on/count, width, style and colour codes.
+	''' </summary>
+	Public Structure T_INZ_PARAM
+		Public flg As Integer
+		Public width As Integer
+		Public style As Integer
+		Public col As Integer
+	End Structure
+
+	Public Structure HOTKEY_INFO
+		Public flg As Boolean
+		Public ctrl As Boolean
+		Public sft As Boolean
+		Public alt As Boolean
+		Public key As Keys
+	End Structure
+
+	Public Structure T_DRAW_POS
+		Public st As Point
+		Public ed As Point
+	End Structure
+
+	Public Enum FUNC_IDX
+		NOT_USED = 0
+	End Enum
 #End Region
 
 End Module

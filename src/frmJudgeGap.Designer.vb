@@ -78,7 +78,6 @@ Partial Class frmJudgeGap
         Me.Controls.Add(Me.numJudgeGap)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
-        Me.MdiChildrenMinimizedAnchorBottom = False
         Me.MinimizeBox = False
         Me.Name = "frmJudgeGap"
         Me.StartPosition = System.Windows.Forms.FormStartPosition.CenterParent

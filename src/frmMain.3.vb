@@ -39,9 +39,9 @@ Partial Public Class frmMain
     ''' MENU_TABLE_MAIN: 10 Horizontal, 18 Solid, 23 Red, 35 W3.
     ''' </summary>
     Public DEFAULT_LINE As Integer = 10 '-- Horizontal
-    Public ReadOnly DEFAULT_TYPE As Integer = 18 '-- Solid
-    Public ReadOnly DEFAULT_COLOR As Integer = 23 '-- Red
-    Public ReadOnly DEFAULT_WIDTH As Integer = 35 '-- Width 3
+    Public DEFAULT_TYPE As Integer = 18 '-- Solid
+    Public DEFAULT_COLOR As Integer = 23 '-- Red
+    Public DEFAULT_WIDTH As Integer = 35 '-- Width 3
 
     Public flgRegWide As Boolean = False
     Public ReadOnly COPY_ANGLE_NONE As Integer = 0
@@ -200,7 +200,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private ReadOnly mfBotton() As Integer = {0, 0, 0, 0}  '-- [Left]Image control/File control buttons and other buttons, [Right]Image transparency buttons
 
-    Private ReadOnly _ESC_KEY_ As Boolean = False
+    Public _ESC_KEY_ As Boolean = False
 
     Public ReadOnly MENU_TABLE_MAIN As New List(Of MenuTable.T_MENU_CTRL) From {
         New MenuTable.T_MENU_CTRL(0, True, "mnuMFile", "Window(&W)", 1, False, ""),                 ' Window Panel
@@ -448,7 +448,7 @@ Partial Public Class frmMain
         End If
         ' Each modifier is added at most once, so the sum equals a bitwise Or of the flags.
         If ghk.ctrl Then
-            mdfkey += MOD_CTRL
+            mdfkey += MOD_CONTROL
             logmsg &= "[CTRL]"
         End If
         If ghk.sft Then

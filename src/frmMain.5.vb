@@ -75,7 +75,7 @@ Partial Public Class frmMain
 
     Public Sub ToggleGuideMode()
         If guideMode = GUIDE_MODE_EXTENDED Then
-            SetGuideMode(GUIDE_MODE_DEFAULT, False)
+            SetGuideMode(GUIDE_MODE_NORMAL, False)
         Else
             SetGuideMode(GUIDE_MODE_EXTENDED, flgExtendedOpacity)
         End If
@@ -100,7 +100,7 @@ Partial Public Class frmMain
                 flgExtendedOpacity = flgOpacity
                 Call GuideModeStartExtended()
 
-            Case GUIDE_MODE_DEFAULT
+            Case GUIDE_MODE_NORMAL
                 Call GuideModeEndExtended()
 
             Case Else

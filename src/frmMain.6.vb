@@ -179,19 +179,19 @@ Partial Public Class frmMain
     End Function
 
     ''' <summary>
-    ''' With no style item checked, the result is PS_SOLID.
+    ''' With no style item checked, the result is LINE_STYLE_SOLID.
     ''' </summary>
     Public Function LineGetDashStyle() As Integer
         If (mnuSolid.Checked = True) Then
-            Return PS_SOLID
+            Return LINE_STYLE_SOLID
         End If
         If (mnuDash.Checked = True) Then
-            Return PS_DASH
+            Return LINE_STYLE_DASH
         End If
         If (mnuDot.Checked = True) Then
-            Return PS_DOT
+            Return LINE_STYLE_DOT
         End If
-        Return PS_SOLID
+        Return LINE_STYLE_SOLID
     End Function
 
     Private Function LineGetWline() As Boolean
@@ -226,7 +226,7 @@ Partial Public Class frmMain
 
         CM.DebOut(String.Format("[CNT]W:{0}({1}) H:{2}({3})", pbx.Width.ToString, wx.ToString, pbx.Height.ToString, wy.ToString), &H40000000UI)
 
-        If lstyle = PS_DOT Then
+        If lstyle = LINE_STYLE_DOT Then
             DrawCenterCrossDot(wx, wy, lcolor, lwidth)
         Else
             DrawLinePBX(wx, wy, NOT_USED_POINT, NOT_USED_POINT, ZERO, LINE_H, lwidth, lstyle, lcolor, True)
@@ -733,7 +733,7 @@ Partial Public Class frmMain
             ' With flg True, a minimised target is restored.
             If Not (flg = False) Then
                 If (IsIconic(hw) = True) Then
-                    ShowWindow(hw, SHOW_WINDOW_RESTORE)
+                    ShowWindow(hw, SW_RESTORE)
                 End If
             End If
         End If

@@ -659,7 +659,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Protected Overrides Sub OnDpiChanged(e As DpiChangedEventArgs)
+    Protected Sub OnDpiChanged(e As DpiChangedEventArgs)
         DpiChangedEvent(e)
     End Sub
 
@@ -672,9 +672,6 @@ Partial Public Class frmMain
         CM.DebOut(String.Format("[DPI-DIAG][ON][IN ][{0}->{1}][Dev:{2}][B:{3},{4},{5},{6}][C:{7},{8}][S:{9},{10},{11},{12}]", e.DeviceDpiOld, e.DeviceDpiNew, Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, e.SuggestedRectangle.Left, e.SuggestedRectangle.Top, e.SuggestedRectangle.Width, e.SuggestedRectangle.Height), 1073741824UI)
         dpiChange.BeginChange(Me, e)
         Try
-            ' The base call does the framework's own rescaling and window resize. Application
-            ' scaling must follow it.
-            MyBase.OnDpiChanged(e)
             CM.DebOut(String.Format("[DPI-DIAG][ON][BASE][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), 1073741824UI)
             dpiChange.FrameworkChanged(Me)
             ' Before BOOT_MODE 3 only the framework scaling is done.
@@ -774,6 +771,15 @@ Partial Public Class frmMain
         CM.DebOut(String.Format("[DPI-DIAG][APL][BOR][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), 1073741824UI)
         Me.PerformLayout()
         CM.DebOut(String.Format("[DPI-DIAG][APL][LAY][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), 1073741824UI)
+    End Sub
+
+    ''' <summary>
+    ''' After the post-layout pass: the overlays follow the rescaled window.
+    ''' </summary>
+    Public Sub DpiChangeCompleted(info As T_DPI_CHANGE_INFO) Implements IDpiChangeClient.DpiChangeCompleted
+        CM.DebOut(String.Format("[DPI-DIAG][CMP][{0}->{1}]", info.OldDpi, info.NewDpi), 1073741824UI)
+        GuideOverlaySync()
+        PreviewOverlaySync()
     End Sub
 
 End Class

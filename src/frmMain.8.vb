@@ -774,6 +774,37 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
+    ''' Gives every button of the strip a fixed size (width x height), a margin of mx left and right
+    ''' and my top and bottom, and an inner padding of pad.
+    ''' </summary>
+    Public Sub SetToolStripButtonLayout(ts As ToolStrip, width As Integer, height As Integer, mx As Integer, my As Integer, pad As Integer)
+        ts.SuspendLayout()
+        For Each btn As ToolStripButton In ts.Items.OfType(Of ToolStripButton)()
+            btn.AutoSize = False
+            btn.Size = New Size(width, height)
+            btn.Margin = New Padding(mx, my, mx, my)
+            btn.Padding = New Padding(pad)
+        Next
+        ts.ResumeLayout()
+    End Sub
+
+    ''' <summary>
+    ''' Redraws the guides from the trace, as the Redraw menu does.
+    ''' </summary>
+    Public Sub goRepaint()
+        ClearClient(False, True, False)
+    End Sub
+
+    ''' <summary>
+    ''' Inverts the background colour and redraws the guides on it.
+    ''' </summary>
+    Public Sub BackcolorRev()
+        BACK_COLOR = CM.InvertColor(BACK_COLOR)
+        pbx.BackColor = BACK_COLOR
+        goRepaint()
+    End Sub
+
+    ''' <summary>
     ''' After the post-layout pass: the overlays follow the rescaled window.
     ''' </summary>
     Public Sub DpiChangeCompleted(info As T_DPI_CHANGE_INFO) Implements IDpiChangeClient.DpiChangeCompleted

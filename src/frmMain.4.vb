@@ -258,7 +258,7 @@ Partial Public Class frmMain
     End Sub
 
     Public Sub ExecuteAutoFitNow()
-        AutoFit(opt.aftTargetTitle, opt.aftTarget, opt.aftTGL)
+        AutoFit(opt.aftTargetTitle, opt.aftTarget, opt.aftTGL, IntPtr.Zero)
     End Sub
 
     Public Sub ApplyFitSetting(fitNo As Integer, title As String, menu As String, rect As Rectangle)

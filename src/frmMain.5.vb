@@ -187,7 +187,7 @@ Partial Public Class frmMain
         Me.Opacity = guideSavedOpacity
     End Sub
 
-    Private Function GuideOverlayGetAlpha() As Byte
+    Friend Function GuideOverlayGetAlpha() As Byte
         Dim alpha As Double
 
         If Not flgExtendedOpacity Then
@@ -200,7 +200,7 @@ Partial Public Class frmMain
         Return CByte(Math.Round(alpha * 255.0R, MidpointRounding.AwayFromZero))
     End Function
 
-    Private Function PreviewOverlayGetAlpha() As Byte
+    Friend Function PreviewOverlayGetAlpha() As Byte
         Dim alpha As Double
 
         ' In extended mode Me.Opacity has been forced to 1, so the preview follows the guide

@@ -714,6 +714,23 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
+    ''' Moves and sizes the Auto Fit target window (not the main window) to xx, yy, ww, hh. With hw
+    ''' IntPtr.Zero the target is looked up by opt.aftTargetTitle (and restored if minimised);
+    ''' when no such window exists nothing moves.
+    ''' </summary>
+    Public Sub UpdateMainSizePosTarget(xx As Integer, yy As Integer, ww As Integer, hh As Integer, hw As IntPtr)
+        If (hw = IntPtr.Zero) Then
+            hw = isExitTarget(opt.aftTargetTitle, True)
+            If (hw = IntPtr.Zero) Then
+                Exit Sub
+            End If
+        End If
+        If WindowPositionManager.SetVisibleWindowBounds(hw, New Rectangle(xx, yy, ww, hh)) = False Then
+            DebOut($"[ERR][POS][TGT]Target bounds setting failed.({xx},{yy},{ww},{hh})", ERR.UI And DF.TGL)
+        End If
+    End Sub
+
+    ''' <summary>
     ''' Returns IntPtr.Zero for an empty title or when no window has that exact title.
     ''' </summary>
     Public Function isExitTarget(win_title As String, flg As Boolean) As IntPtr
@@ -782,6 +799,43 @@ Partial Public Class frmMain
 
         Exit Sub
 
+    End Sub
+
+    ''' <summary>
+    ''' One Auto Fit step: the timer's tick, and WindowEventMonitor's TargetChanged. The first tick
+    ''' after start-up (interval AUTOFIT_1ST_DELAY) also switches the timer to the configured cycle.
+    ''' It fits (AutoFit with prmAFT) only while Auto Fit is checked and the target window exists;
+    ''' with change detection (prmAFT.detect) only when CheckMove sees the target moved or resized
+    ''' since the last look (oldPosSize holds that look).
+    ''' </summary>
+    Public Sub AutoFitTimeOut()
+        If (timAutoFit.Interval = AUTOFIT_1ST_DELAY) Then
+            AutoFitMode(mnuAutoFit.Checked)
+        End If
+        If (isAutoFit() = False) Then
+            Exit Sub
+        End If
+
+        Dim hw As IntPtr = isExitTarget(prmAFT.AFT_TARGET_TITLE, False)
+        If (hw = IntPtr.Zero) Then
+            Exit Sub
+        End If
+        If (prmAFT.detect AndAlso CheckMove(hw, oldPosSize) = False) Then
+            Exit Sub
+        End If
+        AutoFit(prmAFT.AFT_TARGET_TITLE, prmAFT.target, prmAFT.tgl, hw)
+    End Sub
+
+    ''' <summary>
+    ''' Starts watching the Auto Fit target (none for an empty title) and lets its moves run
+    ''' AutoFitTimeOut. flgTMonInz then lets later title changes restart the watch.
+    ''' </summary>
+    Public Sub TargetMonStart(title As String)
+        AddHandler WindowEventMonitor.TargetChanged, AddressOf AutoFitTimeOut
+        If (title <> "") Then
+            WindowEventMonitor.StartMonitoring(0, title)
+        End If
+        flgTMonInz = True
     End Sub
 
 

@@ -575,6 +575,14 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
+    ''' MouseZoomTool asks this on each click of mnuZoomView, as the menu handlers here ask the
+    ''' menu table themselves.
+    ''' </summary>
+    Friend Function AllowMouseZoomMenu(sender As Object) As Boolean
+        Return MenuTable.AllowMenu(MENU_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE)
+    End Function
+
+    ''' <summary>
     ''' Keys are case-insensitive, a repeated key keeps its last value, and a switch with no value
     ''' maps to "".
     ''' </summary>

@@ -346,14 +346,14 @@ Partial Public Class frmMain
     ''' Coordinates are screen pixels and include the window frame, not only the client area.
     ''' </summary>
     <DllImport("user32.dll")>
-    Private Shared Function GetWindowRect(hwnd As IntPtr, ByRef lpRect As common_declare.RECT) As Boolean
+    Friend Shared Function GetWindowRect(hwnd As IntPtr, ByRef lpRect As common_declare.RECT) As Boolean
     End Function
 
     ''' <summary>
     ''' A nonzero bRepaint makes the moved window repaint itself; the return value is zero on
     ''' failure.
     ''' </summary>
-    Private Declare Function MoveWindow Lib "user32" (ByVal hwnd As IntPtr, ByVal x As Integer, ByVal y As Integer, ByVal nWidth As Integer, ByVal nHeight As Integer, ByVal bRepaint As Integer) As Integer
+    Friend Declare Function MoveWindow Lib "user32" (ByVal hwnd As IntPtr, ByVal x As Integer, ByVal y As Integer, ByVal nWidth As Integer, ByVal nHeight As Integer, ByVal bRepaint As Integer) As Integer
 
     ''' <summary>
     ''' Returns False when another program already holds the same key combination, so the hotkey can

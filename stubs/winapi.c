@@ -1,7 +1,8 @@
 /*
  * winapi.c - a stand-in for the Windows DLLs kernel32, user32, gdi32 and shcore, so that TGL
  * runs under Mono on Linux/X11. TGL.exe.config maps those DLL names to libwinapi.so with
- * <dllmap>; src/TGL.vbproj builds it:  gcc -shared -fPIC -O2 -o libwinapi.so winapi.c -lX11
+ * <dllmap>; src/TGL.vbproj builds it:  gcc -shared -fPIC -O2 -Wl,-Bsymbolic -o libwinapi.so winapi.c -lX11
+ *           (-Bsymbolic: MoveWindow calls this file's SetWindowPos, not Mono's libMonoSupportW one)
  *
  * Strings: DllImport without CharSet passes UTF-8 char* (StringBuilder too); CharSet.Unicode
  * passes UTF-16. A Boolean result is returned as a 4-byte int.

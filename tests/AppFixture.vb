@@ -1,0 +1,60 @@
+Imports System.Threading
+
+''' <summary>
+''' Starts the program once, as a user does (the assembly's entry point, Startup.Main, runs frmMain),
+''' on a UI thread of its own, and runs test code on that thread. Message boxes are answered with
+''' Answer as they appear, and their captions are kept in Boxes.
+''' </summary>
+Public Class AppFixture
+    Public Shared ReadOnly Boxes As New List(Of String)
+    Public Shared Answer As DialogResult = DialogResult.OK
+    Private Shared mainForm As TGL.frmMain
+
+    Public Shared ReadOnly Property Main As TGL.frmMain
+        Get
+            If mainForm Is Nothing Then Start()
+            Return mainForm
+        End Get
+    End Property
+
+    Private Shared Sub Start()
+        Dim ui As New Thread(Sub()
+                                 Dim boxTimer As New System.Windows.Forms.Timer With {.Interval = 100}
+                                 AddHandler boxTimer.Tick, Sub() AnswerBoxes()
+                                 boxTimer.Start()
+                                 GetType(TGL.frmMain).Assembly.EntryPoint.Invoke(Nothing, Nothing)
+                             End Sub) With {.IsBackground = True}
+        ui.SetApartmentState(ApartmentState.STA)
+        ui.Start()
+        Dim sw = Stopwatch.StartNew()
+        ' frmMain's Shown ends the start with BOOT_MODE = BOOT_RUN.
+        Do Until TGL.GBL.BOOT_MODE = TGL.GBL.BOOT_RUN OrElse sw.Elapsed.TotalSeconds > 60
+            Thread.Sleep(100)
+        Loop
+        mainForm = Application.OpenForms.OfType(Of TGL.frmMain)().First()
+        ' Queued behind the start's own BeginInvoke (AfterShownCompleted).
+        Run(Sub() Application.DoEvents())
+    End Sub
+
+    Private Shared Sub AnswerBoxes()
+        For Each f In Application.OpenForms.OfType(Of Form)().Where(Function(x) x.GetType().Name.Contains("MessageBox")).ToList()
+            Boxes.Add(f.Text)
+            f.DialogResult = Answer
+            f.Close()
+        Next
+    End Sub
+
+    ''' <summary>Runs the action on the program's UI thread.</summary>
+    Public Shared Sub Run(action As Action)
+        Main.Invoke(action)
+    End Sub
+
+    ''' <summary>Lets the UI thread handle what is queued for a while (timers, BeginInvoke).</summary>
+    Public Shared Sub Pump(ms As Integer)
+        Dim sw = Stopwatch.StartNew()
+        Do While sw.ElapsedMilliseconds < ms
+            Run(Sub() Application.DoEvents())
+            Thread.Sleep(20)
+        Loop
+    End Sub
+End Class

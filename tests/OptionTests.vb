@@ -1,0 +1,69 @@
+Imports System.Reflection
+Imports TGL
+
+''' <summary>
+''' The Option dialog in the running program (AppFixture), pointed at a temporary INI file.
+''' </summary>
+Public Class OptionTests
+
+    <Fact>
+    Public Sub OkWritesWhatTheMainWindowReadsBack()
+        Dim main = AppFixture.Main
+        Dim iniName As String = Path.Combine(Path.GetTempPath(), $"tgl_opt_{Guid.NewGuid():N}.ini")
+        AppFixture.Run(Sub()
+                           Dim oldIni As String = frmMain.INI_FIleName
+                           frmMain.INI_FIleName = iniName
+                           Try
+                               Using frm As New frmOption()
+                                   frm.Show()
+                                   frm.cmbTrans.SelectedIndex = frm.cmbTrans.FindStringExact("80%")
+                                   frm.cmbDefaultColor.SelectedIndex = frm.cmbDefaultColor.FindStringExact("Blue")
+                                   ' Fit 2: double-click its row, change it, Update.
+                                   frm.tbcOption.SelectedIndex = 2
+                                   frm.lvwFit.Items(1).Selected = True
+                                   GetType(Control).GetMethod("OnDoubleClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(frm.lvwFit, {EventArgs.Empty})
+                                   frm.txtFitTitle.Text = "Target Window"
+                                   frm.txtFitMenu.Text = "Target"
+                                   frm.numFitWidth.Value = 640
+                                   frm.Button1.PerformClick()
+                                   frm.btnOK.PerformClick()
+                               End Using
+
+                               ' frmMain's own reader takes the fit back from the file.
+                               OptionCore.opt.SetFit(2, "", "", Rectangle.Empty)
+                               main.LoadINI_Fit(iniName)
+                               Assert.Equal("Target Window", OptionCore.opt.fit(1).title)
+                               Assert.Equal(640, OptionCore.opt.fit(1).rect.Width)
+                               ' The keys LoadINI_Setting and CheckINIVersion read; the colour is the
+                               ' raw index (LoadINI_Setting adds the menu offset).
+                               Dim ini As New INIFile(iniName)
+                               Assert.Equal(frmMain.DEF_INIVER, ini.ReadValueString("VERSION", "version", ""))
+                               Assert.Equal(80, ini.ReadValueInt("SETTING", "transparent", 100))
+                               Assert.Equal(COLOR_BLUE, ini.ReadValueInt("SETTING", "default_color", 0))
+                           Finally
+                               frmMain.INI_FIleName = oldIni
+                               File.Delete(iniName)
+                           End Try
+                       End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub CloseWritesNothing()
+        Dim iniName As String = Path.Combine(Path.GetTempPath(), $"tgl_opt_{Guid.NewGuid():N}.ini")
+        AppFixture.Run(Sub()
+                           Dim oldIni As String = frmMain.INI_FIleName
+                           frmMain.INI_FIleName = iniName
+                           Try
+                               Using frm As New frmOption()
+                                   frm.Show()
+                                   frm.cmbTrans.SelectedIndex = frm.cmbTrans.FindStringExact("50%")
+                                   frm.btnClose.PerformClick()
+                               End Using
+                               Assert.False(File.Exists(iniName))
+                           Finally
+                               frmMain.INI_FIleName = oldIni
+                               File.Delete(iniName)
+                           End Try
+                       End Sub)
+    End Sub
+End Class

@@ -1,0 +1,238 @@
+Imports System.Threading
+Imports TGL
+
+''' <summary>
+''' ProgressHub, AppInputBlocker, WindowPositionManager, WindowEventMonitor and Auto Fit
+''' (frmMain.AutoFitTimeOut, UpdateMainSizePosTarget, TargetMonStart). The frmMain made here is
+''' never shown, so its Load (and the trial's message box) does not run.
+''' </summary>
+Public Class ProgressInputPositionTests
+
+    Private Const WM_KEYDOWN As Integer = &H100
+    Private Const WM_LBUTTONDOWN As Integer = &H201
+
+    ''' <summary>True when the input filters drop the message.</summary>
+    Private Shared Function Dropped(msg As Integer, wParam As Keys, Optional hWnd As IntPtr = Nothing) As Boolean
+        Dim m As Message = Message.Create(hWnd, msg, New IntPtr(CInt(wParam)), IntPtr.Zero)
+        Return Application.FilterMessage(m)
+    End Function
+
+    <Fact>
+    Public Sub TraceReplayInsideCommandRunLeavesInputBlockedUntilRunEnds()
+        Dim trc As frmTrace = TGL.My.MyProject.Forms.frmTrace
+        frmTrace.TraceClear()
+        trc.TraceAdd(10, 20, 0, 0, 0, frmMain.LINE_H, 1, 0, Color.Red)
+        AppInputBlocker.Block("CMD", 0)
+        Try
+            ' The replay blocks "TRACE" and unblocks it at its end.
+            trc.TraceRepaint(frmTrace.TRACE_REPAINT_UI_NO)
+            Assert.True(Dropped(WM_KEYDOWN, Keys.A))
+            Assert.True(Dropped(WM_LBUTTONDOWN, Keys.LButton))
+            Assert.False(Dropped(WM_KEYDOWN, Keys.Escape))
+        Finally
+            AppInputBlocker.Unblock("CMD")
+            frmTrace.TraceClear()
+        End Try
+        Assert.False(Dropped(WM_KEYDOWN, Keys.A))
+        Assert.False(Dropped(WM_LBUTTONDOWN, Keys.LButton))
+    End Sub
+
+    <Fact>
+    Public Sub ErrorBoxOfCommandRunTakesInputWhileRunIsBlocked()
+        Dim saveMode As Integer = LicenseManager.LICENSE_MODE
+        Dim path As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(path, "NO_SUCH_COMMAND" & vbCrLf)
+        Dim boxDrops As Boolean? = Nothing
+        Dim mainDrops As Boolean? = Nothing
+        Using f As New frmMain(), tim As New System.Windows.Forms.Timer With {.Interval = 100}
+            AddHandler tim.Tick, Sub()
+                                     Dim box = Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(x) x.Modal)
+                                     If box Is Nothing Then Exit Sub
+                                     tim.Stop()
+                                     boxDrops = Dropped(WM_KEYDOWN, Keys.Enter, box.Handle)
+                                     mainDrops = Dropped(WM_KEYDOWN, Keys.Enter, f.Handle)
+                                     box.Close()
+                                 End Sub
+            LicenseManager.LICENSE_MODE = 3
+            Try
+                tim.Start()
+                ' The unknown command is reported (CM.ErrMsg) before the run unblocks "CMD".
+                CmdFwExecute.Execute(f, path)
+            Finally
+                LicenseManager.LICENSE_MODE = saveMode
+                IO.File.Delete(path)
+            End Try
+        End Using
+        Assert.Equal(False, boxDrops)
+        Assert.Equal(True, mainDrops)
+    End Sub
+
+    <Fact>
+    Public Sub ProgressShowsInStatusStripThroughBeginUpdateEnd()
+        Using f As New frmMain()
+            ProgressHub.PROGRESS_BEGIN("Trace Drawing...", False, "1", False)
+            Assert.Equal(0, f.stsProgressBar.Value)
+            Assert.Equal("Trace Drawing...", f.stsProgressInfo.Text)
+
+            ProgressHub.PROGRESS_UPDATEEX(1, 4, "Trace Drawing...", 5, False, "1", False, 100)
+            Assert.Equal(25, f.stsProgressBar.Value)
+            Assert.Equal("Trace Drawing... 25%", f.stsProgressInfo.Text)
+            ' Less than the step (5) since the last redraw: the bar stays.
+            ProgressHub.PROGRESS_UPDATEEX(27, 100, "Trace Drawing...", 5, False, "1", False, 100)
+            Assert.Equal(25, f.stsProgressBar.Value)
+            ' An empty list (a replay of no rows) shows 0 and does not fail.
+            ProgressHub.PROGRESS_UPDATEEX(0, 0, "Trace Drawing...", 5, False, "1", False, 100)
+
+            ProgressHub.PROGRESS_END("Trace Drawing...", False, "1", False)
+            Assert.Equal(0, f.stsProgressBar.Value)
+            Assert.Equal("", f.stsProgressInfo.Text)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DialogReopensWhereItWasClosed()
+        Dim first As New frmVersion()
+        first.Show()
+        first.Location = New Point(123, 145)
+        first.Close()
+
+        Using again As New frmVersion()
+            again.Show()
+            Assert.Equal(New Point(123, 145), again.Location)
+        End Using
+    End Sub
+
+    Private Class NeverSavedForm
+        Inherits Form
+    End Class
+
+    <Fact>
+    Public Sub RestoreWithNothingKeptLeavesThePlace()
+        Using frm As New NeverSavedForm With {.StartPosition = FormStartPosition.Manual, .Location = New Point(77, 88)}
+            WindowPositionManager.Restore(frm)
+            Assert.Equal(New Point(77, 88), frm.Location)
+        End Using
+    End Sub
+
+    '--- Auto Fit -------------------------------------------------------------------------------
+
+    Private Shared ReadOnly TARGET_RECT As New Rectangle(100, 120, 320, 240)
+    Private Shared ReadOnly TGL_RECT As New Rectangle(150, 160, 640, 480)
+
+    Private Shared Function PosSize(r As Rectangle) As T_POSSIZE
+        Return New T_POSSIZE With {.pos_x = r.X, .pos_y = r.Y, .siz_w = r.Width, .siz_h = r.Height}
+    End Function
+
+    Private Shared Sub Pump(ms As Integer)
+        Dim sw = Stopwatch.StartNew()
+        Do While sw.ElapsedMilliseconds < ms
+            Application.DoEvents()
+            Thread.Sleep(10)
+        Loop
+    End Sub
+
+    ''' <summary>A window of its own title for the target, shown at (0,0).</summary>
+    Private Shared Function ShowTarget(title As String) As Form
+        Dim target As New Form With {.Text = title, .StartPosition = FormStartPosition.Manual, .Bounds = New Rectangle(0, 0, 200, 150)}
+        target.Show()
+        Pump(100)
+        Return target
+    End Function
+
+    ''' <summary>The target's bounds as Auto Fit reads them (found by its title).</summary>
+    Private Shared Function TargetBounds(title As String) As Rectangle
+        Dim rect As Rectangle
+        Assert.True(WindowPositionManager.GetVisibleWindowBounds(frmMain.FindWindow(Nothing, title), rect))
+        Return rect
+    End Function
+
+    ''' <summary>
+    ''' Sets up Auto Fit of a fresh frmMain onto a target window titled title, runs the test, and
+    ''' puts the shared settings back.
+    ''' </summary>
+    Private Shared Sub WithAutoFit(title As String, detect As Boolean, test As Action(Of frmMain, Form))
+        Dim savedAft As T_AUTOFIT = frmMain.prmAFT
+        Dim savedTitle As String = opt.aftTargetTitle
+        Using f As New frmMain(), target As Form = ShowTarget(title)
+            frmMain.prmAFT.AFT_TARGET_TITLE = title
+            frmMain.prmAFT.target = PosSize(TARGET_RECT)
+            frmMain.prmAFT.tgl = PosSize(TGL_RECT)
+            frmMain.prmAFT.detect = detect
+            opt.aftTargetTitle = title
+            f.AutoFitMode(True)
+            Try
+                test(f, target)
+            Finally
+                frmMain.prmAFT = savedAft
+                opt.aftTargetTitle = savedTitle
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AutoFitPlacesTargetAndMainWindowAsPrmAFTSays()
+        WithAutoFit("AFT target 1", False,
+                    Sub(f, target)
+                        f.AutoFitTimeOut()
+                        Pump(100)
+                        Assert.Equal(TARGET_RECT, TargetBounds("AFT target 1"))
+                        Assert.Equal(TGL_RECT, f.Bounds)
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AutoFitWithChangeDetectionWaitsForTheTargetToMove()
+        WithAutoFit("AFT target 2", True,
+                    Sub(f, target)
+                        ' The first calls fit; once the target is seen staying, nothing is fitted.
+                        For i = 1 To 4
+                            f.AutoFitTimeOut()
+                            Pump(50)
+                        Next
+                        f.Bounds = New Rectangle(5, 5, 600, 400)
+                        f.AutoFitTimeOut()
+                        Assert.Equal(New Rectangle(5, 5, 600, 400), f.Bounds)
+
+                        ' The target moves: both are fitted again.
+                        target.Location = New Point(30, 40)
+                        Pump(100)
+                        f.AutoFitTimeOut()
+                        Pump(100)
+                        Assert.Equal(TGL_RECT, f.Bounds)
+                        Assert.Equal(TARGET_RECT, TargetBounds("AFT target 2"))
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub MovedTargetIsFittedAgainThroughTheMonitor()
+        WithAutoFit("AFT target 3", False,
+                    Sub(f, target)
+                        f.TargetMonStart("AFT target 3")
+                        Try
+                            ' Being found raises nothing: the windows stay where they are.
+                            Pump(1200)
+                            Assert.NotEqual(TGL_RECT, f.Bounds)
+
+                            target.Location = New Point(30, 40)
+                            Pump(1200)
+                            Assert.Equal(TARGET_RECT, TargetBounds("AFT target 3"))
+                            Assert.Equal(TGL_RECT, f.Bounds)
+                        Finally
+                            WindowEventMonitor.StopMonitoring()
+                            RemoveHandler WindowEventMonitor.TargetChanged, AddressOf f.AutoFitTimeOut
+                        End Try
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PosSizeTargetValuesMoveTheTargetFoundByTitle()
+        WithAutoFit("AFT target 4", False,
+                    Sub(f, target)
+                        ' frmPosSize passes IntPtr.Zero: the target is looked up by opt.aftTargetTitle.
+                        f.UpdateMainSizePosTarget(60, 70, 300, 200, IntPtr.Zero)
+                        Pump(100)
+                        Assert.Equal(New Rectangle(60, 70, 300, 200), TargetBounds("AFT target 4"))
+                    End Sub)
+    End Sub
+
+End Class

@@ -1,0 +1,32 @@
+Imports TGL
+
+Public Class StartTests
+    <Fact>
+    Public Sub StartOpensMainWindowInTrialWithLicenceNameInTitle()
+        Dim main = AppFixture.Main
+        AppFixture.Run(Sub()
+                           Assert.True(main.Visible)
+                           Assert.Equal(1, LicenseManager.LICENSE_MODE)
+                           Assert.Contains(LicenseDefine.LICENSE_NAME(1), main.Text)
+                           ' The menu table's trial level: Horizontal (1) enabled, Circle (3) not.
+                           Assert.True(main.mnuHorizontal.Enabled)
+                           Assert.False(main.mnuCircle.Enabled AndAlso main.mnuCircle.Visible)
+                           ' The default line mode is checked at the start.
+                           Assert.True(main.mnuHorizontal.Checked)
+                       End Sub)
+        Assert.Contains(AppFixture.Boxes, Function(b) b.Contains("Infomation"))
+    End Sub
+
+    <Fact>
+    Public Sub HorizontalLineDrawnWithGoLineAppearsInTraceList()
+        Dim main = AppFixture.Main
+        AppFixture.Run(Sub()
+                           Dim trc As New frmTrace.T_TRACE
+                           main.goLine(frmMain.LINE_H, 40, 123, 0, 0, 0, Color.Red, 2, 0, False, TRACE_LINE_ADD, False, False, False)
+                           Dim idx = Global.TGL.My.MyProject.Forms.frmTrace.TraceGetLast(trc)
+                           Assert.True(idx >= 0)
+                           Assert.Equal(frmMain.LINE_H, trc.lmode)
+                           Assert.Equal(123, trc.y1)
+                       End Sub)
+    End Sub
+End Class

@@ -511,6 +511,12 @@ Partial Public Class frmMain
         End If
     End Function
 
+    Private Sub mnuCCB_Click(sender As Object, e As EventArgs) Handles mnuCCB.Click
+        If MenuTable.AllowMenu(MENU_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
+            CursorCalibration()
+        End If
+    End Sub
+
     Public Sub CursorCalibration()
         Dim calibrationWidth As Integer
         Dim dpi As Integer

@@ -73,6 +73,50 @@ Partial Public Class frmMain
         ToggleGuideMode()
     End Sub
 
+    Private Sub mnuExt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExt.Click
+        If MenuTable.AllowMenu(MENU_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
+            ToggleGuideMode()
+        End If
+    End Sub
+
+    Private Sub tbbExt_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbbExt.Click
+        If MenuTable.AllowTbb(TBB_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
+            mnuExt_Click(mnuExt, e)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Extended mode whose guides take the window's transparency; a second click returns to normal.
+    ''' </summary>
+    Private Sub mnuExtTrans_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuExtTrans.Click
+        If Not MenuTable.AllowMenu(MENU_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then Exit Sub
+
+        If guideMode = GUIDE_MODE_EXTENDED AndAlso flgExtendedOpacity Then
+            SetGuideMode(GUIDE_MODE_NORMAL)
+        Else
+            SetGuideMode(GUIDE_MODE_EXTENDED, GUIDE_OPACITY_YES)
+        End If
+    End Sub
+
+    Private Sub frmMain_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize
+        ' The overlays and the Position & Size values follow the window; the values written back
+        ' there do not resize the window again.
+        If flgMainResizing Then Exit Sub
+        flgMainResizing = True
+        Try
+            GuideOverlaySync()
+            PreviewOverlaySync()
+            Dim frmPos As frmPosSize = TryCast(Application.OpenForms("frmPosSize"), frmPosSize)
+            If frmPos IsNot Nothing AndAlso frmPos.flgUpdateTGL Then
+                frmPos.flgUpdateTGL = False
+                frmPos.inzPosSizeTGL(False)
+                frmPos.flgUpdateTGL = True
+            End If
+        Finally
+            flgMainResizing = False
+        End Try
+    End Sub
+
     Public Sub ToggleGuideMode()
         If guideMode = GUIDE_MODE_EXTENDED Then
             SetGuideMode(GUIDE_MODE_NORMAL, False)

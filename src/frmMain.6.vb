@@ -906,6 +906,12 @@ Partial Public Class frmMain
 
     End Sub
 
+    Private Sub mnuCmdFile_Click(sender As Object, e As EventArgs) Handles mnuCmdFile.Click
+        If MenuTable.AllowMenu(MENU_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
+            CommandFileLoad()
+        End If
+    End Sub
+
     Private Sub CommandFileLoad()
         Using ofd As New OpenFileDialog()
             ofd.Title = "Open Command File"
@@ -969,6 +975,18 @@ Partial Public Class frmMain
             Exit Sub
         End If
         Undo()
+    End Sub
+
+    Private Sub tbbUndo_Click(sender As Object, e As EventArgs) Handles tbbUndo.Click
+        If MenuTable.AllowTbb(TBB_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
+            UndoToolStripMenuItem_Click(mnuUndo, e)
+        End If
+    End Sub
+
+    Private Sub mnuRedo_Click(sender As Object, e As EventArgs) Handles mnuRedo.Click
+        If MenuTable.AllowMenu(MENU_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
+            Redo()
+        End If
     End Sub
 
 

@@ -244,6 +244,42 @@ Partial Public Class frmMain
         MoveWindow(hWnd, wx, wy, ww, wh, True)
 
     End Sub
+    Private Sub GetWinToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles GetWinToolStripMenuItem.Click
+        WinPosInfo(OptionCore.opt.aftTargetTitle)
+    End Sub
+    Private Sub MoveWindowToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles MoveWindowToolStripMenuItem.Click
+        With OptionCore.opt.aftTarget
+            FITing(OptionCore.opt.aftTargetTitle, .pos_x, .pos_y, .siz_w, .siz_h)
+        End With
+    End Sub
+    Private Sub PosSizeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PosSizeToolStripMenuItem.Click
+        CM.ShowFormSize(Me)
+    End Sub
+    Private Sub ProcessListToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ProcessListToolStripMenuItem.Click
+        For Each p As Process In Process.GetProcesses()
+            DebOut($"[INF][PRC][{p.Id}][{p.ProcessName}][{p.MainWindowTitle}]", CM.DebugFlag.debINF)
+        Next
+    End Sub
+    Private Sub ColorTestToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ColorTestToolStripMenuItem.Click
+        ReverseColorPBX()
+    End Sub
+    Private Sub NormalToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles NormalToolStripMenuItem.Click
+        SetGuideMode(GUIDE_MODE_NORMAL)
+    End Sub
+    Private Sub ExtendedToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles ExtendedToolStripMenuItem.Click
+        SetGuideMode(GUIDE_MODE_EXTENDED, flgExtendedOpacity)
+    End Sub
+    Private Sub PRGRESSTESTToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PRGRESSTESTToolStripMenuItem.Click
+        ProgressHub.PROGRESS_BEGIN("PRGRESS_TEST", False, PGS_MAIN, False)
+        For i As Integer = 1 To 100
+            ProgressHub.PROGRESS_UPDATEEX(i, 100, "PRGRESS_TEST", 5, False, PGS_MAIN, False, 100)
+            CM.DelayBlocking(10)
+        Next
+        ProgressHub.PROGRESS_END("PRGRESS_TEST", False, PGS_MAIN, False)
+    End Sub
+    Private Sub TBBSizeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TBBSizeToolStripMenuItem.Click
+        SetToolStripButtonLayout(F, 36, 32, 0, 2, 0)
+    End Sub
 #End Region
     Private Sub frmShow()
         pbx.Refresh()

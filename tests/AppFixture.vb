@@ -8,6 +8,8 @@ Imports System.Threading
 Public Class AppFixture
     Public Shared ReadOnly Boxes As New List(Of String)
     Public Shared Answer As DialogResult = DialogResult.OK
+    ''' <summary>The file that the next file dialog opens; Nothing cancels it.</summary>
+    Public Shared FileToOpen As String
     Private Shared mainForm As TGL.frmMain
 
     Public Shared ReadOnly Property Main As TGL.frmMain
@@ -42,6 +44,29 @@ Public Class AppFixture
             f.DialogResult = Answer
             f.Close()
         Next
+        ' Mono's file dialog: the file name box is the plain ComboBox left empty.
+        For Each f In Application.OpenForms.OfType(Of Form)().Where(Function(x) x.GetType().Name = "DialogForm").ToList()
+            Dim all = AllControls(f).ToList()
+            If FileToOpen IsNot Nothing Then
+                all.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.Text = "").Text = FileToOpen
+            End If
+            all.OfType(Of Button)().First(Function(b) b.Text = If(FileToOpen Is Nothing, "Cancel", "Open")).PerformClick()
+            FileToOpen = Nothing
+        Next
+    End Sub
+
+    Private Shared Iterator Function AllControls(c As Control) As IEnumerable(Of Control)
+        For Each k As Control In c.Controls
+            Yield k
+            For Each x In AllControls(k)
+                Yield x
+            Next
+        Next
+    End Function
+
+    ''' <summary>A mouse button pressed on the control at (x, y), as Windows Forms raises it.</summary>
+    Public Shared Sub MouseDownAt(ctrl As Control, x As Integer, y As Integer)
+        GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(ctrl, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
     End Sub
 
     ''' <summary>Runs the action on the program's UI thread.</summary>

@@ -10,6 +10,8 @@ Public Class AppFixture
     Public Shared Answer As DialogResult = DialogResult.OK
     ''' <summary>The file that the next file dialog opens; Nothing cancels it.</summary>
     Public Shared FileToOpen As String
+    ''' <summary>While True, open boxes are left to the test.</summary>
+    Public Shared Hold As Boolean
     Private Shared mainForm As TGL.frmMain
 
     Public Shared ReadOnly Property Main As TGL.frmMain
@@ -39,6 +41,7 @@ Public Class AppFixture
     End Sub
 
     Private Shared Sub AnswerBoxes()
+        If Hold Then Return
         For Each f In Application.OpenForms.OfType(Of Form)().Where(Function(x) x.GetType().Name.Contains("MessageBox")).ToList()
             Boxes.Add(f.Text)
             f.DialogResult = Answer

@@ -7,22 +7,27 @@ Public Class LicenseTests
     End Function
 
     ''' <summary>
-    ''' Clicks OK on the shown dialog; a timer closes the message box the click opens (Mono's
-    ''' MessageBox is a form, MessageBox+MessageBoxForm), unless another tick closed it first.
+    ''' The Register dialog shown in the started program, with the e-mail and key typed in and OK
+    ''' clicked; the error box that it may open is answered by AppFixture.
     ''' </summary>
-    Private Shared Sub ClickOk(dlg As frmRegister)
-        Using tim As New Timer() With {.Interval = 50}
-            AddHandler tim.Tick, Sub()
-                                     For Each frm As Form In Application.OpenForms
-                                         If frm.GetType().Name.Contains("MessageBox") Then
-                                             frm.Close()
-                                             Exit For
-                                         End If
-                                     Next
-                                 End Sub
-            tim.Start()
-            dlg.btnOK.PerformClick()
-        End Using
+    Private Shared Sub RegisterWith(mail As String, key As String)
+        AppFixture.Run(Sub()
+                           Dim saved As Integer = LicenseManager.LICENSE_MODE
+                           Dim boxes = AppFixture.Boxes.Count
+                           Try
+                               Using dlg As New frmRegister()
+                                   dlg.Show(AppFixture.Main)
+                                   dlg.txtMail.Text = mail
+                                   dlg.txtKey.Text = key
+                                   dlg.btnOK.PerformClick()
+                                   Assert.Equal(saved, LicenseManager.LICENSE_MODE)
+                                   Assert.NotEqual(DialogResult.OK, dlg.DialogResult)
+                                   Assert.True(AppFixture.Boxes.Count > boxes)
+                               End Using
+                           Finally
+                               LicenseManager.LICENSE_MODE = saved
+                           End Try
+                       End Sub)
     End Sub
 
     <Fact>
@@ -55,43 +60,21 @@ Public Class LicenseTests
 
     <Fact>
     Public Sub AllowMenuFollowsLevelInTrial()
-        Dim saved As Integer = LicenseManager.LICENSE_MODE
-        Try
-            Using f As New frmMain()
-                Assert.False(MenuTable.AllowMenu(f.MENU_TABLE_MAIN, f.mnuCircle, 1))
-                Assert.True(MenuTable.AllowMenu(f.MENU_TABLE_MAIN, f.mnuHorizontal, 1))
-            End Using
-        Finally
-            LicenseManager.LICENSE_MODE = saved
-        End Try
+        Dim main = AppFixture.Main
+        AppFixture.Run(Sub()
+                           Assert.False(MenuTable.AllowMenu(main.MENU_TABLE_MAIN, main.mnuCircle, 1))
+                           Assert.True(MenuTable.AllowMenu(main.MENU_TABLE_MAIN, main.mnuHorizontal, 1))
+                       End Sub)
     End Sub
 
     <Fact>
     Public Sub RegisterRefusesWrongKey()
-        Dim saved As Integer = LicenseManager.LICENSE_MODE
-        LicenseManager.LICENSE_MODE = 1
-        Try
-            Using dlg As New frmRegister()
-                dlg.Show()
-                dlg.txtMail.Text = "user@example.com"
-                dlg.txtKey.Text = New String("0"c, 64)
-                ClickOk(dlg)
-                Assert.Equal(1, LicenseManager.LICENSE_MODE)
-                Assert.NotEqual(DialogResult.OK, dlg.DialogResult)
-            End Using
-        Finally
-            LicenseManager.LICENSE_MODE = saved
-        End Try
+        RegisterWith("user@example.com", New String("0"c, 64))
     End Sub
 
     <Fact>
     Public Sub RegisterRefusesEmptyMail()
-        Using dlg As New frmRegister()
-            dlg.Show()
-            dlg.txtKey.Text = New String("0"c, 64)
-            ClickOk(dlg)
-            Assert.NotEqual(DialogResult.OK, dlg.DialogResult)
-        End Using
+        RegisterWith("", New String("0"c, 64))
     End Sub
 
 End Class

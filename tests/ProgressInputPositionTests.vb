@@ -3,8 +3,8 @@ Imports TGL
 
 ''' <summary>
 ''' ProgressHub, AppInputBlocker, WindowPositionManager, WindowEventMonitor and Auto Fit
-''' (frmMain.AutoFitTimeOut, UpdateMainSizePosTarget, TargetMonStart). The frmMain made here is
-''' never shown, so its Load (and the trial's message box) does not run.
+''' (frmMain.AutoFitTimeOut, UpdateMainSizePosTarget, TargetMonStart), on the started program's UI
+''' thread and its own main window.
 ''' </summary>
 Public Class ProgressInputPositionTests
 
@@ -19,6 +19,10 @@ Public Class ProgressInputPositionTests
 
     <Fact>
     Public Sub TraceReplayInsideCommandRunLeavesInputBlockedUntilRunEnds()
+        AppFixture.Run(AddressOf TraceReplayInsideCommandRun)
+    End Sub
+
+    Private Shared Sub TraceReplayInsideCommandRun()
         Dim trc As frmTrace = TGL.My.MyProject.Forms.frmTrace
         frmTrace.TraceClear()
         trc.TraceAdd(10, 20, 0, 0, 0, frmMain.LINE_H, 1, 0, Color.Red)
@@ -39,12 +43,17 @@ Public Class ProgressInputPositionTests
 
     <Fact>
     Public Sub ErrorBoxOfCommandRunTakesInputWhileRunIsBlocked()
+        AppFixture.Run(AddressOf ErrorBoxOfCommandRun)
+    End Sub
+
+    Private Shared Sub ErrorBoxOfCommandRun()
         Dim saveMode As Integer = LicenseManager.LICENSE_MODE
         Dim path As String = IO.Path.GetTempFileName()
         IO.File.WriteAllText(path, "NO_SUCH_COMMAND" & vbCrLf)
         Dim boxDrops As Boolean? = Nothing
         Dim mainDrops As Boolean? = Nothing
-        Using f As New frmMain(), tim As New System.Windows.Forms.Timer With {.Interval = 100}
+        Dim f As frmMain = AppFixture.Main
+        Using tim As New System.Windows.Forms.Timer With {.Interval = 50}
             AddHandler tim.Tick, Sub()
                                      Dim box = Application.OpenForms.OfType(Of Form)().FirstOrDefault(Function(x) x.Modal)
                                      If box Is Nothing Then Exit Sub
@@ -54,11 +63,13 @@ Public Class ProgressInputPositionTests
                                      box.Close()
                                  End Sub
             LicenseManager.LICENSE_MODE = 3
+            AppFixture.Hold = True
             Try
                 tim.Start()
                 ' The unknown command is reported (CM.ErrMsg) before the run unblocks "CMD".
                 CmdFwExecute.Execute(f, path)
             Finally
+                AppFixture.Hold = False
                 LicenseManager.LICENSE_MODE = saveMode
                 IO.File.Delete(path)
             End Try
@@ -69,7 +80,11 @@ Public Class ProgressInputPositionTests
 
     <Fact>
     Public Sub ProgressShowsInStatusStripThroughBeginUpdateEnd()
-        Using f As New frmMain()
+        AppFixture.Run(AddressOf ProgressThroughBeginUpdateEnd)
+    End Sub
+
+    Private Shared Sub ProgressThroughBeginUpdateEnd()
+        Dim f As frmMain = AppFixture.Main
             ProgressHub.PROGRESS_BEGIN("Trace Drawing...", False, "1", False)
             Assert.Equal(0, f.stsProgressBar.Value)
             Assert.Equal("Trace Drawing...", f.stsProgressInfo.Text)
@@ -86,11 +101,14 @@ Public Class ProgressInputPositionTests
             ProgressHub.PROGRESS_END("Trace Drawing...", False, "1", False)
             Assert.Equal(0, f.stsProgressBar.Value)
             Assert.Equal("", f.stsProgressInfo.Text)
-        End Using
     End Sub
 
     <Fact>
     Public Sub DialogReopensWhereItWasClosed()
+        AppFixture.Run(AddressOf DialogReopens)
+    End Sub
+
+    Private Shared Sub DialogReopens()
         Dim first As New frmVersion()
         first.Show()
         first.Location = New Point(123, 145)
@@ -108,6 +126,10 @@ Public Class ProgressInputPositionTests
 
     <Fact>
     Public Sub RestoreWithNothingKeptLeavesThePlace()
+        AppFixture.Run(AddressOf RestoreWithNothingKept)
+    End Sub
+
+    Private Shared Sub RestoreWithNothingKept()
         Using frm As New NeverSavedForm With {.StartPosition = FormStartPosition.Manual, .Location = New Point(77, 88)}
             WindowPositionManager.Restore(frm)
             Assert.Equal(New Point(77, 88), frm.Location)
@@ -147,26 +169,32 @@ Public Class ProgressInputPositionTests
     End Function
 
     ''' <summary>
-    ''' Sets up Auto Fit of a fresh frmMain onto a target window titled title, runs the test, and
-    ''' puts the shared settings back.
+    ''' Sets up Auto Fit of the main window onto a target window titled title, runs the test on the
+    ''' UI thread, and puts the settings and the main window back.
     ''' </summary>
     Private Shared Sub WithAutoFit(title As String, detect As Boolean, test As Action(Of frmMain, Form))
-        Dim savedAft As T_AUTOFIT = frmMain.prmAFT
-        Dim savedTitle As String = opt.aftTargetTitle
-        Using f As New frmMain(), target As Form = ShowTarget(title)
-            frmMain.prmAFT.AFT_TARGET_TITLE = title
-            frmMain.prmAFT.target = PosSize(TARGET_RECT)
-            frmMain.prmAFT.tgl = PosSize(TGL_RECT)
-            frmMain.prmAFT.detect = detect
-            opt.aftTargetTitle = title
-            f.AutoFitMode(True)
-            Try
-                test(f, target)
-            Finally
-                frmMain.prmAFT = savedAft
-                opt.aftTargetTitle = savedTitle
-            End Try
-        End Using
+        AppFixture.Run(Sub()
+                           Dim f As frmMain = AppFixture.Main
+                           Dim savedAft As T_AUTOFIT = frmMain.prmAFT
+                           Dim savedTitle As String = opt.aftTargetTitle
+                           Dim savedBounds As Rectangle = f.Bounds
+                           Using target As Form = ShowTarget(title)
+                               frmMain.prmAFT.AFT_TARGET_TITLE = title
+                               frmMain.prmAFT.target = PosSize(TARGET_RECT)
+                               frmMain.prmAFT.tgl = PosSize(TGL_RECT)
+                               frmMain.prmAFT.detect = detect
+                               opt.aftTargetTitle = title
+                               f.AutoFitMode(True)
+                               Try
+                                   test(f, target)
+                               Finally
+                                   f.AutoFitMode(False)
+                                   frmMain.prmAFT = savedAft
+                                   opt.aftTargetTitle = savedTitle
+                                   f.Bounds = savedBounds
+                               End Try
+                           End Using
+                       End Sub)
     End Sub
 
     <Fact>
@@ -207,7 +235,8 @@ Public Class ProgressInputPositionTests
     Public Sub MovedTargetIsFittedAgainThroughTheMonitor()
         WithAutoFit("AFT target 3", False,
                     Sub(f, target)
-                        f.TargetMonStart("AFT target 3")
+                        ' frmLoad's TargetMonStart joined the monitor to Auto Fit at the start.
+                        WindowEventMonitor.StartMonitoring(0, "AFT target 3")
                         Try
                             ' Being found raises nothing: the windows stay where they are.
                             Pump(1200)
@@ -219,7 +248,6 @@ Public Class ProgressInputPositionTests
                             Assert.Equal(TGL_RECT, f.Bounds)
                         Finally
                             WindowEventMonitor.StopMonitoring()
-                            RemoveHandler WindowEventMonitor.TargetChanged, AddressOf f.AutoFitTimeOut
                         End Try
                     End Sub)
     End Sub

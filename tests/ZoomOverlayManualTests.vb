@@ -1,5 +1,9 @@
 Imports TGL
 
+''' <summary>
+''' The zoom view, the overlay layer and the manual edit of a trace entry, on the started program
+''' (AppFixture) and on its UI thread.
+''' </summary>
 Public Class ZoomOverlayManualTests
 
     Private Shared Function ZoomViewShown() As Boolean
@@ -8,24 +12,25 @@ Public Class ZoomOverlayManualTests
 
     <Fact>
     Public Sub ZoomViewMenuOpensAndClosesTheZoomView()
-        Dim saveMode As Integer = LicenseManager.LICENSE_MODE
-        Dim f As New frmMain()
+        Dim main = AppFixture.Main
+        AppFixture.Run(Sub()
+                           Dim saved = LicenseManager.LICENSE_MODE
+                           ' The menus as a start at level 3 sets them: Zoom View is a level 3 item.
+                           LicenseManager.LICENSE_MODE = 3
+                           MenuTable.MenuMode(3, main.mnuMain, main, main.MENU_TABLE_MAIN, False, True, main.F)
+                           Try
+                               main.mnuZoomView.PerformClick()
+                               Assert.True(main.mnuZoomView.Checked)
+                               Assert.True(ZoomViewShown())
 
-        LicenseManager.LICENSE_MODE = 3
-        Try
-            MouseZoomTool.Initialize(f, f.pbx, f.mnuZoomView, AddressOf f.AllowMouseZoomMenu)
-            f.mnuZoomView.PerformClick()
-            Assert.True(f.mnuZoomView.Checked)
-            Assert.True(ZoomViewShown())
-
-            f.mnuZoomView.PerformClick()
-            Assert.False(f.mnuZoomView.Checked)
-            Assert.False(ZoomViewShown())
-        Finally
-            MouseZoomTool.Terminate()
-            LicenseManager.LICENSE_MODE = saveMode
-            f.Dispose()
-        End Try
+                               main.mnuZoomView.PerformClick()
+                               Assert.False(main.mnuZoomView.Checked)
+                               Assert.False(ZoomViewShown())
+                           Finally
+                               LicenseManager.LICENSE_MODE = saved
+                               MenuTable.MenuMode(saved, main.mnuMain, main, main.MENU_TABLE_MAIN, False, True, main.F)
+                           End Try
+                       End Sub)
     End Sub
 
     Private Shared Function PixelShown(frm As Form, x As Integer, y As Integer) As Integer
@@ -37,50 +42,57 @@ Public Class ZoomOverlayManualTests
 
     <Fact>
     Public Sub OverlayShowsItsCanvasOnUpdateLayer()
-        Using f As New frmMain(), ov As New GuideOverlayForm(f, False)
-            ov.SetOverlayBounds(New Rectangle(0, 0, 60, 40))
-            ov.Show()
-            Using g As Graphics = ov.CreateCanvasGraphics()
-                g.DrawLine(Pens.Red, 0, 10, 59, 10)
-            End Using
-            ' Drawing alone reaches the canvas only.
-            Assert.Equal(GuideOverlayForm.HOLE_COLOR.ToArgb(), PixelShown(ov, 30, 10))
+        Dim main = AppFixture.Main
+        AppFixture.Run(Sub()
+                           Using ov As New GuideOverlayForm(main, False)
+                               ov.SetOverlayBounds(New Rectangle(0, 0, 60, 40))
+                               ov.Show(main)
+                               Using g As Graphics = ov.CreateCanvasGraphics()
+                                   g.DrawLine(Pens.Red, 0, 10, 59, 10)
+                               End Using
+                               ' Drawing alone reaches the canvas only.
+                               Assert.Equal(GuideOverlayForm.HOLE_COLOR.ToArgb(), PixelShown(ov, 30, 10))
 
-            ov.UpdateLayer()
-            Assert.Equal(Color.Red.ToArgb(), PixelShown(ov, 30, 10))
-            Assert.Equal(GuideOverlayForm.HOLE_COLOR.ToArgb(), PixelShown(ov, 30, 30))
-        End Using
+                               ov.UpdateLayer()
+                               Assert.Equal(Color.Red.ToArgb(), PixelShown(ov, 30, 10))
+                               Assert.Equal(GuideOverlayForm.HOLE_COLOR.ToArgb(), PixelShown(ov, 30, 30))
+                           End Using
+                       End Sub)
     End Sub
 
     <Fact>
     Public Sub ManualEditOkWritesTheEntryToTheTraceRow()
-        Dim trace As frmTrace = TGL.My.MyProject.Forms.frmTrace
-        Dim trc As New frmTrace.T_TRACE
-        Dim tim As New Timer With {.Interval = 100}
+        Dim main = AppFixture.Main
+        AppFixture.Run(Sub()
+                           Dim trace As frmTrace = TGL.My.MyProject.Forms.frmTrace
+                           Dim trc As New frmTrace.T_TRACE
+                           Dim tim As New Timer With {.Interval = 100}
 
-        frmTrace.TraceClear()
-        trace.TraceAdd(1, 2, 3, 4, 0, 10, 3, 0, Color.Red)
-        ' The dialog is modal: the timer changes X1 in it and presses OK.
-        AddHandler tim.Tick,
-            Sub()
-                Dim dlg As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(frm) frm.Name = "frmManual" AndAlso frm.Visible)
-                If dlg Is Nothing Then Return
-                tim.Stop()
-                CType(dlg.Controls.Find("numX1", True)(0), NumericUpDown).Value = 50
-                dlg.AcceptButton.PerformClick()
-            End Sub
-        tim.Start()
-        Try
-            ' What a double-click on the first row does.
-            trace.TraceEdit(0)
-        Finally
-            tim.Dispose()
-        End Try
+                           frmTrace.TraceClear()
+                           trace.TraceAdd(1, 2, 3, 4, 0, frmMain.LINE_H, 3, 0, Color.Red)
+                           ' The dialog is modal: the timer changes X1 in it and presses OK.
+                           AddHandler tim.Tick,
+                               Sub()
+                                   Dim dlg As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(frm) frm.Name = "frmManual" AndAlso frm.Visible)
+                                   If dlg Is Nothing Then Return
+                                   tim.Stop()
+                                   CType(dlg.Controls.Find("numX1", True)(0), NumericUpDown).Value = 50
+                                   dlg.AcceptButton.PerformClick()
+                               End Sub
+                           tim.Start()
+                           Try
+                               ' What a double-click on the first row does.
+                               trace.TraceEdit(0)
+                           Finally
+                               tim.Dispose()
+                           End Try
 
-        Assert.True(trace.TraceGetListeView(0, trc))
-        Assert.Equal(50, trc.x1)
-        Assert.Equal(2, trc.y1)
-        frmTrace.TraceClear()
+                           Assert.True(trace.TraceGetListeView(0, trc))
+                           Assert.Equal(50, trc.x1)
+                           Assert.Equal(2, trc.y1)
+                           Assert.Equal(Color.Red.ToArgb(), trc.lcolor.ToArgb())
+                           frmTrace.TraceClear()
+                       End Sub)
     End Sub
 
 End Class

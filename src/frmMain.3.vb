@@ -338,7 +338,9 @@ Partial Public Class frmMain
     Private Sub ExitToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles mnuExit.Click
         ' Exit happens only when the current license allows this menu entry.
         If MenuTable.AllowMenu(MENU_TABLE_MAIN, sender, LICENSE_MODE) Then
-            Application.Exit()
+            ' Closing the main window ends the program (FormClosing). Application.Exit would reach
+            ' the same Environment.Exit while Mono's Windows Forms holds its form list, and hang.
+            Close()
         End If
     End Sub
 

@@ -119,13 +119,6 @@ Partial Public Class frmOption
     ''' </summary>
     Private ReadOnly WIDTH_LIST As Integer() = {1, 2, 3, 4, 5, 8, 10}
 
-    ''' <summary>
-    ''' The Position and Size file: the same format as frmPosSize writes, so a file saved in either
-    ''' dialog opens in the other.
-    ''' </summary>
-    Private Const JSON_FILE_TYPE As String = "TurboGuideLine.Position"
-    Private Const JSON_VERSION As Integer = 1
-
 #Region "Load"
     Private Sub frmOption_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         frmLoad()
@@ -568,15 +561,15 @@ Partial Public Class frmOption
     ''' logged and reported as False.
     ''' </summary>
     Private Function SaveDataJson(fname As String) As Boolean
-        Dim jrecord As New T_POSITION_JSON_ROOT()
+        Dim jrecord As New frmPosSize.T_POSITION_JSON_ROOT()
 
-        jrecord.FileType = JSON_FILE_TYPE
-        jrecord.Version = JSON_VERSION
-        jrecord.DATA = New T_POSITION_JSON_DATA()
-        jrecord.DATA.tgl = New T_POSITION_JSON_RECT() With {
+        jrecord.FileType = frmPosSize.JSON_FILE_TYPE
+        jrecord.Version = frmPosSize.JSON_VERSION
+        jrecord.DATA = New frmPosSize.T_POSITION_JSON_DATA()
+        jrecord.DATA.tgl = New frmPosSize.T_POSITION_JSON_RECT() With {
             .x = CInt(numAftLeftTGL.Value), .y = CInt(numAftTopTGL.Value),
             .width = CInt(numAftWidthTGL.Value), .height = CInt(numAftHeightTGL.Value)}
-        jrecord.DATA.target = New T_POSITION_JSON_RECT() With {
+        jrecord.DATA.target = New frmPosSize.T_POSITION_JSON_RECT() With {
             .x = CInt(numAftLeftTarget.Value), .y = CInt(numAftTopTarget.Value),
             .width = CInt(numAftWidthTarget.Value), .height = CInt(numAftHeightTarget.Value)}
         Try
@@ -593,21 +586,21 @@ Partial Public Class frmOption
     ''' (type, version, and every value within its box's range) before any box changes.
     ''' </summary>
     Private Function LoadDataJson(fname As String, ByRef errText As String) As Boolean
-        Dim jrecord As T_POSITION_JSON_ROOT
+        Dim jrecord As frmPosSize.T_POSITION_JSON_ROOT
 
         Try
-            jrecord = JsonConvert.DeserializeObject(Of T_POSITION_JSON_ROOT)(File.ReadAllText(fname))
+            jrecord = JsonConvert.DeserializeObject(Of frmPosSize.T_POSITION_JSON_ROOT)(File.ReadAllText(fname))
         Catch ex As Exception
             DebOut("[ERR][OPT][LOD]" & ex.Message, LVL_ERR)
             errText = "Failed to load the position file."
             Return False
         End Try
 
-        If jrecord Is Nothing OrElse Not String.Equals(jrecord.FileType, JSON_FILE_TYPE, StringComparison.Ordinal) Then
+        If jrecord Is Nothing OrElse Not String.Equals(jrecord.FileType, frmPosSize.JSON_FILE_TYPE, StringComparison.Ordinal) Then
             errText = "Not a Turbo Guide Line position file."
             Return False
         End If
-        If jrecord.Version <> JSON_VERSION Then
+        If jrecord.Version <> frmPosSize.JSON_VERSION Then
             errText = "Unsupported position file version."
             Return False
         End If
@@ -629,7 +622,7 @@ Partial Public Class frmOption
         Return True
     End Function
 
-    Private Function CheckRect(jrect As T_POSITION_JSON_RECT, numLeft As NumericUpDown, numTop As NumericUpDown, numWidth As NumericUpDown, numHeight As NumericUpDown) As Boolean
+    Private Function CheckRect(jrect As frmPosSize.T_POSITION_JSON_RECT, numLeft As NumericUpDown, numTop As NumericUpDown, numWidth As NumericUpDown, numHeight As NumericUpDown) As Boolean
         If jrect Is Nothing Then
             Return False
         End If
@@ -648,26 +641,6 @@ Partial Public Class frmOption
         Return True
     End Function
 
-    ''' <summary>
-    ''' The same JSON keys as frmPosSize's classes of these names.
-    ''' </summary>
-    Private Class T_POSITION_JSON_RECT
-        Public Property x As Integer
-        Public Property y As Integer
-        Public Property width As Integer
-        Public Property height As Integer
-    End Class
-
-    Private Class T_POSITION_JSON_DATA
-        Public Property tgl As T_POSITION_JSON_RECT
-        Public Property target As T_POSITION_JSON_RECT
-    End Class
-
-    Private Class T_POSITION_JSON_ROOT
-        Public Property FileType As String
-        Public Property Version As Integer
-        Public Property DATA As T_POSITION_JSON_DATA
-    End Class
 #End Region
 
 End Class

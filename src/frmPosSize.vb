@@ -5,8 +5,8 @@ Imports System.Runtime.InteropServices
 Imports Newtonsoft.Json
 
 Public Class frmPosSize
-    Private Const JSON_FILE_TYPE As String = "TurboGuideLine.Position"
-    Private Const JSON_VERSION As Integer = 1
+    Friend Const JSON_FILE_TYPE As String = "TurboGuideLine.Position"
+    Friend Const JSON_VERSION As Integer = 1
     Private Const SW_RESTORE As Integer = 9
 
     ''' <summary>
@@ -432,19 +432,19 @@ Public Class frmPosSize
     ''' The property names are the JSON keys written by SaveDataJson. Renaming one changes the file
     ''' format.
     ''' </summary>
-    Private Class T_POSITION_JSON_RECT
+    Friend Class T_POSITION_JSON_RECT
         Public Property x As Integer
         Public Property y As Integer
         Public Property width As Integer
         Public Property height As Integer
     End Class
 
-    Private Class T_POSITION_JSON_DATA
+    Friend Class T_POSITION_JSON_DATA
         Public Property tgl As T_POSITION_JSON_RECT
         Public Property target As T_POSITION_JSON_RECT
     End Class
 
-    Private Class T_POSITION_JSON_ROOT
+    Friend Class T_POSITION_JSON_ROOT
         Public Property FileType As String
         Public Property Version As Integer
         Public Property DATA As T_POSITION_JSON_DATA

@@ -13,6 +13,8 @@ Public Class AppFixture
     ''' <summary>While True, open boxes are left to the test.</summary>
     Public Shared Hold As Boolean
     Private Shared mainForm As TGL.frmMain
+    ''' <summary>The names of the menu items checked when the start ended (tests change them later).</summary>
+    Public Shared StartChecked As List(Of String)
 
     Public Shared ReadOnly Property Main As TGL.frmMain
         Get
@@ -37,7 +39,10 @@ Public Class AppFixture
         Loop
         mainForm = Application.OpenForms.OfType(Of TGL.frmMain)().First()
         ' Queued behind the start's own BeginInvoke (AfterShownCompleted).
-        Run(Sub() Application.DoEvents())
+        Run(Sub()
+                Application.DoEvents()
+                StartChecked = MenuItems(mainForm.mnuMain.Items).Where(Function(m) m.Checked).Select(Function(m) m.Name).ToList()
+            End Sub)
     End Sub
 
     Private Shared Sub AnswerBoxes()
@@ -57,6 +62,15 @@ Public Class AppFixture
             FileToOpen = Nothing
         Next
     End Sub
+
+    Private Shared Iterator Function MenuItems(items As ToolStripItemCollection) As IEnumerable(Of ToolStripMenuItem)
+        For Each m In items.OfType(Of ToolStripMenuItem)()
+            Yield m
+            For Each x In MenuItems(m.DropDownItems)
+                Yield x
+            Next
+        Next
+    End Function
 
     Private Shared Iterator Function AllControls(c As Control) As IEnumerable(Of Control)
         For Each k As Control In c.Controls

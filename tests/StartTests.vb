@@ -11,10 +11,10 @@ Public Class StartTests
                            ' The menu table's trial level: Horizontal (1) enabled, Circle (3) not.
                            Assert.True(main.mnuHorizontal.Enabled)
                            Assert.False(main.mnuCircle.Enabled AndAlso main.mnuCircle.Visible)
-                           ' The defaults that LoadINI_Setting reads (no INI file in the trial) are checked.
-                           Assert.True(main.mnuHorizontal.Checked AndAlso main.mnuSolid.Checked AndAlso main.mnuBlack.Checked AndAlso main.mnuW1.Checked)
                        End Sub)
         Assert.Contains(AppFixture.Boxes, Function(b) b.Contains("Infomation"))
+        ' The defaults that LoadINI_Setting reads (no INI file in the trial) were checked.
+        Assert.Subset(New HashSet(Of String)(AppFixture.StartChecked), New HashSet(Of String)({"mnuHorizontal", "mnuSolid", "mnuBlack", "mnuW1"}))
     End Sub
 
     <Fact>

@@ -66,4 +66,31 @@ Public Class OptionTests
                            End Try
                        End Sub)
     End Sub
+
+    <Fact>
+    Public Sub AutoFitSectionReadBackIsKeptInOpt()
+        Dim main = AppFixture.Main
+        Dim iniName As String = Path.Combine(Path.GetTempPath(), $"tgl_aft_{Guid.NewGuid():N}.ini")
+        AppFixture.Run(Sub()
+                           Dim saved = OptionCore.opt.aftTargetTitle
+                           Dim savedAft = frmMain.prmAFT
+                           Dim ini As New INIFile(iniName)
+                           ini.WriteValueString("AUTOFIT", "title", "Target Window")
+                           ini.WriteValueInt("AUTOFIT", "cycle", 5)
+                           ini.WriteValueInt("AUTOFIT", "target_left", -40)
+                           ini.WriteValueInt("AUTOFIT", "tgl_height", 480)
+                           Try
+                               main.LoadINI_AutoFit(iniName)
+                               Assert.Equal("Target Window", OptionCore.opt.aftTargetTitle)
+                               Assert.Equal(5, OptionCore.opt.aftCycle)
+                               Assert.Equal(-40, OptionCore.opt.aftTarget.pos_x)
+                               Assert.Equal(480, frmMain.prmAFT.tgl.siz_h)
+                           Finally
+                               WindowEventMonitor.StopMonitoring()
+                               OptionCore.opt.SetAutoFit(saved, savedAft.cyc, savedAft.detect, savedAft.target, savedAft.tgl)
+                               frmMain.prmAFT = savedAft
+                               File.Delete(iniName)
+                           End Try
+                       End Sub)
+    End Sub
 End Class

@@ -86,6 +86,22 @@ Public Class AppFixture
         GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(ctrl, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
     End Sub
 
+    ''' <summary>Runs the action with the licence mode and the menus as a start at that level sets them.</summary>
+    Public Shared Sub AtLevel(mode As Integer, action As Action)
+        Dim main = AppFixture.Main
+        Run(Sub()
+                           Dim saved = LicenseManager.LICENSE_MODE
+                           LicenseManager.LICENSE_MODE = mode
+                           MenuTable.MenuMode(mode, main.mnuMain, main, main.MENU_TABLE_MAIN, False, True, main.F)
+                           Try
+                               action()
+                           Finally
+                               LicenseManager.LICENSE_MODE = saved
+                               MenuTable.MenuMode(saved, main.mnuMain, main, main.MENU_TABLE_MAIN, False, True, main.F)
+                           End Try
+                       End Sub)
+    End Sub
+
     ''' <summary>Runs the action on the program's UI thread.</summary>
     Public Shared Sub Run(action As Action)
         Main.Invoke(action)

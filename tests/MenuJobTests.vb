@@ -6,22 +6,6 @@ Imports TGL
 ''' </summary>
 Public Class MenuJobTests
 
-    ''' <summary>Runs the action with the licence mode and the menus as a start at that level sets them.</summary>
-    Private Shared Sub AtLevel(mode As Integer, action As Action)
-        Dim main = AppFixture.Main
-        AppFixture.Run(Sub()
-                           Dim saved = LicenseManager.LICENSE_MODE
-                           LicenseManager.LICENSE_MODE = mode
-                           MenuTable.MenuMode(mode, main.mnuMain, main, main.MENU_TABLE_MAIN, False, True, main.F)
-                           Try
-                               action()
-                           Finally
-                               LicenseManager.LICENSE_MODE = saved
-                               MenuTable.MenuMode(saved, main.mnuMain, main, main.MENU_TABLE_MAIN, False, True, main.F)
-                           End Try
-                       End Sub)
-    End Sub
-
     Private Shared Function TraceCount() As Integer
         Dim trc As New frmTrace.T_TRACE
         Return Global.TGL.My.MyProject.Forms.frmTrace.TraceGetLast(trc) + 1
@@ -30,7 +14,7 @@ Public Class MenuJobTests
     <Fact>
     Public Sub CursorCalibrationStartsFromMenuAndEndsWithAClick()
         Dim main = AppFixture.Main
-        AtLevel(3, Sub()
+        AppFixture.AtLevel(3, Sub()
                        AppFixture.Answer = DialogResult.Yes
                        Try
                            main.mnuCCB.PerformClick()
@@ -49,7 +33,7 @@ Public Class MenuJobTests
     Public Sub CommandFileChosenInTheDialogIsRun()
         Dim cmd = Path.Combine(Path.GetTempPath(), "tgl-cmd-test.txt")
         File.WriteAllText(cmd, "# test" & vbLf & "HLINE=40,77,Red,2,Solid" & vbLf)
-        AtLevel(3, Sub()
+        AppFixture.AtLevel(3, Sub()
                        Dim before = TraceCount()
                        AppFixture.FileToOpen = cmd
                        AppFixture.Main.mnuCmdFile.PerformClick()
@@ -60,7 +44,7 @@ Public Class MenuJobTests
     <Fact>
     Public Sub UndoFromToolbarAndRedoFromMenu()
         Dim main = AppFixture.Main
-        AtLevel(2, Sub()
+        AppFixture.AtLevel(2, Sub()
                        main.goLine(frmMain.LINE_V, 61, 30, 0, 0, 0, Color.Blue, 1, 0, False, TRACE_LINE_ADD, False, False, False)
                        Dim n = TraceCount()
                        main.tbbUndo.PerformClick()
@@ -76,7 +60,7 @@ Public Class MenuJobTests
     <Fact>
     Public Sub ExtendedTransparencyTogglesTheOverlay()
         Dim main = AppFixture.Main
-        AtLevel(3, Sub()
+        AppFixture.AtLevel(3, Sub()
                        main.mnuExtTrans.PerformClick()
                        Assert.Equal(frmMain.GUIDE_MODE_EXTENDED, frmMain.guideMode)
                        Assert.True(main.mnuExt.Checked)

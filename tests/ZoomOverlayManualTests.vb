@@ -13,24 +13,16 @@ Public Class ZoomOverlayManualTests
     <Fact>
     Public Sub ZoomViewMenuOpensAndClosesTheZoomView()
         Dim main = AppFixture.Main
-        AppFixture.Run(Sub()
-                           Dim saved = LicenseManager.LICENSE_MODE
-                           ' The menus as a start at level 3 sets them: Zoom View is a level 3 item.
-                           LicenseManager.LICENSE_MODE = 3
-                           MenuTable.MenuMode(3, main.mnuMain, main, main.MENU_TABLE_MAIN, False, True, main.F)
-                           Try
-                               main.mnuZoomView.PerformClick()
-                               Assert.True(main.mnuZoomView.Checked)
-                               Assert.True(ZoomViewShown())
+        ' Zoom View is a level 3 item.
+        AppFixture.AtLevel(3, Sub()
+                                  main.mnuZoomView.PerformClick()
+                                  Assert.True(main.mnuZoomView.Checked)
+                                  Assert.True(ZoomViewShown())
 
-                               main.mnuZoomView.PerformClick()
-                               Assert.False(main.mnuZoomView.Checked)
-                               Assert.False(ZoomViewShown())
-                           Finally
-                               LicenseManager.LICENSE_MODE = saved
-                               MenuTable.MenuMode(saved, main.mnuMain, main, main.MENU_TABLE_MAIN, False, True, main.F)
-                           End Try
-                       End Sub)
+                                  main.mnuZoomView.PerformClick()
+                                  Assert.False(main.mnuZoomView.Checked)
+                                  Assert.False(ZoomViewShown())
+                              End Sub)
     End Sub
 
     Private Shared Function PixelShown(frm As Form, x As Integer, y As Integer) As Integer

@@ -11,8 +11,9 @@
  *           (names matched without regard to case; other lines kept as they were). Not done:
  *           the lists of section or key names that Windows returns for a NULL app or key.
  * user32:   FindWindowW, GetWindowRect, MoveWindow, SetWindowPos, IsIconic and ShowWindow act
- *           on the X server's top-level windows; a handle is an X window id.
- * The rest give plain answers: no hotkeys, no keys down, one monitor at 96 dpi.
+ *           on the X server's top-level windows; a handle is an X window id. GetAsyncKeyState
+ *           reads the arrow keys from the X server's keyboard.
+ * The rest give plain answers: no hotkeys, one monitor at 96 dpi.
  */
 #include <errno.h>
 #include <stdio.h>
@@ -270,13 +271,29 @@ static int matches(Window w, const char *cls, const char *title)
     return ok;
 }
 
-static Window search(Window w, const char *cls, const char *title)   /* topmost first */
+/* The client window of the root's child w: w, or the first window inside a window manager's
+ * frame that carries WM_STATE. 0 when there is none (a window without a manager). */
+static Window client(Window w)
 {
     Window root, parent, *kids, found = 0;
-    unsigned n;
+    unsigned n, i;
+    if (wm_state(w) >= 0) return w;
     if (!XQueryTree(dpy, w, &root, &parent, &kids, &n)) return 0;
-    while (n-- > 0 && !found)
-        found = matches(kids[n], cls, title) ? kids[n] : search(kids[n], cls, title);
+    for (i = 0; i < n && !found; i++) found = client(kids[i]);
+    if (kids) XFree(kids);
+    return found;
+}
+
+/* Top-level windows only, topmost first, as Windows' FindWindow: never a control inside one. */
+static Window search(const char *cls, const char *title)
+{
+    Window root, parent, *kids, found = 0, c;
+    unsigned n;
+    if (!XQueryTree(dpy, DefaultRootWindow(dpy), &root, &parent, &kids, &n)) return 0;
+    while (n-- > 0 && !found) {
+        if (!(c = client(kids[n]))) c = kids[n];
+        if (matches(c, cls, title)) found = c;
+    }
     if (kids) XFree(kids);
     return found;
 }
@@ -286,7 +303,7 @@ void *FindWindowW(const unsigned short *cls, const unsigned short *title)
     char *c = utf8(cls), *t = utf8(title);
     Window w = 0;
     if ((c || t) && xbegin()) {
-        w = search(DefaultRootWindow(dpy), c, t);
+        w = search(c, t);
         xend();
     }
     free(c), free(t);
@@ -321,9 +338,9 @@ int SetWindowPos(void *hwnd, void *after, int x, int y, int cx, int cy, unsigned
     long a = (long)after;
     if (!xbegin()) return 0;
     if (!(w = top(hwnd, 1))) { xend(); return 0; }
-    if ((f = top(hwnd, 0)) != w && XGetWindowAttributes(dpy, w, &wa) &&
-        XGetWindowAttributes(dpy, f, &fa))    /* cx, cy include a window manager's frame */
-        cx -= fa.width - wa.width, cy -= fa.height - wa.height;
+    if ((f = top(hwnd, 0)) && XGetWindowAttributes(dpy, w, &wa) && XGetWindowAttributes(dpy, f, &fa))
+        cx -= fa.width + 2 * fa.border_width - wa.width,   /* cx, cy are GetWindowRect's sizes: */
+        cy -= fa.height + 2 * fa.border_width - wa.height; /* a manager's frame, the X border */
     c.x = x, c.y = y, c.width = cx > 0 ? cx : 1, c.height = cy > 0 ? cy : 1;
     if (!(flags & SWP_NOMOVE)) mask |= CWX | CWY;
     if (!(flags & SWP_NOSIZE)) mask |= CWWidth | CWHeight;
@@ -378,11 +395,24 @@ int ShowWindow(void *hwnd, int cmd)
     return was;
 }
 
+/* The arrow keys (VK_LEFT 0x25 to VK_DOWN 0x28), the ones TGL asks about, from the X server's
+ * keyboard: the high bit while the key is down. Any other key reads as up. */
+short GetAsyncKeyState(int vk)
+{
+    static const KeySym arrows[] = { XK_Left, XK_Up, XK_Right, XK_Down };
+    char keys[32];
+    KeyCode k;
+    int down;
+    if (vk < 0x25 || vk > 0x28 || !xbegin()) return 0;
+    k = XKeysymToKeycode(dpy, arrows[vk - 0x25]);
+    down = k && XQueryKeymap(dpy, keys) && (keys[k >> 3] >> (k & 7) & 1);
+    return xend() && down ? (short)0x8000 : 0;
+}
+
 /* ---------------------------------------------------------------- plain answers */
 
 int RegisterHotKey(void *hwnd, int id, int mods, int vk) { return 1; }
 int UnregisterHotKey(void *hwnd, int id) { return 1; }
-short GetAsyncKeyState(int vk) { return 0; }
 int AdjustWindowRect(RECT *r, unsigned style, int menu) { return 1; }
 unsigned GetDpiForWindow(void *hwnd) { return 96; }
 void *MonitorFromWindow(void *hwnd, unsigned flags) { return (void *)1; }

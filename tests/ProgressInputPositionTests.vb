@@ -263,4 +263,55 @@ Public Class ProgressInputPositionTests
                     End Sub)
     End Sub
 
+    <Fact>
+    Public Sub AutoFitWithTheOptionDialogOpenMovesTheTargetOnly()
+        ' The dialog's Target Window Title box (Auto Fit page) holds the target's title too.
+        WithAutoFit("AFT target 5", False,
+                    Sub(f, target)
+                        Using dlg As New frmOption()
+                            dlg.Show()
+                            dlg.txtTarget.Text = "AFT target 5"
+                            dlg.tbcOption.SelectedIndex = 1
+                            Pump(100)
+                            Dim dialogBounds As Rectangle = dlg.Bounds
+                            f.AutoFitTimeOut()
+                            Pump(100)
+                            Assert.Equal(dialogBounds, dlg.Bounds)
+                            Assert.Equal(TARGET_RECT, TargetBounds("AFT target 5"))
+                        End Using
+                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub FitNowLeavesATargetThatIsWhereItShouldBeAsItWas()
+        ' A window of another program, with the X border that this program's forms lack.
+        Dim title As String = "Fit Now target"
+        Using xlogo As Process = Process.Start("xlogo", $"-geometry 300x200+40+50 -title ""{title}""")
+            Try
+                Dim sw = Stopwatch.StartNew()
+                Do Until frmMain.FindWindow(Nothing, title) <> IntPtr.Zero OrElse sw.Elapsed.TotalSeconds > 10
+                    Thread.Sleep(100)
+                Loop
+                AppFixture.AtLevel(3, Sub()
+                                          Dim f As frmMain = AppFixture.Main
+                                          Dim saved As New T_OPTION
+                                          saved.SetAutoFit(opt.aftTargetTitle, opt.aftCycle, opt.aftDetect, opt.aftTarget, opt.aftTGL)
+                                          Dim was As Rectangle = TargetBounds(title)
+                                          opt.SetAutoFit(title, 0, False, PosSize(was), PosSize(f.Bounds))
+                                          Try
+                                              For i = 1 To 2
+                                                  f.mnuFitNow.PerformClick()
+                                                  Pump(200)
+                                              Next
+                                              Assert.Equal(was, TargetBounds(title))
+                                          Finally
+                                              opt.SetAutoFit(saved.aftTargetTitle, saved.aftCycle, saved.aftDetect, saved.aftTarget, saved.aftTGL)
+                                          End Try
+                                      End Sub)
+            Finally
+                xlogo.Kill()
+            End Try
+        End Using
+    End Sub
+
 End Class

@@ -83,9 +83,9 @@ Module DEMO
         frmMain.stsCount.BackColor = Color.Blue
         frmMain.stsCount.ForeColor = Color.White
         frmMain.stsCount.Text = "DEMO"
-        ' play sets P2Pmode to 0 and later to 1. The caller's value is kept here and put back
+        ' play sets opt.p2pMode to 0 and later to 1. The caller's value is kept here and put back
         ' after the loop, and the status label is restored the same way.
-        Dim pp As Integer = frmMain.P2Pmode
+        Dim pp As Integer = OptionCore.opt.p2pMode
         Application.UseWaitCursor = True
         Application.DoEvents()
         CM.DebOut("[DEB][DEM]Start", &H40000000UI)
@@ -104,7 +104,7 @@ Module DEMO
         frmMain.stsCount.Text = ts1
         frmMain.stsCount.BackColor = bc1
         frmMain.stsCount.ForeColor = fc1
-        frmMain.P2Pmode = pp
+        OptionCore.opt.p2pMode = pp
         ' With False this waits a single 100 ms step before the wait cursor is removed.
         ClearImage(False)
         Application.UseWaitCursor = False
@@ -317,7 +317,7 @@ Module DEMO
         CM.DebOut("[DEM][2/6]", &H40000000UI)
         ' This step runs with 0 and step 5 runs with 1; demoGo restores the caller's value
         ' afterwards.
-        frmMain.P2Pmode = 0
+        OptionCore.opt.p2pMode = 0
         ClearImage(False)
         LoadImage("TGL.demo_img.jpg")
         WAIT(3000)
@@ -352,7 +352,7 @@ Module DEMO
         CM.DebOut("[DEM][5/6]", &H40000000UI)
         screnn_clear(False)
         LoadImage("TGL.demo_img.jpg")
-        frmMain.P2Pmode = 1
+        OptionCore.opt.p2pMode = 1
         If playdemo(demodata1) Then
             Return True
         End If

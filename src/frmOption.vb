@@ -249,18 +249,18 @@ Partial Public Class frmOption
         Dim fit As T_FITITEM
 
         sec = SEC_SETTING
-        numWinPosLeft.Value = ini.ReadValueInt(sec, "left", DEFAULT_WINDOW_LEFT)
-        numWinPosTop.Value = ini.ReadValueInt(sec, "top", DEFAULT_WINDOW_TOP)
-        numWinPosWidth.Value = ini.ReadValueInt(sec, "width", DEFAULT_WINDOW_WIDTH)
-        numWinPosHeight.Value = ini.ReadValueInt(sec, "height", DEFAULT_WINDOW_HEIGHT)
+        CM.ValueWithinRange(numWinPosLeft, ini.ReadValueInt(sec, "left", DEFAULT_WINDOW_LEFT), DEFAULT_WINDOW_LEFT)
+        CM.ValueWithinRange(numWinPosTop, ini.ReadValueInt(sec, "top", DEFAULT_WINDOW_TOP), DEFAULT_WINDOW_TOP)
+        CM.ValueWithinRange(numWinPosWidth, ini.ReadValueInt(sec, "width", DEFAULT_WINDOW_WIDTH), DEFAULT_WINDOW_WIDTH)
+        CM.ValueWithinRange(numWinPosHeight, ini.ReadValueInt(sec, "height", DEFAULT_WINDOW_HEIGHT), DEFAULT_WINDOW_HEIGHT)
         SelectList(cmbTrans, ini.ReadValueInt(sec, "transparent", DEFAULT_TRANSPARENT), DEFAULT_TRANSPARENT)
         chkAlwaysTop.Checked = ini.ReadValueBool(sec, "alwaystop", DEFAULT_ALWAYSTOP)
         chkAutoRepaint.Checked = ini.ReadValueBool(sec, "auto_repaint", DEFAULT_AUTOTRPAINT)
         ' As in frmAngle, the box holds the size of the angle and chkRev its sign.
         angle = ini.ReadValueSingle(sec, "angle", DEFAULT_ANGLE)
-        numDefAngle.Value = CDec(Math.Abs(angle))
+        CM.ValueWithinRange(numDefAngle, Math.Abs(angle), DEFAULT_ANGLE)
         chkRev.Checked = (angle < 0)
-        numJudgeGap.Value = ini.ReadValueInt(sec, "JudgeGap", DEFAULT_GAP)
+        CM.ValueWithinRange(numJudgeGap, ini.ReadValueInt(sec, "JudgeGap", DEFAULT_GAP), DEFAULT_GAP)
         SelectList(cmbMouseRight, ini.ReadValueInt(sec, "Mouse_Right", DEFAULT_MOUSE_RIGHT), DEFAULT_MOUSE_RIGHT)
         SelectList(cmbMouseCenter, ini.ReadValueInt(sec, "Mouse_Center", DEFAULT_MOUSE_CENTER), DEFAULT_MOUSE_CENTER)
         SelectList(cmbP2PMode, ini.ReadValueInt(sec, "P2P_Mode", DEFAULT_P2P_MODE), DEFAULT_P2P_MODE)
@@ -281,16 +281,16 @@ Partial Public Class frmOption
         chkAutoFit.Checked = ini.ReadValueBool(sec, "autofit", DEFAULT_AFT_AUTO_START)
         txtTarget.Text = ini.ReadValueString(sec, "title", DEFAULT_AFT_TITLE)
         chkAutoFitDetect.Checked = ini.ReadValueBool(sec, "detect", DEFAULT_AFT_DETECT)
-        numAutoFitCyc.Value = ini.ReadValueInt(sec, "cycle", DEFAULT_AFT_CYCLE)
+        CM.ValueWithinRange(numAutoFitCyc, ini.ReadValueInt(sec, "cycle", DEFAULT_AFT_CYCLE), DEFAULT_AFT_CYCLE)
         If Not flgFromPS Then
-            numAftLeftTarget.Value = ini.ReadValueInt(sec, "target_left", DEFAULT_AFT_X_TARGET)
-            numAftTopTarget.Value = ini.ReadValueInt(sec, "target_top", DEFAULT_AFT_Y_TARGET)
-            numAftWidthTarget.Value = ini.ReadValueInt(sec, "target_width", DEFAULT_AFT_W_TARGET)
-            numAftHeightTarget.Value = ini.ReadValueInt(sec, "target_height", DEFAULT_AFT_H_TARGET)
-            numAftLeftTGL.Value = ini.ReadValueInt(sec, "tgl_left", DEFAULT_AFT_X_TGL)
-            numAftTopTGL.Value = ini.ReadValueInt(sec, "tgl_top", DEFAULT_AFT_Y_TGL)
-            numAftWidthTGL.Value = ini.ReadValueInt(sec, "tgl_width", DEFAULT_AFT_W_TGL)
-            numAftHeightTGL.Value = ini.ReadValueInt(sec, "tgl_height", DEFAULT_AFT_H_TGL)
+            CM.ValueWithinRange(numAftLeftTarget, ini.ReadValueInt(sec, "target_left", DEFAULT_AFT_X_TARGET), DEFAULT_AFT_X_TARGET)
+            CM.ValueWithinRange(numAftTopTarget, ini.ReadValueInt(sec, "target_top", DEFAULT_AFT_Y_TARGET), DEFAULT_AFT_Y_TARGET)
+            CM.ValueWithinRange(numAftWidthTarget, ini.ReadValueInt(sec, "target_width", DEFAULT_AFT_W_TARGET), DEFAULT_AFT_W_TARGET)
+            CM.ValueWithinRange(numAftHeightTarget, ini.ReadValueInt(sec, "target_height", DEFAULT_AFT_H_TARGET), DEFAULT_AFT_H_TARGET)
+            CM.ValueWithinRange(numAftLeftTGL, ini.ReadValueInt(sec, "tgl_left", DEFAULT_AFT_X_TGL), DEFAULT_AFT_X_TGL)
+            CM.ValueWithinRange(numAftTopTGL, ini.ReadValueInt(sec, "tgl_top", DEFAULT_AFT_Y_TGL), DEFAULT_AFT_Y_TGL)
+            CM.ValueWithinRange(numAftWidthTGL, ini.ReadValueInt(sec, "tgl_width", DEFAULT_AFT_W_TGL), DEFAULT_AFT_W_TGL)
+            CM.ValueWithinRange(numAftHeightTGL, ini.ReadValueInt(sec, "tgl_height", DEFAULT_AFT_H_TGL), DEFAULT_AFT_H_TGL)
         End If
 
         ' Row n of the list is fit n, so row index = fit number - 1.

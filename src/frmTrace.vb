@@ -441,6 +441,7 @@ Public Class frmTrace
             CM.DebOut("[INF][TRC][DEL]No Select", CM.DP_INF)
         End If
         TraceReNumber()
+        TracePanelUpdate(frmMain.stsCount)
     End Sub
 
     Private Sub DeleteToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles DeleteToolStripMenuItem.Click

@@ -102,6 +102,32 @@ Public Class AppFixture
                        End Sub)
     End Sub
 
+    ''' <summary>
+    ''' Runs open on the UI thread; once a form named formName shows (a modal dialog that open waits
+    ''' for), action gets it and the form is closed.
+    ''' </summary>
+    Public Shared Sub WhenShown(formName As String, action As Action(Of Form), open As Action)
+        Dim err As Exception = Nothing
+        Run(Sub()
+                Using tim As New System.Windows.Forms.Timer With {.Interval = 100}
+                    AddHandler tim.Tick, Sub()
+                                             Dim dlg = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Name = formName AndAlso f.Visible)
+                                             If dlg Is Nothing Then Return
+                                             tim.Stop()
+                                             Try
+                                                 action(dlg)
+                                             Catch ex As Exception
+                                                 err = ex
+                                             End Try
+                                             dlg.Close()
+                                         End Sub
+                    tim.Start()
+                    open()
+                End Using
+            End Sub)
+        If err IsNot Nothing Then Throw New Exception(err.Message, err)
+    End Sub
+
     ''' <summary>Runs the action on the program's UI thread.</summary>
     Public Shared Sub Run(action As Action)
         Main.Invoke(action)

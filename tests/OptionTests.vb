@@ -93,4 +93,23 @@ Public Class OptionTests
                            End Try
                        End Sub)
     End Sub
+
+    <Fact>
+    Public Sub OutOfRangeIniValueOpensTheDialogWithTheDefault()
+        Dim iniName As String = Path.Combine(Path.GetTempPath(), $"tgl_opt_{Guid.NewGuid():N}.ini")
+        File.WriteAllText(iniName, "[SETTING]" & vbCrLf & "JudgeGap=500" & vbCrLf)
+        Dim gap As Decimal = -1
+        AppFixture.AtLevel(2, Sub()
+                                  Dim oldIni As String = frmMain.INI_FIleName
+                                  frmMain.INI_FIleName = iniName
+                                  Try
+                                      AppFixture.WhenShown("frmOption", Sub(dlg) gap = DirectCast(dlg, frmOption).numJudgeGap.Value,
+                                                           Sub() AppFixture.Main.mnuOption.PerformClick())
+                                  Finally
+                                      frmMain.INI_FIleName = oldIni
+                                      File.Delete(iniName)
+                                  End Try
+                              End Sub)
+        Assert.Equal(CDec(DEFAULT_GAP), gap)
+    End Sub
 End Class

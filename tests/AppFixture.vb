@@ -8,7 +8,7 @@ Imports System.Threading
 Public Class AppFixture
     Public Shared ReadOnly Boxes As New List(Of String)
     Public Shared Answer As DialogResult = DialogResult.OK
-    ''' <summary>The file that the next file dialog opens; Nothing cancels it.</summary>
+    ''' <summary>The file that the next file dialog opens or saves; Nothing cancels it.</summary>
     Public Shared FileToOpen As String
     ''' <summary>While True, open boxes are left to the test.</summary>
     Public Shared Hold As Boolean
@@ -56,9 +56,9 @@ Public Class AppFixture
         For Each f In Application.OpenForms.OfType(Of Form)().Where(Function(x) x.GetType().Name = "DialogForm").ToList()
             Dim all = AllControls(f).ToList()
             If FileToOpen IsNot Nothing Then
-                all.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.Text = "").Text = FileToOpen
+                all.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = FileToOpen
             End If
-            all.OfType(Of Button)().First(Function(b) b.Text = If(FileToOpen Is Nothing, "Cancel", "Open")).PerformClick()
+            all.OfType(Of Button)().First(Function(b) If(FileToOpen Is Nothing, {"Cancel"}, {"Open", "Save"}).Contains(b.Text)).PerformClick()
             FileToOpen = Nothing
         Next
     End Sub
@@ -81,10 +81,24 @@ Public Class AppFixture
         Next
     End Function
 
-    ''' <summary>A mouse button pressed on the control at (x, y), as Windows Forms raises it.</summary>
+    ''' <summary>A mouse button pressed on the control at (x, y), as Windows Forms raises it, with the pointer there.</summary>
     Public Shared Sub MouseDownAt(ctrl As Control, x As Integer, y As Integer)
+        Cursor.Position = ctrl.PointToScreen(New Point(x, y))
         GetType(Control).GetMethod("OnMouseDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(ctrl, {New MouseEventArgs(MouseButtons.Left, 1, x, y, 0)})
     End Sub
+
+    ''' <summary>A key pressed on the control, as Windows Forms raises it.</summary>
+    Public Shared Sub KeyDownAt(ctrl As Control, key As Keys)
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(ctrl, {New KeyEventArgs(key)})
+    End Sub
+
+    ''' <summary>The colour of a pixel of the form as it paints itself.</summary>
+    Public Shared Function PixelShown(frm As Form, x As Integer, y As Integer) As Integer
+        Using bmp As New Bitmap(frm.Width, frm.Height)
+            frm.DrawToBitmap(bmp, New Rectangle(0, 0, frm.Width, frm.Height))
+            Return bmp.GetPixel(x, y).ToArgb()
+        End Using
+    End Function
 
     ''' <summary>Runs the action with the licence mode and the menus as a start at that level sets them.</summary>
     Public Shared Sub AtLevel(mode As Integer, action As Action)

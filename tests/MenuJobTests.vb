@@ -1,8 +1,8 @@
 Imports TGL
 
 ''' <summary>
-''' The menu items and toolbar buttons that had no handler, clicked on the started program at the
-''' licence level that the menu table asks.
+''' The jobs of the menus, the toolbar and the keys, started on the running program at the licence
+''' level that the menu table asks.
 ''' </summary>
 Public Class MenuJobTests
 
@@ -69,5 +69,134 @@ Public Class MenuJobTests
                        Assert.Equal(frmMain.GUIDE_MODE_NORMAL, frmMain.guideMode)
                        Assert.Empty(Application.OpenForms.OfType(Of GuideOverlayForm)())
                    End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub PresetGuidesAddTheirTraceEntryAndDrawWhereTheCodePutsThem()
+        Dim main = AppFixture.Main
+        AppFixture.AtLevel(3, Sub()
+                                  ' In extended mode the guides go to the overlay's canvas, which can be read back.
+                                  main.mnuExtTrans.PerformClick()
+                                  Try
+                                      Dim ov = Application.OpenForms.OfType(Of GuideOverlayForm)().First(Function(f) f.Visible)
+                                      Dim w = main.pbx.Width, h = main.pbx.Height
+                                      Dim cx = CInt(w / 2), cy = CInt(h / 2)
+                                      Dim drawn = Function(x As Integer, y As Integer) AppFixture.PixelShown(ov, x, y) <> GuideOverlayForm.HOLE_COLOR.ToArgb()
+                                      Dim draw = Function(item As ToolStripMenuItem) As frmTrace.T_TRACE
+                                                     main.mnuClear.PerformClick()
+                                                     item.PerformClick()
+                                                     Dim trc As New frmTrace.T_TRACE
+                                                     Global.TGL.My.MyProject.Forms.frmTrace.TraceGetLast(trc)
+                                                     Return trc
+                                                 End Function
+
+                                      Assert.Equal(frmMain.LINE_CENTECROSS, draw(main.mnuCenterCross).lmode)
+                                      Assert.True(drawn(cx, 20) AndAlso drawn(20, cy) AndAlso Not drawn(cx + 1, 20))
+                                      Assert.Equal(frmMain.LINE_EDGE, draw(main.mnuEdge).lmode)
+                                      Assert.True(drawn(0, 20) AndAlso drawn(w - 1, 20) AndAlso drawn(20, h - 1) AndAlso Not drawn(1, 20))
+                                      ' Margin 80%: a rectangle of 80% of the width, centred.
+                                      Dim margin = draw(main.mnuM80)
+                                      Assert.Equal({frmMain.LINE_MARGIN, 80}, {margin.lmode, margin.x1})
+                                      Dim mx = CInt((w - CInt(w * 0.8)) / 2)
+                                      Assert.True(drawn(mx, cy - 50) AndAlso Not drawn(mx - 1, cy - 50))
+                                      ' Mesh 50: lines every 50 pixels out from the centre cross.
+                                      Dim mesh = draw(main.ToolStripMenuItem32)
+                                      Assert.Equal({frmMain.LINE_MESH, 50}, {mesh.lmode, mesh.x1})
+                                      Assert.True(drawn(cx + 50, 20) AndAlso drawn(cx - 50, 20) AndAlso Not drawn(cx + 25, 20))
+                                  Finally
+                                      main.mnuClear.PerformClick()
+                                      main.mnuExtTrans.PerformClick()
+                                  End Try
+                              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AlwaysOnTopSetsAndClearsTopMost()
+        Dim main = AppFixture.Main
+        AppFixture.AtLevel(3, Sub()
+                                  Dim was = main.TopMost
+                                  main.mnuAlwaysTop.PerformClick()
+                                  Assert.Equal(Not was, main.TopMost)
+                                  Assert.Equal(main.TopMost, main.mnuAlwaysTop.Checked)
+                                  main.mnuAlwaysTop.PerformClick()
+                                  Assert.Equal(was, main.TopMost)
+                                  Assert.Equal(was, main.mnuAlwaysTop.Checked)
+                              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub BackgroundImageChosenInTheDialogIsShownAndCleared()
+        Dim png = Path.Combine(Path.GetTempPath(), "tgl-back.png")
+        Using bmp As New Bitmap(30, 20)
+            bmp.Save(png, Imaging.ImageFormat.Png)
+        End Using
+        Dim main = AppFixture.Main
+        AppFixture.AtLevel(3, Sub()
+                                  AppFixture.FileToOpen = png
+                                  main.mnuImageLoad.PerformClick()
+                                  Assert.Equal(New Size(30, 20), main.pbx.Image.Size)
+                                  main.mnuImageClear.PerformClick()
+                                  Assert.Null(main.pbx.Image)
+                              End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub VersionShowsTheLicenceLineOfTheMode()
+        Dim line As String = Nothing
+        AppFixture.AtLevel(3, Sub() AppFixture.WhenShown("frmVersion", Sub(dlg) line = DirectCast(dlg, frmVersion).lblDescription.Text,
+                                                         Sub() AppFixture.Main.mnuVersion.PerformClick()))
+        Assert.Equal($"{LicenseDefine.LICENSE_NAME(3)} License", line)
+    End Sub
+
+    <Fact>
+    Public Sub DemoRunsUntilEscAndPutsTheCountBack()
+        Dim main = AppFixture.Main
+        AppFixture.Run(Sub()
+                           Dim count = main.stsCount.Text
+                           Dim bounds = main.Bounds
+                           Dim shown As String = Nothing
+                           Using tim As New Timer With {.Interval = 500}
+                               ' Esc again and again, as a user does: a wait whose break the demo does not check takes one.
+                               AddHandler tim.Tick, Sub()
+                                                        shown = If(shown, main.stsCount.Text)
+                                                        AppFixture.KeyDownAt(main, Keys.Escape)
+                                                    End Sub
+                               tim.Start()
+                               Try
+                                   main.mnuDemo.PerformClick()
+                                   tim.Stop()
+                                   Assert.Equal("DEMO", shown)
+                                   Assert.Equal(count, main.stsCount.Text)
+                               Finally
+                                   main.Bounds = bounds
+                                   frmTrace.TraceClear()
+                               End Try
+                           End Using
+                       End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ArrowKeysMoveThePointerAndEscCancelsTheFirstPoint()
+        Dim main = AppFixture.Main
+        AppFixture.AtLevel(2, Sub()
+                                  Cursor.Position = main.pbx.PointToScreen(New Point(100, 100))
+                                  AppFixture.KeyDownAt(main, Keys.Right)
+                                  AppFixture.KeyDownAt(main, Keys.Down Or Keys.Shift)
+                                  Assert.Equal(main.pbx.PointToScreen(New Point(101, 110)), Cursor.Position)
+
+                                  main.mnuRectangle.PerformClick()
+                                  Try
+                                      Dim n = TraceCount()
+                                      AppFixture.MouseDownAt(main.pbx, 50, 50)
+                                      AppFixture.KeyDownAt(main, Keys.Escape)
+                                      ' The next click is a first point again: nothing is drawn until the one after.
+                                      AppFixture.MouseDownAt(main.pbx, 120, 90)
+                                      Assert.Equal(n, TraceCount())
+                                      AppFixture.MouseDownAt(main.pbx, 150, 130)
+                                      Assert.Equal(n + 1, TraceCount())
+                                  Finally
+                                      main.mnuHorizontal.PerformClick()
+                                  End Try
+                              End Sub)
     End Sub
 End Class

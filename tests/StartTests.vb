@@ -29,4 +29,13 @@ Public Class StartTests
                            Assert.Equal(123, trc.y1)
                        End Sub)
     End Sub
+
+    <Fact>
+    Public Sub StartArgumentsAreReadAsArgsProcReadsThem()
+        ' A switch with a value, one without, and keys without regard to case.
+        Dim args = AppFixture.Main.ParseArguments("/", {"/c", "cmd.txt", "/D", "/B", "FF0000"})
+        Assert.Equal("cmd.txt", args("C"))
+        Assert.Equal("", args("d"))
+        Assert.Equal("FF0000", args("B"))
+    End Sub
 End Class

@@ -23,4 +23,35 @@ Public Class TraceTests
                                   trace.Hide()
                               End Sub)
     End Sub
+
+    <Fact>
+    Public Sub SavedTraceLoadsBackAfterClear()
+        Dim json = Path.Combine(Path.GetTempPath(), $"tgl_trc_{Guid.NewGuid():N}.json")
+        AppFixture.AtLevel(3, Sub()
+                                  Dim trace As frmTrace = TGL.My.MyProject.Forms.frmTrace
+                                  AppFixture.Main.mnuTrace.PerformClick()
+                                  Try
+                                      frmTrace.TraceClear()
+                                      trace.TraceAdd(5, 6, 0, 0, 0, frmMain.LINE_V, 2, 0, Color.Blue)
+                                      trace.TraceAdd(7, 8, 30, 40, 0, frmMain.LINE_R, 1, 0, Color.Red)
+                                      Dim saved = Rows(trace)
+                                      AppFixture.FileToOpen = json
+                                      trace.SaveToolStripMenuItem.PerformClick()
+                                      trace.AllClearToolStripMenuItem.PerformClick()
+                                      Assert.Empty(Rows(trace))
+                                      AppFixture.FileToOpen = json
+                                      trace.LoadToolStripMenuItem.PerformClick()
+                                      Assert.Equal(saved, Rows(trace))
+                                  Finally
+                                      frmTrace.TraceClear()
+                                      trace.Hide()
+                                      File.Delete(json)
+                                  End Try
+                              End Sub)
+    End Sub
+
+    Private Shared Function Rows(trace As frmTrace) As List(Of String)
+        Return trace.pnl.Controls.OfType(Of ListView)().First().Items.Cast(Of ListViewItem)().
+            Select(Function(r) String.Join("|", r.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(c) c.Text))).ToList()
+    End Function
 End Class

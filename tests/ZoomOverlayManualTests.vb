@@ -25,13 +25,6 @@ Public Class ZoomOverlayManualTests
                               End Sub)
     End Sub
 
-    Private Shared Function PixelShown(frm As Form, x As Integer, y As Integer) As Integer
-        Using bmp As New Bitmap(frm.Width, frm.Height)
-            frm.DrawToBitmap(bmp, New Rectangle(0, 0, frm.Width, frm.Height))
-            Return bmp.GetPixel(x, y).ToArgb()
-        End Using
-    End Function
-
     <Fact>
     Public Sub OverlayShowsItsCanvasOnUpdateLayer()
         Dim main = AppFixture.Main
@@ -43,11 +36,11 @@ Public Class ZoomOverlayManualTests
                                    g.DrawLine(Pens.Red, 0, 10, 59, 10)
                                End Using
                                ' Drawing alone reaches the canvas only.
-                               Assert.Equal(GuideOverlayForm.HOLE_COLOR.ToArgb(), PixelShown(ov, 30, 10))
+                               Assert.Equal(GuideOverlayForm.HOLE_COLOR.ToArgb(), AppFixture.PixelShown(ov, 30, 10))
 
                                ov.UpdateLayer()
-                               Assert.Equal(Color.Red.ToArgb(), PixelShown(ov, 30, 10))
-                               Assert.Equal(GuideOverlayForm.HOLE_COLOR.ToArgb(), PixelShown(ov, 30, 30))
+                               Assert.Equal(Color.Red.ToArgb(), AppFixture.PixelShown(ov, 30, 10))
+                               Assert.Equal(GuideOverlayForm.HOLE_COLOR.ToArgb(), AppFixture.PixelShown(ov, 30, 30))
                            End Using
                        End Sub)
     End Sub

@@ -51,26 +51,13 @@ Public Class ZoomOverlayManualTests
         AppFixture.Run(Sub()
                            Dim trace As frmTrace = TGL.My.MyProject.Forms.frmTrace
                            Dim trc As New frmTrace.T_TRACE
-                           Dim tim As New Timer With {.Interval = 100}
-
                            frmTrace.TraceClear()
                            trace.TraceAdd(1, 2, 3, 4, 0, frmMain.LINE_H, 3, 0, Color.Red)
-                           ' The dialog is modal: the timer changes X1 in it and presses OK.
-                           AddHandler tim.Tick,
-                               Sub()
-                                   Dim dlg As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(frm) frm.Name = "frmManual" AndAlso frm.Visible)
-                                   If dlg Is Nothing Then Return
-                                   tim.Stop()
-                                   CType(dlg.Controls.Find("numX1", True)(0), NumericUpDown).Value = 50
-                                   dlg.AcceptButton.PerformClick()
-                               End Sub
-                           tim.Start()
-                           Try
-                               ' What a double-click on the first row does.
-                               trace.TraceEdit(0)
-                           Finally
-                               tim.Dispose()
-                           End Try
+                           ' What a double-click on the first row does; in the dialog X1 is changed and OK pressed.
+                           AppFixture.WhenShown("frmManual", Sub(dlg)
+                                                                 CType(dlg.Controls.Find("numX1", True)(0), NumericUpDown).Value = 50
+                                                                 dlg.AcceptButton.PerformClick()
+                                                             End Sub, Sub() trace.TraceEdit(0))
 
                            Assert.True(trace.TraceGetListeView(0, trc))
                            Assert.Equal(50, trc.x1)

@@ -16,7 +16,7 @@ Public Class TraceTests
                                       trace.TraceAdd(0, y, 0, 0, 0, frmMain.LINE_H, 1, 0, Color.Red)
                                   Next
                                   Assert.StartsWith("003/", main.stsCount.Text)
-                                  trace.pnl.Controls.OfType(Of ListView)().First().Items(1).Selected = True
+                                  TraceList(trace).Items(1).Selected = True
                                   trace.DeleteToolStripMenuItem.PerformClick()
                                   Assert.StartsWith("002/", main.stsCount.Text)
                                   frmTrace.TraceClear()
@@ -50,8 +50,13 @@ Public Class TraceTests
                               End Sub)
     End Sub
 
+    ''' <summary>The trace window's list of rows (frmTrace puts its shared list view on pnl).</summary>
+    Private Shared Function TraceList(trace As frmTrace) As ListView
+        Return trace.pnl.Controls.OfType(Of ListView)().First()
+    End Function
+
     Private Shared Function Rows(trace As frmTrace) As List(Of String)
-        Return trace.pnl.Controls.OfType(Of ListView)().First().Items.Cast(Of ListViewItem)().
+        Return TraceList(trace).Items.Cast(Of ListViewItem)().
             Select(Function(r) String.Join("|", r.SubItems.Cast(Of ListViewItem.ListViewSubItem)().Select(Function(c) c.Text))).ToList()
     End Function
 End Class

@@ -288,11 +288,12 @@ Public Class ProgressInputPositionTests
         Dim title As String = "Fit Now target"
         Using xlogo As Process = Process.Start("xlogo", $"-geometry 300x200+40+50 -title ""{title}""")
             Try
-                Dim sw = Stopwatch.StartNew()
-                Do Until frmMain.FindWindow(Nothing, title) <> IntPtr.Zero OrElse sw.Elapsed.TotalSeconds > 10
-                    Thread.Sleep(100)
-                Loop
                 AppFixture.AtLevel(3, Sub()
+                                          ' The stand-in's X connection is used on the UI thread only.
+                                          Dim sw = Stopwatch.StartNew()
+                                          Do Until frmMain.FindWindow(Nothing, title) <> IntPtr.Zero OrElse sw.Elapsed.TotalSeconds > 10
+                                              Pump(100)
+                                          Loop
                                           Dim f As frmMain = AppFixture.Main
                                           Dim saved As New T_OPTION
                                           saved.SetAutoFit(opt.aftTargetTitle, opt.aftCycle, opt.aftDetect, opt.aftTarget, opt.aftTGL)

@@ -92,12 +92,12 @@ Module DEMO
         '-----------------------------------
         demoWindowSize(DEMO_LEFT, DEMO_TOP, DEMO_WIDTH, DEMO_HEIGHT)
         ' Two 100 ms passes give the resize time to show before the first image.
-        WAIT(100)
-        Do
-            ' Only play returning True, after Esc, ends the loop. Otherwise the whole sequence
+        Dim brk As Boolean = WAIT(100)
+        Do Until brk
+            ' Esc, seen by play or by the waits here, ends the loop. Otherwise the whole sequence
             ' repeats after a pause of about 5 s.
             If play() Then Exit Do
-            WAIT(5000)
+            brk = WAIT(5000)
         Loop
         CM.DebOut("[DEB][DEM]Finish", &H40000000UI)
         '-----------------------------------
@@ -126,7 +126,8 @@ Module DEMO
         Using stream As System.IO.Stream = System.Reflection.Assembly.GetExecutingAssembly. _
             GetManifestResourceStream(img_name)
             ' pbxに図を表示する
-            Dim img = System.Drawing.Image.FromStream(stream)
+            ' The copy keeps no hold on the stream, which is closed when the Using block ends.
+            Dim img = New Bitmap(System.Drawing.Image.FromStream(stream))
             frmMain.pbx.Image = img
             ' Normal mode draws the image unscaled from the top-left corner of pbx.
             frmMain.pbx.SizeMode = PictureBoxSizeMode.Normal
@@ -134,25 +135,25 @@ Module DEMO
         End Using
     End Sub
 
-    Private Sub screnn_clear(ByVal flg As Boolean)
+    Private Function screnn_clear(ByVal flg As Boolean) As Boolean
         frmMain.ClearClient(False, False, False)
         If flg = True Then
             ' Both branches go through WAIT so the cleared screen repaints. True adds a 500 ms
-            ' pause, which is 6 passes.
-            WAIT(500)
+            ' pause, which is 6 passes. WAIT's True, after Esc, is passed on.
+            Return WAIT(500)
         Else
-            WAIT(0)
+            Return WAIT(0)
         End If
-    End Sub
-    Private Sub ClearImage(ByVal flg As Boolean)
+    End Function
+    Private Function ClearImage(ByVal flg As Boolean) As Boolean
         frmMain.ImageClear()
         If flg = True Then
             ' True holds the cleared image for about 5 s; False only pumps messages once.
-            WAIT(5000)
+            Return WAIT(5000)
         Else
-            WAIT(0)
+            Return WAIT(0)
         End If
-    End Sub
+    End Function
     Public Function playdemo(ByVal pdt() As T_DEMODATA) As Boolean
         For Each dt As T_DEMODATA In pdt
             ' This is checked before every entry so Esc can stop a list even when its entries have
@@ -304,11 +305,11 @@ Module DEMO
     }
     Public Function play() As Boolean
         CM.DebOut("[DEM][1/6]", &H40000000UI)
-        screnn_clear(True)
+        If screnn_clear(True) Then Return True
         ' The name must match the embedded resource's manifest name exactly. An unknown name makes
         ' GetManifestResourceStream return Nothing, and Image.FromStream then throws.
         LoadImage("TGL.demo_img.jpg")
-        WAIT(3000)
+        If WAIT(3000) Then Return True
 
         If playdemo(demodata2) Then
             Return True
@@ -318,39 +319,40 @@ Module DEMO
         ' This step runs with 0 and step 5 runs with 1; demoGo restores the caller's value
         ' afterwards.
         OptionCore.opt.p2pMode = 0
-        ClearImage(False)
+        If ClearImage(False) Then Return True
         LoadImage("TGL.demo_img.jpg")
-        WAIT(3000)
+        If WAIT(3000) Then Return True
 
         If playdemo(demodata6) Then
             Return True
         End If
 
         CM.DebOut("[DEM][3/6]", &H40000000UI)
-        ClearImage(False)
+        If ClearImage(False) Then Return True
         LoadImage("TGL.demo_img2.jpg")
         frmMain.chgOpacity(0.8, False)
-        WAIT(1000)
+        Dim brk As Boolean = WAIT(1000)
         frmMain.chgOpacity(0.5, False)
-        WAIT(1000)
+        brk = brk OrElse WAIT(1000)
         frmMain.chgOpacity(0.3, False)
-        WAIT(1000)
+        brk = brk OrElse WAIT(1000)
         frmMain.chgOpacity(0.1, False)
-        WAIT(1000)
-        ' Full opacity is restored before the next step, so this call must stay after the fades.
+        brk = brk OrElse WAIT(1000)
+        ' Full opacity is restored before the next step, or before the demo stops after Esc, so
+        ' this call must stay after the fades.
         frmMain.chgOpacity(1, False)
-        WAIT(1000)
+        If brk OrElse WAIT(1000) Then Return True
 
         CM.DebOut("[DEM][4/6]", &H40000000UI)
-        ClearImage(False)
+        If ClearImage(False) Then Return True
         LoadImage("TGL.demo_img2.jpg")
         If playdemo(demodata5) Then
             Return True
         End If
-        WAIT(3000)
+        If WAIT(3000) Then Return True
 
         CM.DebOut("[DEM][5/6]", &H40000000UI)
-        screnn_clear(False)
+        If screnn_clear(False) Then Return True
         LoadImage("TGL.demo_img.jpg")
         OptionCore.opt.p2pMode = 1
         If playdemo(demodata1) Then
@@ -358,7 +360,7 @@ Module DEMO
         End If
 
         CM.DebOut("[DEM][6/6]", &H40000000UI)
-        ClearImage(False)
+        If ClearImage(False) Then Return True
         LoadImage("TGL.demo_img2.jpg")
         If playdemo(demodata3) Then
             Return True

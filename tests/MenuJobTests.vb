@@ -155,10 +155,15 @@ Public Class MenuJobTests
                            Dim count = main.stsCount.Text
                            Dim bounds = main.Bounds
                            Dim shown As String = Nothing
-                           Using tim As New Timer With {.Interval = 500}
-                               ' Esc again and again, as a user does: a wait whose break the demo does not check takes one.
+                           Dim presses = 0
+                           Dim watch = Diagnostics.Stopwatch.StartNew()
+                           Using tim As New Timer With {.Interval = 1500}
+                               ' One Esc, while the first image is shown, stops the demo. Should it not, Esc
+                               ' is pressed again after 8 s, so that the test ends either way.
                                AddHandler tim.Tick, Sub()
                                                         shown = If(shown, main.stsCount.Text)
+                                                        If presses > 0 AndAlso watch.ElapsedMilliseconds < 8000 Then Return
+                                                        presses += 1
                                                         AppFixture.KeyDownAt(main, Keys.Escape)
                                                     End Sub
                                tim.Start()
@@ -166,6 +171,7 @@ Public Class MenuJobTests
                                    main.mnuDemo.PerformClick()
                                    tim.Stop()
                                    Assert.Equal("DEMO", shown)
+                                   Assert.Equal(1, presses)
                                    Assert.Equal(count, main.stsCount.Text)
                                Finally
                                    main.Bounds = bounds

@@ -44,11 +44,9 @@ Module CM
     ' Units
     Public Function GetTimeStringNow() As String
         Dim dt = DateTime.Now
-        ' Ticks are 100 ns each, so Mod 10000 keeps only the ticks inside the current millisecond,
-        ' and \10 turns them into microseconds from 0 to 999. Example: ticks ending in 4567 give
-        ' ".456". The milliseconds themselves do not appear.
-        Dim us As Long = (dt.Ticks Mod 10000L) \ 10L
-        Return dt.ToString("yyyy-MM-dd HH:mm:ss") & "." & us.ToString("D3")
+        ' The fraction after the seconds is the milliseconds, from 000 to 999.
+        Dim ms As Long = dt.Millisecond
+        Return dt.ToString("yyyy-MM-dd HH:mm:ss") & "." & ms.ToString("D3")
     End Function
 
     ' Debug out
@@ -597,14 +595,14 @@ Module CM
             Dim arg As String = argList(i)
 
             ' The key is everything after the first character, so sepa is expected to be a single
-            ' character. The next argument becomes the value unless it starts with "/". Example
+            ' character. The next argument becomes the value unless it starts with sepa. Example
             ' with sepa "/": {"/mode","fast","/v"} gives mode=fast and v="". A repeated key keeps
             ' its last value, and keys ignore case.
             If arg.StartsWith(sepa) Then
                 Dim key As String = arg.Substring(1)
                 Dim value As String = ""
 
-                If i + 1 < argList.Count AndAlso Not argList(i + 1).StartsWith("/") Then
+                If i + 1 < argList.Count AndAlso Not argList(i + 1).StartsWith(sepa) Then
                     value = argList(i + 1)
                     i += 1
                 End If

@@ -595,9 +595,9 @@ Partial Public Class frmMain
                 ' Drops only the first character, so sepa is expected to be one character long.
                 Dim key As String = arg.Substring(1)
                 Dim value As String = ""
-                ' The next item is taken as the value unless it starts with "/". For example,
+                ' The next item is taken as the value unless it starts with sepa. For example,
                 ' {"/f","a.png","/top"} gives f=a.png and top="".
-                If i + 1 < items.Count AndAlso Not items(i + 1).StartsWith("/") Then
+                If i + 1 < items.Count AndAlso Not items(i + 1).StartsWith(sepa) Then
                     value = items(i + 1)
                     i += 1
                 End If
@@ -637,8 +637,9 @@ Partial Public Class frmMain
         Dim max As Integer = 2000
         Dim answer As String = InputBox("ループ回数を入力してください", "ループ入力")
         If answer = "" Then Exit Sub
-        ' Cancel or an empty answer returns above. Non-numeric text makes CInt throw.
-        Dim cnt As Integer = CInt(answer)
+        ' Cancel or an empty answer returns above, and so does text that is not a whole number.
+        Dim cnt As Integer
+        If Not Integer.TryParse(answer, cnt) Then Exit Sub
 
         For i As Integer = 1 To cnt
             ' Random.Next excludes its upper bound: modes 10 to 15, angles -89 to 88, colours 0 to

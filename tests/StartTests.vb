@@ -37,5 +37,7 @@ Public Class StartTests
         Assert.Equal("cmd.txt", args("C"))
         Assert.Equal("", args("d"))
         Assert.Equal("FF0000", args("B"))
+        ' With another separator, a switch followed by a switch still has no value.
+        Assert.Equal("", AppFixture.Main.ParseArguments("-", {"-D", "-C", "cmd.txt"})("D"))
     End Sub
 End Class

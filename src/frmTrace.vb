@@ -588,10 +588,13 @@ Public Class frmTrace
             Dim fname As String = sdgTrace.FileName
 
             CM.DebOut("[INF][TRC][FIL][SAV][" & fname & "]", CM.DP_INF)
-            If System.IO.File.Exists(fname) = True Then
-                System.IO.File.Delete(fname)
+            ' The trace is written beside the file first, so a failed write leaves the old file.
+            If SaveDataJson(fname & ".tmp") Then
+                If System.IO.File.Exists(fname) = True Then
+                    System.IO.File.Delete(fname)
+                End If
+                System.IO.File.Move(fname & ".tmp", fname)
             End If
-            SaveDataJson(fname)
         End If
     End Sub
 
@@ -606,7 +609,7 @@ Public Class frmTrace
     ''' Mode, style and colour are written as names and "#RRGGBB" text, and alpha is not stored. A
     ''' mode or style with no name is written as "***", which loading rejects.
     ''' </summary>
-    Private Sub SaveDataJson(fname As String)
+    Private Function SaveDataJson(fname As String) As Boolean
         Dim wTRC As New T_TRACE
         Dim w_list As New List(Of T_TRACEJSON)
 
@@ -651,6 +654,7 @@ Public Class frmTrace
             ' ファイルに書き込み
             Try
                 IO.File.WriteAllText(fname, wjson)
+                Return True
             Catch ex As System.UnauthorizedAccessException
                 CM.DebOut("[ERR][TRC][SAV]Access denied: " & ex.Message, CM.DP_ERR)
             Catch ex As ArgumentException
@@ -672,7 +676,8 @@ Public Class frmTrace
         Catch ex As Exception
             CM.DebOut("[ERR][TRC][SAV]An unexpected error occurred: " & ex.Message, CM.DP_ERR)
         End Try
-    End Sub
+        Return False
+    End Function
 
     Private Sub SaveToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles SaveToolStripMenuItem.Click
         SaveTrace()

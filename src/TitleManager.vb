@@ -77,7 +77,7 @@ Public Class TitleManager
             Case TITLE_MPOSINFO
                 text2 = titleMsg.main
                 text3 = titleMsg.info
-                text4 = " " & msg
+                text4 = msg
             Case Else
                 text2 = titleMsg.main
                 text3 = titleMsg.info

@@ -179,16 +179,16 @@ Public Class clsOption
 
 #Region "public static Method"
     ''' <summary>
-    ''' Maps a main-screen speed unit code to the debug-screen code. Codes 0 and 2 both map to 1, so
+    ''' Maps a main-screen speed unit code to the debug-screen code. Codes 1 and 2 both map to 1, so
     ''' the mapping is not exactly reversible: main code 2 comes back as main code 1 through
     ''' ConvertMainRevOption. An unknown code shows a message box and yields 2.
     ''' </summary>
     Public Shared Function ConvertDebugRevOption(ByVal revOption As Integer) As Integer
         Select Case revOption
             Case clsIniSys.PULSE '0
-                Return clsOPDebug.ENUM_REV_PULSE_DEBUG.REV_METER_PER_MIN '1
-            Case clsIniSys.REV_PER_MM '1
                 Return clsOPDebug.ENUM_REV_PULSE_DEBUG.REV_PULSE '0
+            Case clsIniSys.REV_PER_MM '1
+                Return clsOPDebug.ENUM_REV_PULSE_DEBUG.REV_METER_PER_MIN '1
             Case clsIniSys.REV_PER_MMMIN '2
                 Return clsOPDebug.ENUM_REV_PULSE_DEBUG.REV_METER_PER_MIN '1
             Case clsIniSys.REV_PER_CMMIN '3

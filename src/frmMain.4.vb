@@ -654,7 +654,7 @@ Partial Public Class frmMain
         If (flgTransMode = 1) Then
             Me.TransparencyKey = Color.Lime
             Me.BackColor = Me.TransparencyKey
-            pbx.BackColor = Me.TransparencyKey
+            BACK_COLOR = Me.TransparencyKey
             mnuMain.BackColor = SystemColors.Control
             F.BackColor = SystemColors.Control
         End If
@@ -688,9 +688,9 @@ Partial Public Class frmMain
                         ImageFile(backFileName)
                     Case "P"
                         Select Case kvp.Value
-                            Case 0
+                            Case "0"
                                 CopyAngle = COPY_ANGLE_NORMAL
-                            Case 1
+                            Case "1"
                                 CopyAngle = COPY_ANGLE_LIGHTROOM
                             Case Else
                                 CopyAngle = COPY_ANGLE_NONE

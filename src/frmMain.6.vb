@@ -489,7 +489,7 @@ Partial Public Class frmMain
             If x3 = ZERO Then
                 DrawLinePBX(x1, y1, NOT_USED_POINT, NOT_USED_POINT, ZERO, LINE_H, lwidth, lstyle, lcolor, outLine)
             Else
-                DrawLinePBX(x1, y1, x3, x3, ZERO, LINE_H, lwidth, lstyle, lcolor, outLine)
+                DrawLinePBX(x1, y1, x3, y3, ZERO, LINE_H, lwidth, lstyle, lcolor, outLine)
             End If
             stsUpdateDraw(String.Format("{0} ({1},{2})", strDraw, x1.ToString, y1.ToString))
         Else If dmode = LINE_V Then
@@ -649,8 +649,8 @@ Partial Public Class frmMain
                 tr.x1 = draw_lvh
                 tr.y1 = y1
             End If
-            ' The mirrored entry keeps the primary's x2, y2 and deg.
-            If (tflg = TRACE_LINE_ADD AndAlso CBool(tr.flgSkip) = False) Then
+            ' The mirrored entry keeps the primary's x2, y2 and deg. Only H and V lines are mirrored.
+            If (tflg = TRACE_LINE_ADD AndAlso CBool(tr.flgSkip) = False AndAlso (dmode = LINE_H Or dmode = LINE_V)) Then
                 TraceAdd(tr.x1, tr.y1, tr.x2, tr.y2, tr.deg, tr.lmode, tr.lwidth, tr.lstyle, tr.lcolor)
             End If
         End If

@@ -20,7 +20,7 @@ Public Class frmPosSize
     Private Shared Function ShowWindow(ByVal hWnd As IntPtr, ByVal nCmdShow As Integer) As Boolean
     End Function
 
-    Public Declare Unicode Function FindWindow Lib "user32.dll" Alias "FindWindowfW" (ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
+    Public Declare Unicode Function FindWindow Lib "user32.dll" Alias "FindWindowW" (ByVal lpClassName As String, ByVal lpWindowName As String) As IntPtr
     ''' <summary>
     ''' flgUpdateTGL and flgUpdateTarget gate pushing control values to the windows. They are
     ''' cleared while code fills the controls, so that each ValueChanged does not move a window to a

@@ -38,7 +38,7 @@ Partial Public Class frmMain
                 If guideOverlay IsNot Nothing Then
                     guideOverlay.UpdateLayer()
                 End If
-            Else
+            ElseIf flgRepaint Then
                 goRepaint()
             End If
             If previewOverlay IsNot Nothing Then
@@ -115,8 +115,10 @@ Partial Public Class frmMain
 
     Private Sub ImageLoad()
         If ofdIMG.ShowDialog(Me) = DialogResult.OK Then
+            ' The name is kept only once the file has loaded, so a file that is no image is not
+            ' loaded again on every redraw.
+            ImageFile(ofdIMG.FileName)
             backFileName = ofdIMG.FileName
-            ImageFile(backFileName)
         End If
     End Sub
 

@@ -172,8 +172,14 @@ Public Class MenuJobTests
                                    tim.Stop()
                                    Assert.Equal("DEMO", shown)
                                    Assert.Equal(1, presses)
+                                   ' Step 3 fades with its image shown: an opacity change without repaint keeps it.
+                                   DEMO.LoadImage("TGL.demo_img2.jpg")
+                                   main.chgOpacity(0.8, False)
+                                   Assert.NotNull(main.pbx.Image)
                                    Assert.Equal(count, main.stsCount.Text)
                                Finally
+                                   main.chgOpacity(1, False)
+                                   main.ImageClear()
                                    main.Bounds = bounds
                                    frmTrace.TraceClear()
                                End Try

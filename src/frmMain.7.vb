@@ -485,6 +485,9 @@ Partial Public Class frmMain
     End Sub
 
     Public Sub mesh(offset As Integer, lcolor As Color, lwidth As Integer, lstyle As Integer, flgTrace As Boolean)
+        ' An offset below the command file's smallest mesh (an edited or loaded trace row) would
+        ' make the loops below step by 0, so nothing is drawn.
+        If offset < CmdFwValueCheck.MESH_MIN Then Exit Sub
         ' CInt rounds halves to even. A width of 801 gives a centre of 400, and a width of 803
         ' gives 402.
         Dim pbx_x2 As Integer = CInt(pbx.Width / 2)

@@ -594,6 +594,8 @@ Public Class frmTrace
                     System.IO.File.Delete(fname)
                 End If
                 System.IO.File.Move(fname & ".tmp", fname)
+            Else
+                CM.ErrMsg("Failed to save the trace file.", "")
             End If
         End If
     End Sub

@@ -42,6 +42,12 @@ Public Class TraceTests
                                       AppFixture.FileToOpen = json
                                       trace.LoadToolStripMenuItem.PerformClick()
                                       Assert.Equal(saved, Rows(trace))
+                                      ' A loaded mesh of offset 0 (the file does not check it) is redrawn without hanging.
+                                      File.WriteAllText(json, "{""FileType"":""TurboGuideLine.Trace"",""Version"":1,""DATA"":[{""x1"":0,""y1"":0,""x2"":0,""y2"":0,""deg"":0.0,""mode"":""MESH"",""width"":1,""style"":""SOLID"",""color"":""#FF0000""}]}")
+                                      AppFixture.FileToOpen = json
+                                      trace.LoadToolStripMenuItem.PerformClick()
+                                      AppFixture.Main.mnuRepaint.PerformClick()
+                                      Assert.Equal(3, Rows(trace).Count)
                                   Finally
                                       frmTrace.TraceClear()
                                       trace.Hide()

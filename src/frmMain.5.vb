@@ -98,7 +98,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub frmMain_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub frmMain_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Resize, Me.Move
         ' The overlays and the Position & Size values follow the window; the values written back
         ' there do not resize the window again.
         If flgMainResizing Then Exit Sub

@@ -510,15 +510,15 @@ Public Class frmPosSize
     ''' <summary>
     ''' The gap is measured again from the live window and not taken from GapWidth. For example, a
     ''' window 820 wide with pbx 800 gives a gap of 20, so entering 1000 sets numWidthTGL to 1020. A
-    ''' sum above 10000 is outside numWidthTGL's range, and the assignment throws. If the bounds
-    ''' call returns False, nothing changes.
+    ''' sum above numWidthTGL's Maximum gives that Maximum. If the bounds call returns False, nothing
+    ''' changes.
     ''' </summary>
     Private Sub numPbxWidth_ValueChanged(sender As Object, e As EventArgs) Handles numPbxWidth.ValueChanged
         If flgUpdateTGL Then
             Dim rect As Rectangle
             If WindowPositionManager.GetVisibleWindowBounds(frmMain.Handle, rect) Then
                 Dim widthGap As Integer = rect.Width - frmMain.pbx.Width
-                numWidthTGL.Value = numPbxWidth.Value + widthGap
+                numWidthTGL.Value = Math.Min(numWidthTGL.Maximum, numPbxWidth.Value + widthGap)
             End If
         End If
     End Sub
@@ -532,7 +532,7 @@ Public Class frmPosSize
             Dim rect As Rectangle
             If WindowPositionManager.GetVisibleWindowBounds(frmMain.Handle, rect) Then
                 Dim heightGap As Integer = rect.Height - frmMain.pbx.Height
-                numHeightTGL.Value = numPbxHeight.Value + heightGap
+                numHeightTGL.Value = Math.Min(numHeightTGL.Maximum, numPbxHeight.Value + heightGap)
             End If
         End If
     End Sub

@@ -264,6 +264,31 @@ Public Class ProgressInputPositionTests
     End Sub
 
     <Fact>
+    Public Sub PositionAndSizeKeepsAMovedWindowAndTakesTheLargestDrawWidth()
+        Dim main = AppFixture.Main
+        AppFixture.AtLevel(3, Sub()
+                                  Dim bounds = main.Bounds
+                                  main.mnuPositionSize.PerformClick()
+                                  Dim dlg As frmPosSize = TGL.My.MyProject.Forms.frmPosSize
+                                  Try
+                                      ' The window is moved with the dialog open; a new draw width leaves it there.
+                                      Dim moved As New Point(bounds.X + 40, bounds.Y + 30)
+                                      main.Location = moved
+                                      Pump(100)
+                                      dlg.numPbxWidth.Value = main.pbx.Width + 10
+                                      Pump(100)
+                                      Assert.Equal(moved, main.Location)
+                                      ' The largest draw width makes the window as wide as it can be, not an error.
+                                      dlg.numPbxWidth.Value = dlg.numPbxWidth.Maximum
+                                      Assert.Equal(dlg.numWidthTGL.Maximum, dlg.numWidthTGL.Value)
+                                  Finally
+                                      dlg.Close()
+                                      main.Bounds = bounds
+                                  End Try
+                              End Sub)
+    End Sub
+
+    <Fact>
     Public Sub AutoFitWithTheOptionDialogOpenMovesTheTargetOnly()
         ' The dialog's Target Window Title box (Auto Fit page) holds the target's title too.
         WithAutoFit("AFT target 5", False,

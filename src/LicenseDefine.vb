@@ -6,7 +6,7 @@ Public Module LicenseDefine
 
     ''' <summary>
     ''' The pre-operational test mode. It lies outside the four licence modes, so no licence gives
-    ''' it; only this mode hands the second point on to the drawing (frmMain.6.vb).
+    ''' it; only this mode hands the second point on to the drawing (frmMain.Lines.vb).
     ''' </summary>
     Public Const LICENSE_PRE_OPERATIONAL_TEST As Integer = 4
 

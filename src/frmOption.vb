@@ -106,7 +106,7 @@ Partial Public Class frmOption
     End Class
 
     ''' <summary>
-    ''' Section names as frmMain.4.vb reads them (the INI file ignores case, so AutoFit and AUTOFIT
+    ''' Section names as frmMain.Settings.vb reads them (the INI file ignores case, so AutoFit and AUTOFIT
     ''' are one section).
     ''' </summary>
     Private Const SEC_VERSION As String = "VERSION"

@@ -205,7 +205,7 @@ Partial Class frmMain
         mnuMain.Items.AddRange(New ToolStripItem() {mnuMFile, mnuMEdit, mnuMLine, mnuMFit, mnuMtool, mnuMDebug, mnuFHelp})
         mnuMain.Location = New Point(0, 0)
         mnuMain.Name = "mnuMain"
-        mnuMain.Size = New Size(1393, LINE_CENTECROSS)
+        mnuMain.Size = New Size(1393, 40)
         mnuMain.TabIndex = 0
         mnuMain.Text = "MenuStrip1"
         ' 
@@ -222,7 +222,7 @@ Partial Class frmMain
         mnuOpacity.DropDownItems.AddRange(New ToolStripItem() {mnuTrans010, mnuTrans020, mnuTrans030, mnuTrans040, mnuTrans050, mnuTrans060, mnuTrans070, mnuTrans080, mnuTrans090, mnuTrans100})
         mnuOpacity.ImageScaling = ToolStripItemImageScaling.None
         mnuOpacity.Name = "mnuOpacity"
-        mnuOpacity.Size = New Size(391, LINE_MARGIN)
+        mnuOpacity.Size = New Size(391, 44)
         mnuOpacity.Text = "Transparent(&T)"
         ' 
         ' mnuTrans010
@@ -230,7 +230,7 @@ Partial Class frmMain
         mnuTrans010.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuTrans010.ImageScaling = ToolStripItemImageScaling.None
         mnuTrans010.Name = "mnuTrans010"
-        mnuTrans010.Size = New Size(206, LINE_MARGIN)
+        mnuTrans010.Size = New Size(206, 44)
         mnuTrans010.Text = "10%"
         ' 
         ' mnuTrans020
@@ -238,7 +238,7 @@ Partial Class frmMain
         mnuTrans020.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuTrans020.ImageScaling = ToolStripItemImageScaling.None
         mnuTrans020.Name = "mnuTrans020"
-        mnuTrans020.Size = New Size(206, LINE_MARGIN)
+        mnuTrans020.Size = New Size(206, 44)
         mnuTrans020.Text = "20%"
         ' 
         ' mnuTrans030
@@ -246,7 +246,7 @@ Partial Class frmMain
         mnuTrans030.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuTrans030.ImageScaling = ToolStripItemImageScaling.None
         mnuTrans030.Name = "mnuTrans030"
-        mnuTrans030.Size = New Size(206, LINE_MARGIN)
+        mnuTrans030.Size = New Size(206, 44)
         mnuTrans030.Text = "30%"
         ' 
         ' mnuTrans040
@@ -254,7 +254,7 @@ Partial Class frmMain
         mnuTrans040.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuTrans040.ImageScaling = ToolStripItemImageScaling.None
         mnuTrans040.Name = "mnuTrans040"
-        mnuTrans040.Size = New Size(206, LINE_MARGIN)
+        mnuTrans040.Size = New Size(206, 44)
         mnuTrans040.Text = "40%"
         ' 
         ' mnuTrans050
@@ -262,7 +262,7 @@ Partial Class frmMain
         mnuTrans050.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuTrans050.ImageScaling = ToolStripItemImageScaling.None
         mnuTrans050.Name = "mnuTrans050"
-        mnuTrans050.Size = New Size(206, LINE_MARGIN)
+        mnuTrans050.Size = New Size(206, 44)
         mnuTrans050.Text = "50%"
         ' 
         ' mnuTrans060
@@ -270,7 +270,7 @@ Partial Class frmMain
         mnuTrans060.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuTrans060.ImageScaling = ToolStripItemImageScaling.None
         mnuTrans060.Name = "mnuTrans060"
-        mnuTrans060.Size = New Size(206, LINE_MARGIN)
+        mnuTrans060.Size = New Size(206, 44)
         mnuTrans060.Text = "60%"
         ' 
         ' mnuTrans070
@@ -278,7 +278,7 @@ Partial Class frmMain
         mnuTrans070.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuTrans070.ImageScaling = ToolStripItemImageScaling.None
         mnuTrans070.Name = "mnuTrans070"
-        mnuTrans070.Size = New Size(206, LINE_MARGIN)
+        mnuTrans070.Size = New Size(206, 44)
         mnuTrans070.Text = "70%"
         ' 
         ' mnuTrans080
@@ -286,7 +286,7 @@ Partial Class frmMain
         mnuTrans080.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuTrans080.ImageScaling = ToolStripItemImageScaling.None
         mnuTrans080.Name = "mnuTrans080"
-        mnuTrans080.Size = New Size(206, LINE_MARGIN)
+        mnuTrans080.Size = New Size(206, 44)
         mnuTrans080.Text = "80%"
         ' 
         ' mnuTrans090
@@ -294,7 +294,7 @@ Partial Class frmMain
         mnuTrans090.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuTrans090.ImageScaling = ToolStripItemImageScaling.None
         mnuTrans090.Name = "mnuTrans090"
-        mnuTrans090.Size = New Size(206, LINE_MARGIN)
+        mnuTrans090.Size = New Size(206, 44)
         mnuTrans090.Text = "90%"
         ' 
         ' mnuTrans100
@@ -302,7 +302,7 @@ Partial Class frmMain
         mnuTrans100.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuTrans100.ImageScaling = ToolStripItemImageScaling.None
         mnuTrans100.Name = "mnuTrans100"
-        mnuTrans100.Size = New Size(206, LINE_MARGIN)
+        mnuTrans100.Size = New Size(206, 44)
         mnuTrans100.Text = "100%"
         ' 
         ' ToolStripMenuItem18
@@ -315,7 +315,7 @@ Partial Class frmMain
         mnuExt.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuExt.ImageScaling = ToolStripItemImageScaling.None
         mnuExt.Name = "mnuExt"
-        mnuExt.Size = New Size(391, LINE_MARGIN)
+        mnuExt.Size = New Size(391, 44)
         mnuExt.Text = "Extended"
         ' 
         ' mnuExtTrans
@@ -323,7 +323,7 @@ Partial Class frmMain
         mnuExtTrans.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuExtTrans.ImageScaling = ToolStripItemImageScaling.None
         mnuExtTrans.Name = "mnuExtTrans"
-        mnuExtTrans.Size = New Size(391, LINE_MARGIN)
+        mnuExtTrans.Size = New Size(391, 44)
         mnuExtTrans.Text = "Extended Transparency"
         ' 
         ' ToolStripMenuItem2
@@ -336,7 +336,7 @@ Partial Class frmMain
         mnuPositionSize.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuPositionSize.ImageScaling = ToolStripItemImageScaling.None
         mnuPositionSize.Name = "mnuPositionSize"
-        mnuPositionSize.Size = New Size(391, LINE_MARGIN)
+        mnuPositionSize.Size = New Size(391, 44)
         mnuPositionSize.Text = "Postion&&Size(&P)..."
         ' 
         ' ToolStripMenuItem17
@@ -349,7 +349,7 @@ Partial Class frmMain
         mnuOption.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuOption.ImageScaling = ToolStripItemImageScaling.None
         mnuOption.Name = "mnuOption"
-        mnuOption.Size = New Size(391, LINE_MARGIN)
+        mnuOption.Size = New Size(391, 44)
         mnuOption.Text = "Option(&O)..."
         ' 
         ' mnuFileSepa3
@@ -362,7 +362,7 @@ Partial Class frmMain
         mnuExit.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuExit.ImageScaling = ToolStripItemImageScaling.None
         mnuExit.Name = "mnuExit"
-        mnuExit.Size = New Size(391, LINE_MARGIN)
+        mnuExit.Size = New Size(391, 44)
         mnuExit.Text = "Exit(&X)"
         ' 
         ' mnuMEdit
@@ -377,7 +377,7 @@ Partial Class frmMain
         mnuUndo.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuUndo.ImageScaling = ToolStripItemImageScaling.None
         mnuUndo.Name = "mnuUndo"
-        mnuUndo.Size = New Size(300, LINE_MARGIN)
+        mnuUndo.Size = New Size(300, 44)
         mnuUndo.Text = "Undo(&U)"
         ' 
         ' ToolStripMenuItem15
@@ -390,7 +390,7 @@ Partial Class frmMain
         mnuRedo.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuRedo.ImageScaling = ToolStripItemImageScaling.None
         mnuRedo.Name = "mnuRedo"
-        mnuRedo.Size = New Size(300, LINE_MARGIN)
+        mnuRedo.Size = New Size(300, 44)
         mnuRedo.Text = "Redo(&R)"
         ' 
         ' ToolStripMenuItem3
@@ -403,7 +403,7 @@ Partial Class frmMain
         mnuClearScreen.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuClearScreen.ImageScaling = ToolStripItemImageScaling.None
         mnuClearScreen.Name = "mnuClearScreen"
-        mnuClearScreen.Size = New Size(300, LINE_MARGIN)
+        mnuClearScreen.Size = New Size(300, 44)
         mnuClearScreen.Text = "ClearScreen(S)"
         mnuClearScreen.Visible = False
         ' 
@@ -418,7 +418,7 @@ Partial Class frmMain
         mnuRepaint.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuRepaint.ImageScaling = ToolStripItemImageScaling.None
         mnuRepaint.Name = "mnuRepaint"
-        mnuRepaint.Size = New Size(300, LINE_MARGIN)
+        mnuRepaint.Size = New Size(300, 44)
         mnuRepaint.Text = "Repaint(&R)"
         ' 
         ' mnuMLine
@@ -434,7 +434,7 @@ Partial Class frmMain
         mnuClear.ImageScaling = ToolStripItemImageScaling.None
         mnuClear.Name = "mnuClear"
         mnuClear.ShortcutKeys = Keys.Control Or Keys.C
-        mnuClear.Size = New Size(374, LINE_MARGIN)
+        mnuClear.Size = New Size(374, 44)
         mnuClear.Text = "Clear(&C)"
         ' 
         ' mnuLineSepa1
@@ -448,7 +448,7 @@ Partial Class frmMain
         mnuHorizontal.ImageScaling = ToolStripItemImageScaling.None
         mnuHorizontal.Name = "mnuHorizontal"
         mnuHorizontal.ShortcutKeys = Keys.Control Or Keys.H
-        mnuHorizontal.Size = New Size(374, LINE_MARGIN)
+        mnuHorizontal.Size = New Size(374, 44)
         mnuHorizontal.Text = "Horizontal(&H)"
         ' 
         ' mnuVertical
@@ -457,7 +457,7 @@ Partial Class frmMain
         mnuVertical.ImageScaling = ToolStripItemImageScaling.None
         mnuVertical.Name = "mnuVertical"
         mnuVertical.ShortcutKeys = Keys.Control Or Keys.V
-        mnuVertical.Size = New Size(374, LINE_MARGIN)
+        mnuVertical.Size = New Size(374, 44)
         mnuVertical.Text = "Vertical(&V)"
         ' 
         ' mnuAngle
@@ -466,7 +466,7 @@ Partial Class frmMain
         mnuAngle.ImageScaling = ToolStripItemImageScaling.None
         mnuAngle.Name = "mnuAngle"
         mnuAngle.ShortcutKeys = Keys.Control Or Keys.A
-        mnuAngle.Size = New Size(374, LINE_MARGIN)
+        mnuAngle.Size = New Size(374, 44)
         mnuAngle.Text = "Angle(&A)..."
         ' 
         ' mnuRectangle
@@ -475,7 +475,7 @@ Partial Class frmMain
         mnuRectangle.ImageScaling = ToolStripItemImageScaling.None
         mnuRectangle.Name = "mnuRectangle"
         mnuRectangle.ShortcutKeys = Keys.Control Or Keys.R
-        mnuRectangle.Size = New Size(374, LINE_MARGIN)
+        mnuRectangle.Size = New Size(374, 44)
         mnuRectangle.Text = "Rectangle(&R)"
         ' 
         ' mnuCircle
@@ -484,7 +484,7 @@ Partial Class frmMain
         mnuCircle.ImageScaling = ToolStripItemImageScaling.None
         mnuCircle.Name = "mnuCircle"
         mnuCircle.ShortcutKeys = Keys.Control Or Keys.M
-        mnuCircle.Size = New Size(374, LINE_MARGIN)
+        mnuCircle.Size = New Size(374, 44)
         mnuCircle.Text = "Circle(&M)"
         ' 
         ' mnuPP
@@ -493,7 +493,7 @@ Partial Class frmMain
         mnuPP.ImageScaling = ToolStripItemImageScaling.None
         mnuPP.Name = "mnuPP"
         mnuPP.ShortcutKeys = Keys.Control Or Keys.P
-        mnuPP.Size = New Size(374, LINE_MARGIN)
+        mnuPP.Size = New Size(374, 44)
         mnuPP.Text = "Point-Point(&P)"
         ' 
         ' mnuCross
@@ -502,7 +502,7 @@ Partial Class frmMain
         mnuCross.ImageScaling = ToolStripItemImageScaling.None
         mnuCross.Name = "mnuCross"
         mnuCross.ShortcutKeys = Keys.Control Or Keys.O
-        mnuCross.Size = New Size(374, LINE_MARGIN)
+        mnuCross.Size = New Size(374, 44)
         mnuCross.Text = "Cross(&O)"
         ' 
         ' mneLineSepa2
@@ -516,7 +516,7 @@ Partial Class frmMain
         mnuWidth.DropDownItems.AddRange(New ToolStripItem() {mnuW1, mnuW2, mnuW3, mnuW4, mnuW5, mnuW8, mnuW10})
         mnuWidth.ImageScaling = ToolStripItemImageScaling.None
         mnuWidth.Name = "mnuWidth"
-        mnuWidth.Size = New Size(374, LINE_MARGIN)
+        mnuWidth.Size = New Size(374, 44)
         mnuWidth.Text = "Width(&W)"
         ' 
         ' mnuW1
@@ -524,7 +524,7 @@ Partial Class frmMain
         mnuW1.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuW1.ImageScaling = ToolStripItemImageScaling.None
         mnuW1.Name = "mnuW1"
-        mnuW1.Size = New Size(173, LINE_MARGIN)
+        mnuW1.Size = New Size(173, 44)
         mnuW1.Text = "1"
         ' 
         ' mnuW2
@@ -532,7 +532,7 @@ Partial Class frmMain
         mnuW2.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuW2.ImageScaling = ToolStripItemImageScaling.None
         mnuW2.Name = "mnuW2"
-        mnuW2.Size = New Size(173, LINE_MARGIN)
+        mnuW2.Size = New Size(173, 44)
         mnuW2.Text = "2"
         ' 
         ' mnuW3
@@ -540,7 +540,7 @@ Partial Class frmMain
         mnuW3.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuW3.ImageScaling = ToolStripItemImageScaling.None
         mnuW3.Name = "mnuW3"
-        mnuW3.Size = New Size(173, LINE_MARGIN)
+        mnuW3.Size = New Size(173, 44)
         mnuW3.Text = "3"
         ' 
         ' mnuW4
@@ -548,7 +548,7 @@ Partial Class frmMain
         mnuW4.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuW4.ImageScaling = ToolStripItemImageScaling.None
         mnuW4.Name = "mnuW4"
-        mnuW4.Size = New Size(173, LINE_MARGIN)
+        mnuW4.Size = New Size(173, 44)
         mnuW4.Text = "4"
         ' 
         ' mnuW5
@@ -556,7 +556,7 @@ Partial Class frmMain
         mnuW5.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuW5.ImageScaling = ToolStripItemImageScaling.None
         mnuW5.Name = "mnuW5"
-        mnuW5.Size = New Size(173, LINE_MARGIN)
+        mnuW5.Size = New Size(173, 44)
         mnuW5.Text = "5"
         ' 
         ' mnuW8
@@ -564,7 +564,7 @@ Partial Class frmMain
         mnuW8.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuW8.ImageScaling = ToolStripItemImageScaling.None
         mnuW8.Name = "mnuW8"
-        mnuW8.Size = New Size(173, LINE_MARGIN)
+        mnuW8.Size = New Size(173, 44)
         mnuW8.Text = "8"
         ' 
         ' mnuW10
@@ -572,7 +572,7 @@ Partial Class frmMain
         mnuW10.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuW10.ImageScaling = ToolStripItemImageScaling.None
         mnuW10.Name = "mnuW10"
-        mnuW10.Size = New Size(173, LINE_MARGIN)
+        mnuW10.Size = New Size(173, 44)
         mnuW10.Text = "10"
         ' 
         ' mnuType
@@ -581,7 +581,7 @@ Partial Class frmMain
         mnuType.DropDownItems.AddRange(New ToolStripItem() {mnuSolid, mnuDash, mnuDot})
         mnuType.ImageScaling = ToolStripItemImageScaling.None
         mnuType.Name = "mnuType"
-        mnuType.Size = New Size(374, LINE_MARGIN)
+        mnuType.Size = New Size(374, 44)
         mnuType.Text = "Style(&T)"
         ' 
         ' mnuSolid
@@ -589,7 +589,7 @@ Partial Class frmMain
         mnuSolid.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuSolid.ImageScaling = ToolStripItemImageScaling.None
         mnuSolid.Name = "mnuSolid"
-        mnuSolid.Size = New Size(200, LINE_MARGIN)
+        mnuSolid.Size = New Size(200, 44)
         mnuSolid.Text = "Solid"
         ' 
         ' mnuDash
@@ -597,7 +597,7 @@ Partial Class frmMain
         mnuDash.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuDash.ImageScaling = ToolStripItemImageScaling.None
         mnuDash.Name = "mnuDash"
-        mnuDash.Size = New Size(200, LINE_MARGIN)
+        mnuDash.Size = New Size(200, 44)
         mnuDash.Text = "Dash"
         ' 
         ' mnuDot
@@ -605,7 +605,7 @@ Partial Class frmMain
         mnuDot.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuDot.ImageScaling = ToolStripItemImageScaling.None
         mnuDot.Name = "mnuDot"
-        mnuDot.Size = New Size(200, LINE_MARGIN)
+        mnuDot.Size = New Size(200, 44)
         mnuDot.Text = "Dot"
         ' 
         ' mnuColor
@@ -614,7 +614,7 @@ Partial Class frmMain
         mnuColor.DropDownItems.AddRange(New ToolStripItem() {mnuBlack, mnuRed, mnuGreen, mnuBlue, mnuWhite})
         mnuColor.ImageScaling = ToolStripItemImageScaling.None
         mnuColor.Name = "mnuColor"
-        mnuColor.Size = New Size(374, LINE_MARGIN)
+        mnuColor.Size = New Size(374, 44)
         mnuColor.Text = "Color(&K)"
         ' 
         ' mnuBlack
@@ -622,7 +622,7 @@ Partial Class frmMain
         mnuBlack.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuBlack.ImageScaling = ToolStripItemImageScaling.None
         mnuBlack.Name = "mnuBlack"
-        mnuBlack.Size = New Size(211, LINE_MARGIN)
+        mnuBlack.Size = New Size(211, 44)
         mnuBlack.Text = "Black"
         ' 
         ' mnuRed
@@ -630,7 +630,7 @@ Partial Class frmMain
         mnuRed.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuRed.ImageScaling = ToolStripItemImageScaling.None
         mnuRed.Name = "mnuRed"
-        mnuRed.Size = New Size(211, LINE_MARGIN)
+        mnuRed.Size = New Size(211, 44)
         mnuRed.Text = "Red"
         ' 
         ' mnuGreen
@@ -638,7 +638,7 @@ Partial Class frmMain
         mnuGreen.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuGreen.ImageScaling = ToolStripItemImageScaling.None
         mnuGreen.Name = "mnuGreen"
-        mnuGreen.Size = New Size(211, LINE_MARGIN)
+        mnuGreen.Size = New Size(211, 44)
         mnuGreen.Text = "Green"
         ' 
         ' mnuBlue
@@ -646,7 +646,7 @@ Partial Class frmMain
         mnuBlue.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuBlue.ImageScaling = ToolStripItemImageScaling.None
         mnuBlue.Name = "mnuBlue"
-        mnuBlue.Size = New Size(211, LINE_MARGIN)
+        mnuBlue.Size = New Size(211, 44)
         mnuBlue.Text = "Blue"
         ' 
         ' mnuWhite
@@ -654,7 +654,7 @@ Partial Class frmMain
         mnuWhite.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuWhite.ImageScaling = ToolStripItemImageScaling.None
         mnuWhite.Name = "mnuWhite"
-        mnuWhite.Size = New Size(211, LINE_MARGIN)
+        mnuWhite.Size = New Size(211, 44)
         mnuWhite.Text = "White"
         ' 
         ' mnuLineSepa3
@@ -667,7 +667,7 @@ Partial Class frmMain
         mnuCenterCross.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuCenterCross.ImageScaling = ToolStripItemImageScaling.None
         mnuCenterCross.Name = "mnuCenterCross"
-        mnuCenterCross.Size = New Size(374, LINE_MARGIN)
+        mnuCenterCross.Size = New Size(374, 44)
         mnuCenterCross.Text = "Center Cross(&X)"
         ' 
         ' mnuEdge
@@ -675,7 +675,7 @@ Partial Class frmMain
         mnuEdge.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuEdge.ImageScaling = ToolStripItemImageScaling.None
         mnuEdge.Name = "mnuEdge"
-        mnuEdge.Size = New Size(374, LINE_MARGIN)
+        mnuEdge.Size = New Size(374, 44)
         mnuEdge.Text = "Edge(&E)"
         ' 
         ' mnuMargin
@@ -684,7 +684,7 @@ Partial Class frmMain
         mnuMargin.DropDownItems.AddRange(New ToolStripItem() {mnuM50, mnuM60, mnuM70, mnuM80, mnuM90, mnuM95})
         mnuMargin.ImageScaling = ToolStripItemImageScaling.None
         mnuMargin.Name = "mnuMargin"
-        mnuMargin.Size = New Size(374, LINE_MARGIN)
+        mnuMargin.Size = New Size(374, 44)
         mnuMargin.Text = "Margin(&G)"
         ' 
         ' mnuM50
@@ -692,7 +692,7 @@ Partial Class frmMain
         mnuM50.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuM50.ImageScaling = ToolStripItemImageScaling.None
         mnuM50.Name = "mnuM50"
-        mnuM50.Size = New Size(193, LINE_MARGIN)
+        mnuM50.Size = New Size(193, 44)
         mnuM50.Text = "50%"
         ' 
         ' mnuM60
@@ -700,7 +700,7 @@ Partial Class frmMain
         mnuM60.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuM60.ImageScaling = ToolStripItemImageScaling.None
         mnuM60.Name = "mnuM60"
-        mnuM60.Size = New Size(193, LINE_MARGIN)
+        mnuM60.Size = New Size(193, 44)
         mnuM60.Text = "60%"
         ' 
         ' mnuM70
@@ -708,7 +708,7 @@ Partial Class frmMain
         mnuM70.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuM70.ImageScaling = ToolStripItemImageScaling.None
         mnuM70.Name = "mnuM70"
-        mnuM70.Size = New Size(193, LINE_MARGIN)
+        mnuM70.Size = New Size(193, 44)
         mnuM70.Text = "70%"
         ' 
         ' mnuM80
@@ -716,7 +716,7 @@ Partial Class frmMain
         mnuM80.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuM80.ImageScaling = ToolStripItemImageScaling.None
         mnuM80.Name = "mnuM80"
-        mnuM80.Size = New Size(193, LINE_MARGIN)
+        mnuM80.Size = New Size(193, 44)
         mnuM80.Text = "80%"
         ' 
         ' mnuM90
@@ -724,7 +724,7 @@ Partial Class frmMain
         mnuM90.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuM90.ImageScaling = ToolStripItemImageScaling.None
         mnuM90.Name = "mnuM90"
-        mnuM90.Size = New Size(193, LINE_MARGIN)
+        mnuM90.Size = New Size(193, 44)
         mnuM90.Text = "90%"
         ' 
         ' mnuM95
@@ -732,7 +732,7 @@ Partial Class frmMain
         mnuM95.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuM95.ImageScaling = ToolStripItemImageScaling.None
         mnuM95.Name = "mnuM95"
-        mnuM95.Size = New Size(193, LINE_MARGIN)
+        mnuM95.Size = New Size(193, 44)
         mnuM95.Text = "95%"
         ' 
         ' mnuMesh
@@ -741,7 +741,7 @@ Partial Class frmMain
         mnuMesh.DropDownItems.AddRange(New ToolStripItem() {ToolStripMenuItem32, ToolStripMenuItem29, ToolStripMenuItem30, ToolStripMenuItem31})
         mnuMesh.ImageScaling = ToolStripItemImageScaling.None
         mnuMesh.Name = "mnuMesh"
-        mnuMesh.Size = New Size(374, LINE_MARGIN)
+        mnuMesh.Size = New Size(374, 44)
         mnuMesh.Text = "Mesh(&S)"
         ' 
         ' ToolStripMenuItem32
@@ -749,7 +749,7 @@ Partial Class frmMain
         ToolStripMenuItem32.DisplayStyle = ToolStripItemDisplayStyle.Text
         ToolStripMenuItem32.ImageScaling = ToolStripItemImageScaling.None
         ToolStripMenuItem32.Name = "ToolStripMenuItem32"
-        ToolStripMenuItem32.Size = New Size(186, LINE_MARGIN)
+        ToolStripMenuItem32.Size = New Size(186, 44)
         ToolStripMenuItem32.Text = "50"
         ' 
         ' ToolStripMenuItem29
@@ -757,7 +757,7 @@ Partial Class frmMain
         ToolStripMenuItem29.DisplayStyle = ToolStripItemDisplayStyle.Text
         ToolStripMenuItem29.ImageScaling = ToolStripItemImageScaling.None
         ToolStripMenuItem29.Name = "ToolStripMenuItem29"
-        ToolStripMenuItem29.Size = New Size(186, LINE_MARGIN)
+        ToolStripMenuItem29.Size = New Size(186, 44)
         ToolStripMenuItem29.Text = "100"
         ' 
         ' ToolStripMenuItem30
@@ -765,7 +765,7 @@ Partial Class frmMain
         ToolStripMenuItem30.DisplayStyle = ToolStripItemDisplayStyle.Text
         ToolStripMenuItem30.ImageScaling = ToolStripItemImageScaling.None
         ToolStripMenuItem30.Name = "ToolStripMenuItem30"
-        ToolStripMenuItem30.Size = New Size(186, LINE_MARGIN)
+        ToolStripMenuItem30.Size = New Size(186, 44)
         ToolStripMenuItem30.Text = "200"
         ' 
         ' ToolStripMenuItem31
@@ -773,7 +773,7 @@ Partial Class frmMain
         ToolStripMenuItem31.DisplayStyle = ToolStripItemDisplayStyle.Text
         ToolStripMenuItem31.ImageScaling = ToolStripItemImageScaling.None
         ToolStripMenuItem31.Name = "ToolStripMenuItem31"
-        ToolStripMenuItem31.Size = New Size(186, LINE_MARGIN)
+        ToolStripMenuItem31.Size = New Size(186, 44)
         ToolStripMenuItem31.Text = "300"
         ' 
         ' ToolStripMenuItem14
@@ -786,7 +786,7 @@ Partial Class frmMain
         mnuStartDraw.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuStartDraw.ImageScaling = ToolStripItemImageScaling.None
         mnuStartDraw.Name = "mnuStartDraw"
-        mnuStartDraw.Size = New Size(374, LINE_MARGIN)
+        mnuStartDraw.Size = New Size(374, 44)
         mnuStartDraw.Text = "Startup Draw(&D)"
         ' 
         ' ToolStripMenuItem5
@@ -800,7 +800,7 @@ Partial Class frmMain
         mnuLDP.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuLDP.ImageScaling = ToolStripItemImageScaling.None
         mnuLDP.Name = "mnuLDP"
-        mnuLDP.Size = New Size(374, LINE_MARGIN)
+        mnuLDP.Size = New Size(374, 44)
         mnuLDP.Text = "Live Drawing Preview"
         ' 
         ' mnuMFit
@@ -816,7 +816,7 @@ Partial Class frmMain
         mnuFitNow.ImageScaling = ToolStripItemImageScaling.None
         mnuFitNow.Name = "mnuFitNow"
         mnuFitNow.ShortcutKeys = Keys.F1
-        mnuFitNow.Size = New Size(378, LINE_MARGIN)
+        mnuFitNow.Size = New Size(378, 44)
         mnuFitNow.Text = "Fit Now!(&N)"
         ' 
         ' mnuAutoFit
@@ -825,7 +825,7 @@ Partial Class frmMain
         mnuAutoFit.ImageScaling = ToolStripItemImageScaling.None
         mnuAutoFit.Name = "mnuAutoFit"
         mnuAutoFit.ShortcutKeys = Keys.Control Or Keys.F
-        mnuAutoFit.Size = New Size(378, LINE_MARGIN)
+        mnuAutoFit.Size = New Size(378, 44)
         mnuAutoFit.Text = "Auto Fit(&F)"
         ' 
         ' mnuTargetInfo
@@ -833,7 +833,7 @@ Partial Class frmMain
         mnuTargetInfo.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuTargetInfo.ImageScaling = ToolStripItemImageScaling.None
         mnuTargetInfo.Name = "mnuTargetInfo"
-        mnuTargetInfo.Size = New Size(378, LINE_MARGIN)
+        mnuTargetInfo.Size = New Size(378, 44)
         mnuTargetInfo.Text = "Target Infomation(T)..."
         ' 
         ' ToolStripMenuItem39
@@ -847,27 +847,27 @@ Partial Class frmMain
         mnuFitOpt.DropDownItems.AddRange(New ToolStripItem() {mnuFIT1, mnuFIT2, mnuFIT3, ToolStripMenuItem12, mnuFIT1_1, mnuFIT2_3, ToolStripMenuItem13, StealthToolStripMenuItem})
         mnuFitOpt.ImageScaling = ToolStripItemImageScaling.None
         mnuFitOpt.Name = "mnuFitOpt"
-        mnuFitOpt.Size = New Size(378, LINE_MARGIN)
+        mnuFitOpt.Size = New Size(378, 44)
         mnuFitOpt.Text = "Option(&O)"
         ' 
         ' mnuFIT1
         ' 
         mnuFIT1.Name = "mnuFIT1"
-        mnuFIT1.Size = New Size(268, LINE_MARGIN)
+        mnuFIT1.Size = New Size(268, 44)
         mnuFIT1.Text = "FIT1"
         mnuFIT1.Visible = False
         ' 
         ' mnuFIT2
         ' 
         mnuFIT2.Name = "mnuFIT2"
-        mnuFIT2.Size = New Size(268, LINE_MARGIN)
+        mnuFIT2.Size = New Size(268, 44)
         mnuFIT2.Text = "FIT2"
         mnuFIT2.Visible = False
         ' 
         ' mnuFIT3
         ' 
         mnuFIT3.Name = "mnuFIT3"
-        mnuFIT3.Size = New Size(268, LINE_MARGIN)
+        mnuFIT3.Size = New Size(268, 44)
         mnuFIT3.Text = "FIT3"
         mnuFIT3.Visible = False
         ' 
@@ -880,14 +880,14 @@ Partial Class frmMain
         ' mnuFIT1_1
         ' 
         mnuFIT1_1.Name = "mnuFIT1_1"
-        mnuFIT1_1.Size = New Size(268, LINE_MARGIN)
+        mnuFIT1_1.Size = New Size(268, 44)
         mnuFIT1_1.Text = "FIT 1:1"
         mnuFIT1_1.Visible = False
         ' 
         ' mnuFIT2_3
         ' 
         mnuFIT2_3.Name = "mnuFIT2_3"
-        mnuFIT2_3.Size = New Size(268, LINE_MARGIN)
+        mnuFIT2_3.Size = New Size(268, 44)
         mnuFIT2_3.Text = "FIT 2:3"
         mnuFIT2_3.Visible = False
         ' 
@@ -900,7 +900,7 @@ Partial Class frmMain
         ' StealthToolStripMenuItem
         ' 
         StealthToolStripMenuItem.Name = "StealthToolStripMenuItem"
-        StealthToolStripMenuItem.Size = New Size(268, LINE_MARGIN)
+        StealthToolStripMenuItem.Size = New Size(268, 44)
         StealthToolStripMenuItem.Text = "! STEALTH !"
         StealthToolStripMenuItem.Visible = False
         ' 
@@ -925,7 +925,7 @@ Partial Class frmMain
         mnuAlwaysTop.ImageScaling = ToolStripItemImageScaling.None
         mnuAlwaysTop.Name = "mnuAlwaysTop"
         mnuAlwaysTop.ShortcutKeys = Keys.Control Or Keys.T
-        mnuAlwaysTop.Size = New Size(417, LINE_MARGIN)
+        mnuAlwaysTop.Size = New Size(417, 44)
         mnuAlwaysTop.Text = "Always On Top (&T)"
         ' 
         ' ToolStripMenuItem19
@@ -938,7 +938,7 @@ Partial Class frmMain
         mnuTrace.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuTrace.ImageScaling = ToolStripItemImageScaling.None
         mnuTrace.Name = "mnuTrace"
-        mnuTrace.Size = New Size(417, LINE_MARGIN)
+        mnuTrace.Size = New Size(417, 44)
         mnuTrace.Text = "Trace(&R)..."
         ' 
         ' ToolStripMenuItem20
@@ -952,7 +952,7 @@ Partial Class frmMain
         mnuImage.DropDownItems.AddRange(New ToolStripItem() {mnuImageLoad, mnuImagePaste, mnuImageClear})
         mnuImage.ImageScaling = ToolStripItemImageScaling.None
         mnuImage.Name = "mnuImage"
-        mnuImage.Size = New Size(417, LINE_MARGIN)
+        mnuImage.Size = New Size(417, 44)
         mnuImage.Text = "Background Image(&B)"
         ' 
         ' mnuImageLoad
@@ -960,7 +960,7 @@ Partial Class frmMain
         mnuImageLoad.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuImageLoad.ImageScaling = ToolStripItemImageScaling.None
         mnuImageLoad.Name = "mnuImageLoad"
-        mnuImageLoad.Size = New Size(230, LINE_MARGIN)
+        mnuImageLoad.Size = New Size(230, 44)
         mnuImageLoad.Text = "Load(L)"
         ' 
         ' mnuImagePaste
@@ -968,7 +968,7 @@ Partial Class frmMain
         mnuImagePaste.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuImagePaste.ImageScaling = ToolStripItemImageScaling.None
         mnuImagePaste.Name = "mnuImagePaste"
-        mnuImagePaste.Size = New Size(230, LINE_MARGIN)
+        mnuImagePaste.Size = New Size(230, 44)
         mnuImagePaste.Text = "Paste(P)"
         ' 
         ' mnuImageClear
@@ -976,7 +976,7 @@ Partial Class frmMain
         mnuImageClear.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuImageClear.ImageScaling = ToolStripItemImageScaling.None
         mnuImageClear.Name = "mnuImageClear"
-        mnuImageClear.Size = New Size(230, LINE_MARGIN)
+        mnuImageClear.Size = New Size(230, 44)
         mnuImageClear.Text = "Clear(C)"
         ' 
         ' ToolStripMenuItem21
@@ -989,7 +989,7 @@ Partial Class frmMain
         mnuJageGap.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuJageGap.ImageScaling = ToolStripItemImageScaling.None
         mnuJageGap.Name = "mnuJageGap"
-        mnuJageGap.Size = New Size(417, LINE_MARGIN)
+        mnuJageGap.Size = New Size(417, 44)
         mnuJageGap.Text = "Gap(&G)..."
         ' 
         ' ToolStripMenuItem4
@@ -1003,7 +1003,7 @@ Partial Class frmMain
         mnuZoomView.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuZoomView.ImageScaling = ToolStripItemImageScaling.None
         mnuZoomView.Name = "mnuZoomView"
-        mnuZoomView.Size = New Size(417, LINE_MARGIN)
+        mnuZoomView.Size = New Size(417, 44)
         mnuZoomView.Text = "Zoom View(&Z)"
         ' 
         ' ToolStripMenuItem6
@@ -1016,7 +1016,7 @@ Partial Class frmMain
         mnuCCB.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuCCB.ImageScaling = ToolStripItemImageScaling.None
         mnuCCB.Name = "mnuCCB"
-        mnuCCB.Size = New Size(417, LINE_MARGIN)
+        mnuCCB.Size = New Size(417, 44)
         mnuCCB.Text = "Cursor Calibration(&C)"
         mnuCCB.TextAlign = ContentAlignment.MiddleRight
         ' 
@@ -1030,7 +1030,7 @@ Partial Class frmMain
         mnuCmdFile.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuCmdFile.ImageScaling = ToolStripItemImageScaling.None
         mnuCmdFile.Name = "mnuCmdFile"
-        mnuCmdFile.Size = New Size(417, LINE_MARGIN)
+        mnuCmdFile.Size = New Size(417, 44)
         mnuCmdFile.Text = "Command Text"
         ' 
         ' mnuMDebug
@@ -1043,99 +1043,99 @@ Partial Class frmMain
         ' AToolStripMenuItem
         ' 
         AToolStripMenuItem.Name = "AToolStripMenuItem"
-        AToolStripMenuItem.Size = New Size(303, LINE_MARGIN)
+        AToolStripMenuItem.Size = New Size(303, 44)
         AToolStripMenuItem.Text = "A"
         ' 
         ' FIT1ToolStripMenuItem
         ' 
         FIT1ToolStripMenuItem.Name = "FIT1ToolStripMenuItem"
-        FIT1ToolStripMenuItem.Size = New Size(303, LINE_MARGIN)
+        FIT1ToolStripMenuItem.Size = New Size(303, 44)
         FIT1ToolStripMenuItem.Text = "WinPos"
         FIT1ToolStripMenuItem.Visible = False
         ' 
         ' AddToolStripMenuItem
         ' 
         AddToolStripMenuItem.Name = "AddToolStripMenuItem"
-        AddToolStripMenuItem.Size = New Size(303, LINE_MARGIN)
+        AddToolStripMenuItem.Size = New Size(303, 44)
         AddToolStripMenuItem.Text = "Manual"
         ' 
         ' InzDrawToolStripMenuItem
         ' 
         InzDrawToolStripMenuItem.Name = "InzDrawToolStripMenuItem"
-        InzDrawToolStripMenuItem.Size = New Size(303, LINE_MARGIN)
+        InzDrawToolStripMenuItem.Size = New Size(303, 44)
         InzDrawToolStripMenuItem.Text = "InzDraw"
         ' 
         ' LoopToolStripMenuItem
         ' 
         LoopToolStripMenuItem.Name = "LoopToolStripMenuItem"
-        LoopToolStripMenuItem.Size = New Size(303, LINE_MARGIN)
+        LoopToolStripMenuItem.Size = New Size(303, 44)
         LoopToolStripMenuItem.Text = "Loop"
         ' 
         ' EditToolStripMenuItem
         ' 
         EditToolStripMenuItem.Name = "EditToolStripMenuItem"
-        EditToolStripMenuItem.Size = New Size(303, LINE_MARGIN)
+        EditToolStripMenuItem.Size = New Size(303, 44)
         EditToolStripMenuItem.Text = "Edit"
         ' 
         ' ColorTestToolStripMenuItem
         ' 
         ColorTestToolStripMenuItem.Name = "ColorTestToolStripMenuItem"
-        ColorTestToolStripMenuItem.Size = New Size(303, LINE_MARGIN)
+        ColorTestToolStripMenuItem.Size = New Size(303, 44)
         ColorTestToolStripMenuItem.Text = "ColorTest"
         ' 
         ' ProcessListToolStripMenuItem
         ' 
         ProcessListToolStripMenuItem.Name = "ProcessListToolStripMenuItem"
-        ProcessListToolStripMenuItem.Size = New Size(303, LINE_MARGIN)
+        ProcessListToolStripMenuItem.Size = New Size(303, 44)
         ProcessListToolStripMenuItem.Text = "ProcessList"
         ' 
         ' PosSizeToolStripMenuItem
         ' 
         PosSizeToolStripMenuItem.Name = "PosSizeToolStripMenuItem"
-        PosSizeToolStripMenuItem.Size = New Size(303, LINE_MARGIN)
+        PosSizeToolStripMenuItem.Size = New Size(303, 44)
         PosSizeToolStripMenuItem.Text = "PosSize"
         ' 
         ' MoveWindowToolStripMenuItem
         ' 
         MoveWindowToolStripMenuItem.Name = "MoveWindowToolStripMenuItem"
-        MoveWindowToolStripMenuItem.Size = New Size(303, LINE_MARGIN)
+        MoveWindowToolStripMenuItem.Size = New Size(303, 44)
         MoveWindowToolStripMenuItem.Text = "MoveWindow"
         ' 
         ' ModeChangeToolStripMenuItem
         ' 
         ModeChangeToolStripMenuItem.DropDownItems.AddRange(New ToolStripItem() {NormalToolStripMenuItem, ExtendedToolStripMenuItem})
         ModeChangeToolStripMenuItem.Name = "ModeChangeToolStripMenuItem"
-        ModeChangeToolStripMenuItem.Size = New Size(303, LINE_MARGIN)
+        ModeChangeToolStripMenuItem.Size = New Size(303, 44)
         ModeChangeToolStripMenuItem.Text = "Mode Change"
         ' 
         ' NormalToolStripMenuItem
         ' 
         NormalToolStripMenuItem.Name = "NormalToolStripMenuItem"
-        NormalToolStripMenuItem.Size = New Size(246, LINE_MARGIN)
+        NormalToolStripMenuItem.Size = New Size(246, 44)
         NormalToolStripMenuItem.Text = "Normal"
         ' 
         ' ExtendedToolStripMenuItem
         ' 
         ExtendedToolStripMenuItem.Name = "ExtendedToolStripMenuItem"
-        ExtendedToolStripMenuItem.Size = New Size(246, LINE_MARGIN)
+        ExtendedToolStripMenuItem.Size = New Size(246, 44)
         ExtendedToolStripMenuItem.Text = "Extended"
         ' 
         ' GetWinToolStripMenuItem
         ' 
         GetWinToolStripMenuItem.Name = "GetWinToolStripMenuItem"
-        GetWinToolStripMenuItem.Size = New Size(303, LINE_MARGIN)
+        GetWinToolStripMenuItem.Size = New Size(303, 44)
         GetWinToolStripMenuItem.Text = "GetWinParam"
         ' 
         ' PRGRESSTESTToolStripMenuItem
         ' 
         PRGRESSTESTToolStripMenuItem.Name = "PRGRESSTESTToolStripMenuItem"
-        PRGRESSTESTToolStripMenuItem.Size = New Size(303, LINE_MARGIN)
+        PRGRESSTESTToolStripMenuItem.Size = New Size(303, 44)
         PRGRESSTESTToolStripMenuItem.Text = "PRGRESS_TEST"
         ' 
         ' TBBSizeToolStripMenuItem
         ' 
         TBBSizeToolStripMenuItem.Name = "TBBSizeToolStripMenuItem"
-        TBBSizeToolStripMenuItem.Size = New Size(303, LINE_MARGIN)
+        TBBSizeToolStripMenuItem.Size = New Size(303, 44)
         TBBSizeToolStripMenuItem.Text = "TBB Size"
         ' 
         ' mnuFHelp
@@ -1152,7 +1152,7 @@ Partial Class frmMain
         mnuRegister.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuRegister.ImageScaling = ToolStripItemImageScaling.None
         mnuRegister.Name = "mnuRegister"
-        mnuRegister.Size = New Size(311, LINE_MARGIN)
+        mnuRegister.Size = New Size(311, 44)
         mnuRegister.Text = "Register(&R)..."
         ' 
         ' ToolStripMenuItem22
@@ -1165,7 +1165,7 @@ Partial Class frmMain
         mnuVersion.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuVersion.ImageScaling = ToolStripItemImageScaling.None
         mnuVersion.Name = "mnuVersion"
-        mnuVersion.Size = New Size(311, LINE_MARGIN)
+        mnuVersion.Size = New Size(311, 44)
         mnuVersion.Text = "Version(&V)..."
         ' 
         ' ToolStripMenuItem23
@@ -1178,7 +1178,7 @@ Partial Class frmMain
         AspectToolStripMenuItem.DisplayStyle = ToolStripItemDisplayStyle.Text
         AspectToolStripMenuItem.ImageScaling = ToolStripItemImageScaling.None
         AspectToolStripMenuItem.Name = "AspectToolStripMenuItem"
-        AspectToolStripMenuItem.Size = New Size(311, LINE_MARGIN)
+        AspectToolStripMenuItem.Size = New Size(311, 44)
         AspectToolStripMenuItem.Text = "Aspect"
         AspectToolStripMenuItem.Visible = False
         ' 
@@ -1187,7 +1187,7 @@ Partial Class frmMain
         mnuHomepage.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuHomepage.ImageScaling = ToolStripItemImageScaling.None
         mnuHomepage.Name = "mnuHomepage"
-        mnuHomepage.Size = New Size(311, LINE_MARGIN)
+        mnuHomepage.Size = New Size(311, 44)
         mnuHomepage.Text = "Homepage(&H)..."
         mnuHomepage.Visible = False
         ' 
@@ -1202,7 +1202,7 @@ Partial Class frmMain
         mnuDemo.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuDemo.ImageScaling = ToolStripItemImageScaling.None
         mnuDemo.Name = "mnuDemo"
-        mnuDemo.Size = New Size(311, LINE_MARGIN)
+        mnuDemo.Size = New Size(311, 44)
         mnuDemo.Text = "Demo"
         mnuDemo.Visible = False
         ' 
@@ -1211,7 +1211,7 @@ Partial Class frmMain
         mnuDebug.DisplayStyle = ToolStripItemDisplayStyle.Text
         mnuDebug.ImageScaling = ToolStripItemImageScaling.None
         mnuDebug.Name = "mnuDebug"
-        mnuDebug.Size = New Size(311, LINE_MARGIN)
+        mnuDebug.Size = New Size(311, 44)
         mnuDebug.Text = "Debug(D)"
         ' 
         ' timAutoFit
@@ -1244,7 +1244,7 @@ Partial Class frmMain
         F.ImageScalingSize = New Size(32, 32)
         F.Items.AddRange(New ToolStripItem() {tbbExt, ToolStripSeparator2, tbbClr, ToolStripSeparator3, tbbUndo, ToolStripSeparator8, tbbHorizontal, tbbVertical, tbbAngle, tbbRectangle, tbbCircle, tbbPP, tbbCross, ToolStripSeparator7, tbbW, ToolStripSeparator1, tbbColorBlack, tbbColorRed, tbbColorGreen, tbbColorBlue, tbbColorWhite, ToolStripSeparator5, tbbSolid, tbbDash, tbbDot, ToolStripSeparator6, tbbW1, tbbW2, tbbW3, tbbW4, tbbW5, tbbW8, tbbW10})
         F.LayoutStyle = ToolStripLayoutStyle.HorizontalStackWithOverflow
-        F.Location = New Point(0, LINE_CENTECROSS)
+        F.Location = New Point(0, 40)
         F.Name = "F"
         F.Size = New Size(1393, 48)
         F.TabIndex = 2
@@ -1256,7 +1256,7 @@ Partial Class frmMain
         tbbExt.Image = CType(resources.GetObject("tbbExt.Image"), Image)
         tbbExt.ImageTransparentColor = Color.Magenta
         tbbExt.Name = "tbbExt"
-        tbbExt.Size = New Size(46, LINE_EDGE)
+        tbbExt.Size = New Size(46, 42)
         tbbExt.Text = "Ext"
         tbbExt.ToolTipText = "Extended"
         ' 
@@ -1271,7 +1271,7 @@ Partial Class frmMain
         tbbClr.Image = CType(resources.GetObject("tbbClr.Image"), Image)
         tbbClr.ImageTransparentColor = Color.Magenta
         tbbClr.Name = "tbbClr"
-        tbbClr.Size = New Size(46, LINE_EDGE)
+        tbbClr.Size = New Size(46, 42)
         tbbClr.Text = "Clear"
         ' 
         ' ToolStripSeparator3
@@ -1285,7 +1285,7 @@ Partial Class frmMain
         tbbUndo.Image = CType(resources.GetObject("tbbUndo.Image"), Image)
         tbbUndo.ImageTransparentColor = Color.Magenta
         tbbUndo.Name = "tbbUndo"
-        tbbUndo.Size = New Size(46, LINE_EDGE)
+        tbbUndo.Size = New Size(46, 42)
         tbbUndo.Text = "Undo"
         ' 
         ' ToolStripSeparator8
@@ -1299,7 +1299,7 @@ Partial Class frmMain
         tbbHorizontal.Image = CType(resources.GetObject("tbbHorizontal.Image"), Image)
         tbbHorizontal.ImageTransparentColor = Color.Magenta
         tbbHorizontal.Name = "tbbHorizontal"
-        tbbHorizontal.Size = New Size(46, LINE_EDGE)
+        tbbHorizontal.Size = New Size(46, 42)
         tbbHorizontal.Text = "横"
         tbbHorizontal.ToolTipText = "Horizontal"
         ' 
@@ -1309,7 +1309,7 @@ Partial Class frmMain
         tbbVertical.Image = CType(resources.GetObject("tbbVertical.Image"), Image)
         tbbVertical.ImageTransparentColor = Color.Magenta
         tbbVertical.Name = "tbbVertical"
-        tbbVertical.Size = New Size(46, LINE_EDGE)
+        tbbVertical.Size = New Size(46, 42)
         tbbVertical.Text = "Vertical"
         ' 
         ' tbbAngle
@@ -1318,7 +1318,7 @@ Partial Class frmMain
         tbbAngle.Image = CType(resources.GetObject("tbbAngle.Image"), Image)
         tbbAngle.ImageTransparentColor = Color.Magenta
         tbbAngle.Name = "tbbAngle"
-        tbbAngle.Size = New Size(46, LINE_EDGE)
+        tbbAngle.Size = New Size(46, 42)
         tbbAngle.Text = "斜"
         tbbAngle.ToolTipText = "Angle"
         ' 
@@ -1328,7 +1328,7 @@ Partial Class frmMain
         tbbRectangle.Image = CType(resources.GetObject("tbbRectangle.Image"), Image)
         tbbRectangle.ImageTransparentColor = Color.Magenta
         tbbRectangle.Name = "tbbRectangle"
-        tbbRectangle.Size = New Size(46, LINE_EDGE)
+        tbbRectangle.Size = New Size(46, 42)
         tbbRectangle.Text = "Rectangle"
         ' 
         ' tbbCircle
@@ -1337,7 +1337,7 @@ Partial Class frmMain
         tbbCircle.Image = CType(resources.GetObject("tbbCircle.Image"), Image)
         tbbCircle.ImageTransparentColor = Color.Magenta
         tbbCircle.Name = "tbbCircle"
-        tbbCircle.Size = New Size(46, LINE_EDGE)
+        tbbCircle.Size = New Size(46, 42)
         tbbCircle.Text = "Circle"
         tbbCircle.ToolTipText = "Circle"
         ' 
@@ -1347,7 +1347,7 @@ Partial Class frmMain
         tbbPP.Image = CType(resources.GetObject("tbbPP.Image"), Image)
         tbbPP.ImageTransparentColor = Color.Magenta
         tbbPP.Name = "tbbPP"
-        tbbPP.Size = New Size(46, LINE_EDGE)
+        tbbPP.Size = New Size(46, 42)
         tbbPP.Text = "P-P"
         tbbPP.ToolTipText = "Point to Point"
         ' 
@@ -1357,7 +1357,7 @@ Partial Class frmMain
         tbbCross.Image = CType(resources.GetObject("tbbCross.Image"), Image)
         tbbCross.ImageTransparentColor = Color.Magenta
         tbbCross.Name = "tbbCross"
-        tbbCross.Size = New Size(46, LINE_EDGE)
+        tbbCross.Size = New Size(46, 42)
         tbbCross.Text = "Cross"
         ' 
         ' ToolStripSeparator7
@@ -1372,7 +1372,7 @@ Partial Class frmMain
         tbbW.Image = CType(resources.GetObject("tbbW.Image"), Image)
         tbbW.ImageTransparentColor = Color.Magenta
         tbbW.Name = "tbbW"
-        tbbW.Size = New Size(46, LINE_EDGE)
+        tbbW.Size = New Size(46, 42)
         tbbW.Text = "W"
         tbbW.ToolTipText = "W-Line"
         tbbW.Visible = False
@@ -1388,7 +1388,7 @@ Partial Class frmMain
         tbbColorBlack.Image = CType(resources.GetObject("tbbColorBlack.Image"), Image)
         tbbColorBlack.ImageTransparentColor = Color.Magenta
         tbbColorBlack.Name = "tbbColorBlack"
-        tbbColorBlack.Size = New Size(46, LINE_EDGE)
+        tbbColorBlack.Size = New Size(46, 42)
         tbbColorBlack.Text = "Black"
         ' 
         ' tbbColorRed
@@ -1397,7 +1397,7 @@ Partial Class frmMain
         tbbColorRed.Image = CType(resources.GetObject("tbbColorRed.Image"), Image)
         tbbColorRed.ImageTransparentColor = Color.Magenta
         tbbColorRed.Name = "tbbColorRed"
-        tbbColorRed.Size = New Size(46, LINE_EDGE)
+        tbbColorRed.Size = New Size(46, 42)
         tbbColorRed.Text = "Red"
         ' 
         ' tbbColorGreen
@@ -1406,7 +1406,7 @@ Partial Class frmMain
         tbbColorGreen.Image = CType(resources.GetObject("tbbColorGreen.Image"), Image)
         tbbColorGreen.ImageTransparentColor = Color.Magenta
         tbbColorGreen.Name = "tbbColorGreen"
-        tbbColorGreen.Size = New Size(46, LINE_EDGE)
+        tbbColorGreen.Size = New Size(46, 42)
         tbbColorGreen.Text = "Green"
         ' 
         ' tbbColorBlue
@@ -1415,7 +1415,7 @@ Partial Class frmMain
         tbbColorBlue.Image = CType(resources.GetObject("tbbColorBlue.Image"), Image)
         tbbColorBlue.ImageTransparentColor = Color.Magenta
         tbbColorBlue.Name = "tbbColorBlue"
-        tbbColorBlue.Size = New Size(46, LINE_EDGE)
+        tbbColorBlue.Size = New Size(46, 42)
         tbbColorBlue.Text = "Blue"
         ' 
         ' tbbColorWhite
@@ -1424,7 +1424,7 @@ Partial Class frmMain
         tbbColorWhite.Image = CType(resources.GetObject("tbbColorWhite.Image"), Image)
         tbbColorWhite.ImageTransparentColor = Color.Magenta
         tbbColorWhite.Name = "tbbColorWhite"
-        tbbColorWhite.Size = New Size(46, LINE_EDGE)
+        tbbColorWhite.Size = New Size(46, 42)
         tbbColorWhite.Text = "White"
         ' 
         ' ToolStripSeparator5
@@ -1438,7 +1438,7 @@ Partial Class frmMain
         tbbSolid.Image = CType(resources.GetObject("tbbSolid.Image"), Image)
         tbbSolid.ImageTransparentColor = Color.Magenta
         tbbSolid.Name = "tbbSolid"
-        tbbSolid.Size = New Size(46, LINE_EDGE)
+        tbbSolid.Size = New Size(46, 42)
         tbbSolid.Text = "Solid"
         ' 
         ' tbbDash
@@ -1447,7 +1447,7 @@ Partial Class frmMain
         tbbDash.Image = CType(resources.GetObject("tbbDash.Image"), Image)
         tbbDash.ImageTransparentColor = Color.Magenta
         tbbDash.Name = "tbbDash"
-        tbbDash.Size = New Size(46, LINE_EDGE)
+        tbbDash.Size = New Size(46, 42)
         tbbDash.Text = "Dash"
         ' 
         ' tbbDot
@@ -1456,7 +1456,7 @@ Partial Class frmMain
         tbbDot.Image = CType(resources.GetObject("tbbDot.Image"), Image)
         tbbDot.ImageTransparentColor = Color.Magenta
         tbbDot.Name = "tbbDot"
-        tbbDot.Size = New Size(46, LINE_EDGE)
+        tbbDot.Size = New Size(46, 42)
         tbbDot.Text = "Dash"
         ' 
         ' ToolStripSeparator6
@@ -1470,7 +1470,7 @@ Partial Class frmMain
         tbbW1.Image = CType(resources.GetObject("tbbW1.Image"), Image)
         tbbW1.ImageTransparentColor = Color.Magenta
         tbbW1.Name = "tbbW1"
-        tbbW1.Size = New Size(46, LINE_EDGE)
+        tbbW1.Size = New Size(46, 42)
         tbbW1.Text = "1"
         ' 
         ' tbbW2
@@ -1479,7 +1479,7 @@ Partial Class frmMain
         tbbW2.Image = CType(resources.GetObject("tbbW2.Image"), Image)
         tbbW2.ImageTransparentColor = Color.Magenta
         tbbW2.Name = "tbbW2"
-        tbbW2.Size = New Size(46, LINE_EDGE)
+        tbbW2.Size = New Size(46, 42)
         tbbW2.Text = "2"
         tbbW2.ToolTipText = "2"
         ' 
@@ -1489,7 +1489,7 @@ Partial Class frmMain
         tbbW3.Image = CType(resources.GetObject("tbbW3.Image"), Image)
         tbbW3.ImageTransparentColor = Color.Magenta
         tbbW3.Name = "tbbW3"
-        tbbW3.Size = New Size(46, LINE_EDGE)
+        tbbW3.Size = New Size(46, 42)
         tbbW3.Text = "3"
         ' 
         ' tbbW4
@@ -1498,7 +1498,7 @@ Partial Class frmMain
         tbbW4.Image = CType(resources.GetObject("tbbW4.Image"), Image)
         tbbW4.ImageTransparentColor = Color.Magenta
         tbbW4.Name = "tbbW4"
-        tbbW4.Size = New Size(46, LINE_EDGE)
+        tbbW4.Size = New Size(46, 42)
         tbbW4.Text = "4"
         ' 
         ' tbbW5
@@ -1507,7 +1507,7 @@ Partial Class frmMain
         tbbW5.Image = CType(resources.GetObject("tbbW5.Image"), Image)
         tbbW5.ImageTransparentColor = Color.Magenta
         tbbW5.Name = "tbbW5"
-        tbbW5.Size = New Size(46, LINE_EDGE)
+        tbbW5.Size = New Size(46, 42)
         tbbW5.Text = "5"
         ' 
         ' tbbW8
@@ -1516,7 +1516,7 @@ Partial Class frmMain
         tbbW8.Image = CType(resources.GetObject("tbbW8.Image"), Image)
         tbbW8.ImageTransparentColor = Color.Magenta
         tbbW8.Name = "tbbW8"
-        tbbW8.Size = New Size(46, LINE_EDGE)
+        tbbW8.Size = New Size(46, 42)
         tbbW8.Text = "8"
         ' 
         ' tbbW10
@@ -1525,7 +1525,7 @@ Partial Class frmMain
         tbbW10.Image = CType(resources.GetObject("tbbW10.Image"), Image)
         tbbW10.ImageTransparentColor = Color.Magenta
         tbbW10.Name = "tbbW10"
-        tbbW10.Size = New Size(46, LINE_EDGE)
+        tbbW10.Size = New Size(46, 42)
         tbbW10.Text = "10"
         ' 
         ' stsMain

@@ -38,7 +38,7 @@ Partial Public Class frmMain
     ''' Not ReadOnly because AdjustLicense may lower it. These defaults are idx numbers from
     ''' MENU_TABLE_MAIN: 10 Horizontal, 18 Solid, 23 Red, 35 W3.
     ''' </summary>
-    Public DEFAULT_LINE As Integer = 10 '-- Horizontal
+    Public DEFAULT_LINE As Integer = LINE_H '-- Horizontal
     Public DEFAULT_TYPE As Integer = 18 '-- Solid
     Public DEFAULT_COLOR As Integer = 23 '-- Red
     Public DEFAULT_WIDTH As Integer = 35 '-- Width 3
@@ -57,26 +57,26 @@ Partial Public Class frmMain
     ''' LINE_ constant equal to 10 or 16, throws ArgumentException when the form is constructed.
     ''' </summary>
     Public Property DrawMode As New Dictionary(Of Integer, String) From {
-        {10, "Horizontal"},
+        {LINE_H, "Horizontal"},
         {LINE_V, "Vertical"},
         {LINE_A, "Angle"},
         {LINE_R, "Rectangle"},
         {LINE_M, "Circle"},
         {LINE_P, "Point-Point"},
-        {16, "Cross"},
+        {LINE_C, "Cross"},
         {LINE_MESH, "Mesh"},
         {LINE_MARGIN, "Margin"},
         {LINE_EDGE, "Edge"},
         {LINE_CENTECROSS, "CenterCross"}}
 
     Public Property DrawModeR As New Dictionary(Of String, Integer) From {
-        {"Horizontal", 10},
+        {"Horizontal", LINE_H},
         {"Vertical", LINE_V},
         {"Angle", LINE_A},
         {"Rectangle", LINE_R},
         {"Circle", LINE_M},
         {"Point-Point", LINE_P},
-        {"Cross", 16},
+        {"Cross", LINE_C},
         {"Mesh", LINE_MESH},
         {"Margin", LINE_MARGIN},
         {"Edge", LINE_EDGE},
@@ -87,13 +87,13 @@ Partial Public Class frmMain
     ''' uses.
     ''' </summary>
     Public Property PenStyle As New Dictionary(Of Integer, String) From {
-        {0, "Solid"},
-        {1, "Dash"},
-        {2, "Dot"}}
+        {LINE_STYLE_SOLID, "Solid"},
+        {LINE_STYLE_DASH, "Dash"},
+        {LINE_STYLE_DOT, "Dot"}}
     Public Property PenStyleR As New Dictionary(Of String, Integer) From {
-        {"Solid", 0},
-        {"Dash", 1},
-        {"Dot", 2}}
+        {"Solid", LINE_STYLE_SOLID},
+        {"Dash", LINE_STYLE_DASH},
+        {"Dot", LINE_STYLE_DOT}}
 
     Public Property DrawColor As Dictionary(Of Integer, Color) = CreateDrawColorTable()
     ''' <summary>
@@ -329,13 +329,13 @@ Partial Public Class frmMain
         cursorCalibrationOffsetY = 0
         flgRuntimeInitialized = False
         flgAutoRepaint = True
-        flgTransMode = 0
-        guideMode = 0
+        flgTransMode = TRANS_MODE_TRANSLUCENT
+        guideMode = GUIDE_MODE_NORMAL
         flgExtendedOpacity = False
         ProgressHub.PROGRESS_INZ(stsProgressBar, stsProgressInfo, Nothing, Nothing)
     End Sub
 
-    Private Sub ExitToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles mnuExit.Click
+    Private Sub mnuExit_Click(sender As Object, e As EventArgs) Handles mnuExit.Click
         ' Exit happens only when the current license allows this menu entry.
         If MenuTable.AllowMenu(MENU_TABLE_MAIN, sender, LICENSE_MODE) Then
             ' Closing the main window ends the program (FormClosing). Application.Exit would reach
@@ -359,7 +359,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub TranspearentToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles mnuTrans010.Click, mnuTrans020.Click, mnuTrans030.Click, mnuTrans040.Click, mnuTrans050.Click, mnuTrans060.Click, mnuTrans070.Click, mnuTrans080.Click, mnuTrans090.Click, mnuTrans100.Click
+    Private Sub TransparentMenuItem_Click(sender As Object, e As EventArgs) Handles mnuTrans010.Click, mnuTrans020.Click, mnuTrans030.Click, mnuTrans040.Click, mnuTrans050.Click, mnuTrans060.Click, mnuTrans070.Click, mnuTrans080.Click, mnuTrans090.Click, mnuTrans100.Click
         ' Permission is checked on the parent mnuOpacity rather than on the clicked item, so one
         ' rule covers every step.
         If MenuTable.AllowMenu(MENU_TABLE_MAIN, mnuOpacity, LICENSE_MODE) Then
@@ -383,12 +383,12 @@ Partial Public Class frmMain
     Public Sub stsUpdatePos(Msg As String, Optional pos As Integer = 0)
         Dim upPoint = pos
         Dim usingP2 = ppc AndAlso IsTwoPointDrawMode(GetDrawMode())
-        If upPoint = 0 Then
-            upPoint = If(usingP2, 2, 1)
+        If upPoint = STS_POS_AUTO Then
+            upPoint = If(usingP2, STS_POS_P2, STS_POS_P1)
         End If
         ' The second field is shown only while two points are in use.
         stsP2.Visible = usingP2
-        If upPoint = 2 Then
+        If upPoint = STS_POS_P2 Then
             ' Outside two-point mode a request for position 2 only clears that field.
             If usingP2 Then
                 stsUpdateP2(Msg)
@@ -414,15 +414,12 @@ Partial Public Class frmMain
 
     Private Function XSP() As Integer
         '-- General Window Boarder
-        Dim result As Integer = 0
-        Return result
+        Return 0
     End Function
 
     Private Function YSP() As Integer
         '-- General Frame ToolBar
-        Dim result As Integer = 0
-
-        Return result
+        Return 0
     End Function
     Private Sub UpdateBorderWidth()
         ' Half the gap between outer and client width, for example (816 - 800) / 2 = 8. CInt
@@ -475,7 +472,7 @@ Partial Public Class frmMain
     Private Sub DelGlobalHotKey(hid As Integer)
         ' The unregister result is ignored, and the log line is written either way.
         UnregisterHotKey(Handle, hid)
-        CM.DebOut("[INF][HKY]Regist Free", 1UI)
+        CM.DebOut("[INF][HKY]Regist Free", D_INF)
     End Sub
 
 #End Region
@@ -515,8 +512,7 @@ Partial Public Class frmMain
     End Function
 
     Public Function GetKeyFileDir() As String
-        Dim baseDir = Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location)
         ' The keys folder sits next to the executing assembly, not in the app data folder.
-        Return baseDir & "\keys"
+        Return Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location) & "\keys"
     End Function
 End Class

@@ -1,12 +1,5 @@
 Option Explicit On
 Imports System.ComponentModel
-Imports System.Runtime.InteropServices.ComTypes
-Imports System.Xml.Serialization
-Imports Newtonsoft.Json
-Imports System.Security.Cryptography.X509Certificates
-Imports System.Xml.Linq
-Imports System.Net.Mail
-Imports System.Drawing.Printing
 
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
@@ -539,7 +532,7 @@ Partial Public Class frmMain
 
     Private Sub PreviewOverlayDraw(ByVal pos As Point)
         Dim lineMode As Integer
-        Dim rad As Single
+        Dim deg As Single
         Dim w As Integer
         Dim h As Integer
         Dim psA As PointF
@@ -593,14 +586,14 @@ Partial Public Class frmMain
                             Else
                                 ' The angle is negated before the edge search here too, so the
                                 ' preview matches what DrawLinePBX draws for LINE_A.
-                                rad = CalcAngleDeg(p1.X, p1.Y, pos.X, pos.Y, False)
+                                deg = CalcAngleDeg(p1.X, p1.Y, pos.X, pos.Y, False)
                                 Select Case Me.AdjustALINE(p1.X, p1.Y, pos.X, pos.Y)
                                     Case LINE_V
                                         g.DrawLine(prePen, pos.X, 0, pos.X, h)
                                     Case LINE_H
                                         g.DrawLine(prePen, 0, pos.Y, w, pos.Y)
                                     Case LINE_A
-                                        If GetAngleLineEdgePoints(pos.X, pos.Y, rad * -1, w, h, psA, peA) Then
+                                        If GetAngleLineEdgePoints(pos.X, pos.Y, deg * -1, w, h, psA, peA) Then
                                             g.DrawLine(prePen, psA, peA)
                                         End If
                                 End Select
@@ -948,7 +941,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub AspectRect(ByVal wRaito As Integer, ByVal hRaito As Integer)
+    Private Sub AspectRect(ByVal wRatio As Integer, ByVal hRatio As Integer)
         Dim st As New Point
         st.X = CInt(pbx.Width / 2)
         st.Y = CInt(pbx.Height / 2)
@@ -996,7 +989,7 @@ Partial Public Class frmMain
             'プロット中なら中断
             ppc = False
             PreviewOverlayHide()
-            stsUpdatePos("", 2)
+            stsUpdatePos("", STS_POS_P2)
             stsUpdateDraw("")
         End If
 
@@ -1039,9 +1032,7 @@ Partial Public Class frmMain
             mnuCircle.Click
 
         If Not MenuTable.AllowMenu(MENU_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then Exit Sub
-        Dim menu As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
-
-        Call ModeChange(menu)
+        Call ModeChange(CType(sender, ToolStripMenuItem))
 
     End Sub
     Private Sub mneuColorAllOff()

@@ -1,16 +1,14 @@
 Option Explicit On
 Imports System.Drawing.Drawing2D
-Imports TGL.Options
 Imports TGL.common_declare
-Imports TGL.CAP
 Imports TGL.CM
 Imports TGL.OptionCore
 
 Partial Public Class frmMain
     Inherits Form
 
-    Public Function LoadINI_Option(ByVal iniFMame As String) As UInteger
-        Dim ini As New iniFile(iniFMame)
+    Public Function LoadINI_Option(ByVal iniFName As String) As UInteger
+        Dim ini As New iniFile(iniFName)
         Dim secName As String = "SETTING"
         opt.mouseRight = ini.ReadValueInt(secName, "Mouse_Right", 0)
         opt.mouseCenter = ini.ReadValueInt(secName, "Mouse_Center", 0)
@@ -36,8 +34,8 @@ Partial Public Class frmMain
         Return 0
     End Function
 
-    Private Function LoadINI_Setting(ByVal iniFMame As String) As UInteger
-        Dim ini As New iniFile(iniFMame)
+    Private Function LoadINI_Setting(ByVal iniFName As String) As UInteger
+        Dim ini As New iniFile(iniFName)
         Dim secName As String
         Dim pos As T_POSSIZE
         Dim trans As Integer
@@ -69,20 +67,20 @@ Partial Public Class frmMain
 
         ' centercross and edge are stored as booleans and become 1 or 0, while margin is read as a
         ' plain integer.
-        inzPrm(0).flg = If(ini.ReadValueBool(secName, "centercross", False), 1, 0)
-        inzPrm(0).width = ini.ReadValueInt(secName, "centercross_width", 1)
-        inzPrm(0).style = ini.ReadValueInt(secName, "centercross_style", 0)
-        inzPrm(0).col = ini.ReadValueInt(secName, "centercross_color", 0)
+        inzPrm(INZ_IDX_CENTERCROSS).flg = If(ini.ReadValueBool(secName, "centercross", False), 1, 0)
+        inzPrm(INZ_IDX_CENTERCROSS).width = ini.ReadValueInt(secName, "centercross_width", 1)
+        inzPrm(INZ_IDX_CENTERCROSS).style = ini.ReadValueInt(secName, "centercross_style", 0)
+        inzPrm(INZ_IDX_CENTERCROSS).col = ini.ReadValueInt(secName, "centercross_color", 0)
 
-        inzPrm(1).flg = If(ini.ReadValueBool(secName, "edge", False), 1, 0)
-        inzPrm(1).width = ini.ReadValueInt(secName, "edge_width", 1)
-        inzPrm(1).style = ini.ReadValueInt(secName, "edge_style", 0)
-        inzPrm(1).col = ini.ReadValueInt(secName, "edge_color", 0)
+        inzPrm(INZ_IDX_EDGE).flg = If(ini.ReadValueBool(secName, "edge", False), 1, 0)
+        inzPrm(INZ_IDX_EDGE).width = ini.ReadValueInt(secName, "edge_width", 1)
+        inzPrm(INZ_IDX_EDGE).style = ini.ReadValueInt(secName, "edge_style", 0)
+        inzPrm(INZ_IDX_EDGE).col = ini.ReadValueInt(secName, "edge_color", 0)
 
-        inzPrm(2).flg = ini.ReadValueInt(secName, "margin", 0)
-        inzPrm(2).width = ini.ReadValueInt(secName, "margin_width", 1)
-        inzPrm(2).style = ini.ReadValueInt(secName, "margin_style", 0)
-        inzPrm(2).col = ini.ReadValueInt(secName, "margin_color", 0)
+        inzPrm(INZ_IDX_MARGIN).flg = ini.ReadValueInt(secName, "margin", 0)
+        inzPrm(INZ_IDX_MARGIN).width = ini.ReadValueInt(secName, "margin_width", 1)
+        inzPrm(INZ_IDX_MARGIN).style = ini.ReadValueInt(secName, "margin_style", 0)
+        inzPrm(INZ_IDX_MARGIN).col = ini.ReadValueInt(secName, "margin_color", 0)
 
         flgAutoRepaint = ini.ReadValueBool(secName, "auto_repaint", True)
 
@@ -118,7 +116,7 @@ Partial Public Class frmMain
                 DEFAULT_WIDTH = 33
         End Select
 
-        LoadINI_Option(iniFMame)
+        LoadINI_Option(iniFName)
 
         'AUTO FIT sec
         secName = "AUTOFIT"
@@ -143,8 +141,8 @@ Partial Public Class frmMain
 
         Return 0
     End Function
-    Public Function LoadINI_AutoFit(ByVal iniFMame As String) As UInteger
-        Dim ini As New iniFile(iniFMame)
+    Public Function LoadINI_AutoFit(ByVal iniFName As String) As UInteger
+        Dim ini As New iniFile(iniFName)
         Dim wkTitle As String = opt.aftTargetTitle
         Dim secName As String
         Dim title As String
@@ -286,8 +284,8 @@ Partial Public Class frmMain
         ApplyFit(fitNo)
     End Sub
 
-    Public Function LoadINI_Fit(ByVal iniFMame As String) As UInteger
-        Dim ini As New iniFile(iniFMame)
+    Public Function LoadINI_Fit(ByVal iniFName As String) As UInteger
+        Dim ini As New iniFile(iniFName)
         Dim secName As String
         Dim wkFit As T_FIT
         Dim nFit As Integer
@@ -316,8 +314,8 @@ Partial Public Class frmMain
         Return 0
     End Function
 
-    Private Function LoadINI_MESH(ByVal iniFMame As String) As UInteger
-        Dim ini As New iniFile(iniFMame)
+    Private Function LoadINI_MESH(ByVal iniFName As String) As UInteger
+        Dim ini As New iniFile(iniFName)
         Dim secName As String
 
         secName = "SETTING"
@@ -333,8 +331,8 @@ Partial Public Class frmMain
         Return 0
     End Function
 
-    Private Function LoadINI_GLOBALHOTKEY(ByVal iniFMame As String) As UInteger
-        Dim ini As New iniFile(iniFMame)
+    Private Function LoadINI_GLOBALHOTKEY(ByVal iniFName As String) As UInteger
+        Dim ini As New iniFile(iniFName)
         Dim secName As String
         Dim wrkkey As String
 
@@ -348,18 +346,18 @@ Partial Public Class frmMain
             ' Case is ignored, e.g. "f9" parses as Keys.F9. If parsing fails, key is left at the
             ' enum default.
             If [Enum].TryParse(Of Keys)(wrkkey, True, GlobalHotKey.key) Then
-                DebOut(String.Concat("[INF][HKY][", wrkkey, "]"), 1UI)
+                DebOut(String.Concat("[INF][HKY][", wrkkey, "]"), D_INF)
             Else
-                DebOut(String.Concat("[ERR][HKY]Invalid Key[", wrkkey, "]"), 128UI)
+                DebOut(String.Concat("[ERR][HKY]Invalid Key[", wrkkey, "]"), D_ERR)
             End If
         Else
-            DebOut(String.Concat("[INF][HKY]Not Found"), 1UI)
+            DebOut(String.Concat("[INF][HKY]Not Found"), D_INF)
         End If
-        Return SWP_NOACTIVATE
+        Return INI_ERR_GLOBALHOTKEY
     End Function
 
-    Private Function CheckINIVersion(ByVal iniFMame As String, chkVer As String) As Boolean
-        Dim ini As New iniFile(iniFMame)
+    Private Function CheckINIVersion(ByVal iniFName As String, chkVer As String) As Boolean
+        Dim ini As New iniFile(iniFName)
         Dim secName As String
         Dim iniVer As String
         Dim bRet As Boolean
@@ -378,22 +376,22 @@ Partial Public Class frmMain
         Return bRet
     End Function
 
-    Private Function LoadINI(ByVal iniFMame As String) As UInteger
+    Private Function LoadINI(ByVal iniFName As String) As UInteger
         Dim ret As UInteger = 0
 
         ' A missing file skips the version check. A mismatch only shows a message, and loading
         ' carries on.
-        If (IO.File.Exists(iniFMame) = True) Then
-            If (CheckINIVersion(iniFMame, DEF_INIVER) = False) Then
+        If (IO.File.Exists(iniFName) = True) Then
+            If (CheckINIVersion(iniFName, DEF_INIVER) = False) Then
                 ErrMsg("INI file version mismatch.", "")
             End If
         End If
 
-        ret += LoadINI_Setting(iniFMame)
-        ret += LoadINI_AutoFit(iniFMame)
-        ret += LoadINI_Fit(iniFMame)
-        ret += LoadINI_MESH(iniFMame)
-        ret += LoadINI_GLOBALHOTKEY(iniFMame)
+        ret += LoadINI_Setting(iniFName)
+        ret += LoadINI_AutoFit(iniFName)
+        ret += LoadINI_Fit(iniFName)
+        ret += LoadINI_MESH(iniFName)
+        ret += LoadINI_GLOBALHOTKEY(iniFName)
         Return ret
     End Function
     Private Sub MenuCheckSet(item As ToolStripMenuItem, chk As Boolean)
@@ -441,8 +439,8 @@ Partial Public Class frmMain
         Dim offY As Integer
 
         ' Missing keys give a zero offset.
-        offX = ini.ReadValueInt(CALIBRATION_SECTION, CALIBRATION_KEY_OFFSET_X, 0)
-        offY = ini.ReadValueInt(CALIBRATION_SECTION, CALIBRATION_KEY_OFFSET_Y, 0)
+        offX = ini.ReadValueInt(CALIBRATION_SECTION, CALIBRATION_KEY_OFFSET_X, CALIBRATION_DEFAULT_OFFSET_X)
+        offY = ini.ReadValueInt(CALIBRATION_SECTION, CALIBRATION_KEY_OFFSET_Y, CALIBRATION_DEFAULT_OFFSET_Y)
         SetCursorOffset(offX, offY)
         DebOut($"[CAL][LOD][X:{offset_X}][Y:{offset_Y}]", &H40000000UI)
     End Sub
@@ -551,9 +549,9 @@ Partial Public Class frmMain
 
         ' The crosshair is placed at (100, 100). CursorCalibrationComplete measures the click
         ' against this same point.
-        goLine(16, 100, 100, 0, 0, 0, LineGetColor(), calibrationWidth, LineGetDashStyle(), False, 1, False, False, False, True)
+        goLine(LINE_C, CALIBRATION_TARGET_X, CALIBRATION_TARGET_Y, 0, 0, 0, LineGetColor(), calibrationWidth, LineGetDashStyle(), False, 1, False, False, False, True)
         pbx.Focus()
-        DebOut($"[CAL][STA][X:{100}][Y:{100}]", &H40000000UI)
+        DebOut($"[CAL][STA][X:{CALIBRATION_TARGET_X}][Y:{CALIBRATION_TARGET_Y}]", &H40000000UI)
     End Sub
 
     Private Sub CursorCalibrationComplete(pos As Point)
@@ -562,8 +560,8 @@ Partial Public Class frmMain
 
         ' The crosshair was drawn at (100, 100) with the offset at zero, so the click error
         ' becomes the offset. For example, a click at (103, 98) gives an offset of (-3, 2).
-        userOffsetX = 100 - pos.X
-        userOffsetY = 100 - pos.Y
+        userOffsetX = CALIBRATION_TARGET_X - pos.X
+        userOffsetY = CALIBRATION_TARGET_Y - pos.Y
         SetCursorOffset(userOffsetX, userOffsetY)
 
         ' If saving fails, the offset drops to zero rather than back to the old value. Calibration
@@ -572,7 +570,7 @@ Partial Public Class frmMain
             SaveCursorCalibration()
         Catch ex As Exception
             SetCursorOffset(0, 0)
-            DebOut(ex.ToString, 128UI)
+            DebOut(ex.ToString, D_ERR)
             ErrMsg("Cursor calibration could not be saved.", "")
             Exit Sub
         End Try
@@ -587,7 +585,7 @@ Partial Public Class frmMain
         Try
             SaveCursorCalibration()
         Catch ex As Exception
-            DebOut(ex.ToString, 128UI)
+            DebOut(ex.ToString, D_ERR)
             ErrMsg("Cursor calibration could not be reset.", "")
             Exit Sub
         End Try
@@ -646,12 +644,12 @@ Partial Public Class frmMain
         ' ret is the sum of the section loaders' return values. The hotkey is registered only in
         ' tier 3 and only when that sum is nonzero.
         If (isPROMODE(LicenseManager.LICENSE_MODE) AndAlso ((ret And &HFFFFFFFFFFFFFFFFUL) <> 0UL)) Then
-            SetGlobalHotKey(1, GlobalHotKey)
+            SetGlobalHotKey(HOTKEY_ID, GlobalHotKey)
         End If
 
         ' Pixels in Lime become see-through. The menu and toolbar get the system colour so they
         ' stay visible.
-        If (flgTransMode = 1) Then
+        If (flgTransMode = TRANS_MODE_CLEAR) Then
             Me.TransparencyKey = Color.Lime
             Me.BackColor = Me.TransparencyKey
             BACK_COLOR = Me.TransparencyKey
@@ -673,8 +671,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub ArgsProc()
-        Dim coll As Collections.ObjectModel.ReadOnlyCollection(Of String) = My.Application.CommandLineArgs
-        Dim args As Dictionary(Of String, String) = ParseArguments("/", coll)
+        Dim args As Dictionary(Of String, String) = ParseArguments("/", My.Application.CommandLineArgs)
 
         DebOut($"[DEB][ARG][Count][{args.Count.ToString}]", &H40000000UI)
         If (args.Count > 0) Then
@@ -703,7 +700,7 @@ Partial Public Class frmMain
                             ' previous BACK_COLOR.
                             BACK_COLOR = ColorTranslator.FromHtml($"#{kvp.Value}")
                         Catch ex As Exception
-                            DebOut($"[ERR][ARG][C  ]Color code[{kvp.Value}]", 128UI)
+                            DebOut($"[ERR][ARG][C  ]Color code[{kvp.Value}]", D_ERR)
                             ErrMsg("Parameter Error." & vbCrLf &
                                     $"Bad color code : {kvp.Value} (exp.FFFFFF)", "")
                         End Try
@@ -716,9 +713,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub MakeAppDataFolder()
-        Dim appDataFolder As String = CM.GetAppDataFolder()
-
-        IO.Directory.CreateDirectory(appDataFolder)
+        IO.Directory.CreateDirectory(CM.GetAppDataFolder())
     End Sub
 
     Private Sub frmMain_Load(sender As Object, e As EventArgs) Handles MyBase.Load

@@ -117,7 +117,7 @@ Partial Public Class frmMain
     Public Const CHILD_NORMAL As Boolean = False
 
     Public Const DMODE_LIGHT As Boolean = True
-    Public Const DMODE_DRAK As Boolean = False
+    Public Const DMODE_DARK As Boolean = False
 
     Public Const TITLE_UPDATE As Integer = 0
     Public Const TITLE_KEEP As Integer = 1

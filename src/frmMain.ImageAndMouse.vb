@@ -2,11 +2,7 @@ Imports System
 Imports System.Runtime.InteropServices
 Imports System.Drawing.Drawing2D
 Imports System.Drawing.Imaging
-Imports System.Drawing.Printing
-Imports Microsoft.VisualBasic.ApplicationServices
-Imports TGL.common
 Imports System.Threading.Thread
-Imports TGL.licence
 
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
@@ -16,25 +12,25 @@ Partial Public Class frmMain
     ''' Applies an opacity from 0 to 1 and checks the matching "n%" menu item. Ignored entirely
     ''' while flgTransMode is 1.
     ''' </summary>
-    Public Sub chgOpacity(dd As Double, flgRepaint As Boolean)
+    Public Sub chgOpacity(opacityValue As Double, flgRepaint As Boolean)
         If flgTransMode <> 1 Then
             ' In guide mode the form's own Opacity is left alone. The value is only stored, and
             ' the guide overlay layer is redrawn to show it.
-            If guideMode = 1 Then
-                guideSavedOpacity = dd
+            If guideMode = GUIDE_MODE_EXTENDED Then
+                guideSavedOpacity = opacityValue
             Else
-                Me.Opacity = dd
+                Me.Opacity = opacityValue
             End If
             ' All transparency items are unchecked first, so if no item text matches, none stays
             ' checked.
             menuTranAll(False)
-            ' Item text is dd * 100 followed by "%". For example, 0.5 gives "50%" and 0 gives
+            ' Item text is opacityValue * 100 followed by "%". For example, 0.5 gives "50%" and 0 gives
             ' "0%".
-            Dim item As ToolStripMenuItem = CM.FindMenuItemText(mnuMain, String.Format("{0}%", Double.Parse(CStr(dd * 100)).ToString()))
+            Dim item As ToolStripMenuItem = CM.FindMenuItemText(mnuMain, String.Format("{0}%", Double.Parse(CStr(opacityValue * 100)).ToString()))
             If item IsNot Nothing Then
                 item.Checked = True
             End If
-            If guideMode = 1 Then
+            If guideMode = GUIDE_MODE_EXTENDED Then
                 If guideOverlay IsNot Nothing Then
                     guideOverlay.UpdateLayer()
                 End If
@@ -44,7 +40,7 @@ Partial Public Class frmMain
             If previewOverlay IsNot Nothing Then
                 previewOverlay.UpdateLayer()
             End If
-            CM.DebOut(String.Format("[DEB][OPA][{0}]", dd.ToString()), 1073741824UI)
+            CM.DebOut(String.Format("[DEB][OPA][{0}]", opacityValue.ToString()), LVL_DEBUG)
         End If
     End Sub
 
@@ -59,11 +55,9 @@ Partial Public Class frmMain
         ' In extended guide mode the image is kept in guideSavedPbxImage rather than shown in pbx,
         ' and the client area is not cleared.
         If IsGuideModeExtended() Then
-            Dim img As Image
             ' Image.FromFile throws for a missing or unreadable file and keeps the file open while
             ' the Image lives.
-            img = Image.FromFile(backFileName)
-            guideSavedPbxImage = img
+            guideSavedPbxImage = Image.FromFile(backFileName)
             ImageAdjust()
             Exit Sub
         End If
@@ -90,7 +84,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub ImageFile(fname As String)
-        CM.DebOut(String.Format("[INF][IMG][LOD][{0}]", fname), 1UI)
+        CM.DebOut(String.Format("[INF][IMG][LOD][{0}]", fname), LVL_INFO)
         pbx.Image = Image.FromFile(fname)
         ImageAdjust()
     End Sub
@@ -100,15 +94,15 @@ Partial Public Class frmMain
     ''' SizeMode unchanged.
     ''' </summary>
     Private Sub ImageAdjust()
-        CM.DebOut(String.Format("[INF][IMG][AJT][{0}]", OptionCore.opt.imageMode), 1UI)
+        CM.DebOut(String.Format("[INF][IMG][AJT][{0}]", OptionCore.opt.imageMode), LVL_INFO)
         Select Case OptionCore.opt.imageMode
-            Case 0
+            Case IMAGE_MODE_NONE
                 pbx.SizeMode = PictureBoxSizeMode.Normal
-            Case 1
+            Case IMAGE_MDOE_STRETCH
                 pbx.SizeMode = PictureBoxSizeMode.StretchImage
-            Case 2
+            Case IMAGE_MDOE_CENTER
                 pbx.SizeMode = PictureBoxSizeMode.CenterImage
-            Case 3
+            Case IMAGE_MODE_ZOOM
                 pbx.SizeMode = PictureBoxSizeMode.Zoom
         End Select
     End Sub
@@ -183,11 +177,11 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Mode 10 switches to horizontal, and every other mode, 11 included, switches to vertical.
     ''' </summary>
-    Private Sub DrwoModeQucikChange()
+    Private Sub DrawModeQuickChange()
         Select Case GetDrawMode()
-            Case 10
+            Case LINE_H
                 ModeChange(mnuVertical)
-            Case 11
+            Case LINE_V
                 ModeChange(mnuHorizontal)
             Case Else
                 ModeChange(mnuHorizontal)
@@ -230,7 +224,7 @@ Partial Public Class frmMain
             Exit Sub
         End If
 
-        CM.DebOut($"[DEB][MOS][CLK]btn:{btn.ToString} Ctrl:{kCtrl.ToString} Shift:{kShift.ToString} Alt:{kAlt.ToString}", 1073741824UI)
+        CM.DebOut($"[DEB][MOS][CLK]btn:{btn.ToString} Ctrl:{kCtrl.ToString} Shift:{kShift.ToString} Alt:{kAlt.ToString}", LVL_DEBUG)
 
         ' Buttons other than left, right and middle keep the default 0 and are treated as the
         ' right button.
@@ -247,32 +241,32 @@ Partial Public Class frmMain
         ' Any button other than left needs licence 2.
         If pushbtn <> 2 Then
             If LicenseManager.JudgeLicense(2) = False Then
-                CM.DebOut("[ERR][MOS][CLK]Invalid operation.", 128UI)
+                CM.DebOut("[ERR][MOS][CLK]Invalid operation.", LVL_ERR)
                 Exit Sub
             End If
         End If
 
         Dim do_line As Boolean
         Dim do_wline As Integer = 0
-        Dim do_reverse As Integer = 0
+        Dim do_trace As Integer = 0
 
         Dim func As Integer = GetMouseFunction(pushbtn)
         Select Case func
-            Case 0
+            Case MOUSE_FUNC_NOT_USED
                 do_line = False
-            Case 1
+            Case MOUSE_FUNC_W_LINE
                 do_wline = -1
-                do_reverse = 1
+                do_trace = TRACE_LINE_ADD
                 do_line = True
-            Case 2
+            Case MOUSE_FUNC_UNDO
                 do_line = False
                 Undo()
-            Case 3
+            Case MOUSE_FUNC_TOGGLE
                 do_line = False
-                DrwoModeQucikChange()
+                DrawModeQuickChange()
             Case MOUSE_FUNC_LINE
                 do_wline = LineGetWline()
-                do_reverse = 1
+                do_trace = TRACE_LINE_ADD
                 do_line = True
         End Select
 
@@ -294,7 +288,7 @@ Partial Public Class frmMain
             ' switched on.
             flgInteractiveDraw = True
             Try
-                goLine(GetDrawMode, p.X, p.Y, 0, 0, degDiagonal, LineGetColor, LineGetWidth, LineGetDashStyle, do_wline, do_reverse, kCtrl, kShift, kAlt, True)
+                goLine(GetDrawMode, p.X, p.Y, 0, 0, degDiagonal, LineGetColor, LineGetWidth, LineGetDashStyle, do_wline, do_trace, kCtrl, kShift, kAlt, True)
                 If ppc = False Then
                     MouseZoomTool.RefreshZoom()
                 End If
@@ -319,8 +313,8 @@ Partial Public Class frmMain
         GuideMouseDown(e)
     End Sub
 
-    Private Sub ChangeDisplayMode(flgDIsplayMode As Integer)
-        If flgDIsplayMode = 0 Then
+    Private Sub ChangeDisplayMode(displayMode As Integer)
+        If displayMode = 0 Then
             ApplyDarkMode(Me)
             Exit Sub
         End If
@@ -402,14 +396,14 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub InzDraw()
-        If inzPrm(2).flg <> 0 Then
-            LineMargin(inzPrm(2).flg, GetColor(inzPrm(2).col), inzPrm(2).width, inzPrm(2).style, True)
+        If inzPrm(INZ_IDX_MARGIN).flg <> 0 Then
+            LineMargin(inzPrm(INZ_IDX_MARGIN).flg, GetColor(inzPrm(INZ_IDX_MARGIN).col), inzPrm(INZ_IDX_MARGIN).width, inzPrm(INZ_IDX_MARGIN).style, True)
         End If
-        If inzPrm(0).flg <> 0 Then
-            CenterCross(GetColor(inzPrm(0).col), inzPrm(0).width, inzPrm(0).style, True)
+        If inzPrm(INZ_IDX_CENTERCROSS).flg <> 0 Then
+            CenterCross(GetColor(inzPrm(INZ_IDX_CENTERCROSS).col), inzPrm(INZ_IDX_CENTERCROSS).width, inzPrm(INZ_IDX_CENTERCROSS).style, True)
         End If
-        If inzPrm(1).flg <> 0 Then
-            Edge(GetColor(inzPrm(1).col), inzPrm(1).width, inzPrm(1).style, True)
+        If inzPrm(INZ_IDX_EDGE).flg <> 0 Then
+            Edge(GetColor(inzPrm(INZ_IDX_EDGE).col), inzPrm(INZ_IDX_EDGE).width, inzPrm(INZ_IDX_EDGE).style, True)
         End If
         If def_mesh <> 0 Then
             mesh(def_mesh, GetColor(meshPrm(0).col), meshPrm(0).width, meshPrm(0).style, True)
@@ -445,8 +439,7 @@ Partial Public Class frmMain
     End Function
 
     Private Function GetColorClient(p As Point) As Color
-        Dim sp As Point = pbx.PointToScreen(p)
-        Return GetColorAt(sp)
+        Return GetColorAt(pbx.PointToScreen(p))
     End Function
 
     ''' <summary>
@@ -459,7 +452,7 @@ Partial Public Class frmMain
         Dim diff As Single = Math.Abs(sb - db)
         Dim pct As String = String.Format("{0:00.00}%", diff * 100.0F)
         If diff <> 0 Then
-            CM.DebOut(String.Format("[DIF][COL][#{0:X2}{1:X2}{2:X2}][{3}][#{4:X2}{5:X2}{6:X2}][{7}][{8}({9})]", sc.R, sc.G, sc.B, sb.ToString("F4"), dc.R, dc.G, dc.B, db.ToString("F4"), pct, diff.ToString("F2")), 1UI)
+            CM.DebOut(String.Format("[DIF][COL][#{0:X2}{1:X2}{2:X2}][{3}][#{4:X2}{5:X2}{6:X2}][{7}][{8}({9})]", sc.R, sc.G, sc.B, sb.ToString("F4"), dc.R, dc.G, dc.B, db.ToString("F4"), pct, diff.ToString("F2")), LVL_INFO)
         End If
         Return diff
     End Function
@@ -492,12 +485,12 @@ Partial Public Class frmMain
         Dim total As Single
         Dim cnt As Single
         Dim msg As String = "Detecting..."
-        ProgressHub.PROGRESS_BEGIN(msg, False, "1", False)
+        ProgressHub.PROGRESS_BEGIN(msg, False, PGS_MAIN, False)
         pt.X = nowXY.X
         pt.Y = nowXY.Y
         detected = False
         cnt = 0
-        CM.DebOut(String.Format("[AUT][{0},{1}][{2}]", nowXY.X.ToString(), nowXY.Y.ToString(), pk.ToString()), 1UI)
+        CM.DebOut(String.Format("[AUT][{0},{1}][{2}]", nowXY.X.ToString(), nowXY.Y.ToString(), pk.ToString()), LVL_INFO)
 
         Dim search As Boolean = True
         Select Case pk
@@ -532,38 +525,38 @@ Partial Public Class frmMain
             _ESC_KEY_ = False
             Do
                 If _ESC_KEY_ Then
-                    CM.DebOut("[AUT][ESC][EXIT]", 1073741824UI)
+                    CM.DebOut("[AUT][ESC][EXIT]", LVL_DEBUG)
                     Exit Do
                 End If
                 pt.X += dx
                 pt.Y += dy
                 If pt.X < 0 Or pt.X > rect.Width Then
-                    CM.DebOut(String.Format("[AUT][RNG][X  ][{0}][{1}]", pt.X, rect.Width), 1073741824UI)
+                    CM.DebOut(String.Format("[AUT][RNG][X  ][{0}][{1}]", pt.X, rect.Width), LVL_DEBUG)
                     Exit Do
                 End If
                 If pt.Y < 0 Or pt.Y > rect.Height Then
-                    CM.DebOut(String.Format("[AUT][RNG][Y  ][{0}][{1}]", pt.Y, rect.Height), 1073741824UI)
+                    CM.DebOut(String.Format("[AUT][RNG][Y  ][{0}][{1}]", pt.Y, rect.Height), LVL_DEBUG)
                     Exit Do
                 End If
                 cols(1) = GetColorClient(pt)
                 ' jg / 100 is floating division. For example, jg = 15 gives 0.15, so from
                 ' brightness 0.50 the scan stops at the first pixel above 0.65 or below 0.35.
                 If JudgeGapColor(cols(0), cols(1), jg / 100) Then
-                    CM.DebOut(String.Format("[AUT][---][{0},{1}][{2},{3}]", nowXY.X.ToString(), nowXY.Y.ToString(), pt.X.ToString(), pt.Y.ToString()), 1073741824UI)
+                    CM.DebOut(String.Format("[AUT][---][{0},{1}][{2},{3}]", nowXY.X.ToString(), nowXY.Y.ToString(), pt.X.ToString(), pt.Y.ToString()), LVL_DEBUG)
                 Else
-                    CM.DebOut(String.Format("[AUT][DET][{0},{1}][{2},{3}]", nowXY.X.ToString(), nowXY.Y.ToString(), pt.X.ToString(), pt.Y.ToString()), 1UI)
+                    CM.DebOut(String.Format("[AUT][DET][{0},{1}][{2},{3}]", nowXY.X.ToString(), nowXY.Y.ToString(), pt.X.ToString(), pt.Y.ToString()), LVL_INFO)
                     detected = True
                     Exit Do
                 End If
-                ProgressHub.PROGRESS_UPDATEEX(CInt(cnt), CInt(total), msg, 5, False, "1", False, 100)
+                ProgressHub.PROGRESS_UPDATEEX(CInt(cnt), CInt(total), msg, 5, False, PGS_MAIN, False, 100)
                 cnt += 1
             Loop
         End If
 
-        ProgressHub.PROGRESS_END(msg, False, "1", False)
+        ProgressHub.PROGRESS_END(msg, False, PGS_MAIN, False)
         AppInputBlocker.Unblock("DETECT")
         If detected Then
-            CM.DebOut(String.Format("[AUT][END][DET][{0},{1}]", pt.X, pt.Y), 1073741824UI)
+            CM.DebOut(String.Format("[AUT][END][DET][{0},{1}]", pt.X, pt.Y), LVL_DEBUG)
             Return pt
         Else
             Return nowXY
@@ -646,7 +639,7 @@ Partial Public Class frmMain
         For i As Integer = 1 To cnt
             ' Random.Next excludes its upper bound: modes 10 to 15, angles -89 to 88, colours 0 to
             ' 8.
-            goLine(rnd.Next(10, 16), rnd.Next(min, max), rnd.Next(min, max), rnd.Next(min, max), rnd.Next(min, max), rnd.Next(-89, 89), GetColor(rnd.Next(0, 9)), rnd.Next(1, 10), rnd.Next(0, 2), False, 1, False, False, False, True)
+            goLine(rnd.Next(10, 16), rnd.Next(min, max), rnd.Next(min, max), rnd.Next(min, max), rnd.Next(min, max), rnd.Next(-89, 89), GetColor(rnd.Next(0, 9)), rnd.Next(1, 10), rnd.Next(0, 2), False, TRACE_LINE_ADD, False, False, False, True)
             ' Lets each line paint and keeps the window responsive during long loops.
             Application.DoEvents()
         Next
@@ -680,10 +673,10 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub DpiChangedEvent(e As DpiChangedEventArgs)
         Dim applied As Boolean = False
-        CM.DebOut(String.Format("[DPI-DIAG][ON][IN ][{0}->{1}][Dev:{2}][B:{3},{4},{5},{6}][C:{7},{8}][S:{9},{10},{11},{12}]", e.DeviceDpiOld, e.DeviceDpiNew, Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, e.SuggestedRectangle.Left, e.SuggestedRectangle.Top, e.SuggestedRectangle.Width, e.SuggestedRectangle.Height), 1073741824UI)
+        CM.DebOut(String.Format("[DPI-DIAG][ON][IN ][{0}->{1}][Dev:{2}][B:{3},{4},{5},{6}][C:{7},{8}][S:{9},{10},{11},{12}]", e.DeviceDpiOld, e.DeviceDpiNew, Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, e.SuggestedRectangle.Left, e.SuggestedRectangle.Top, e.SuggestedRectangle.Width, e.SuggestedRectangle.Height), LVL_DEBUG)
         dpiChange.BeginChange(Me, e)
         Try
-            CM.DebOut(String.Format("[DPI-DIAG][ON][BASE][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), 1073741824UI)
+            CM.DebOut(String.Format("[DPI-DIAG][ON][BASE][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), LVL_DEBUG)
             dpiChange.FrameworkChanged(Me)
             ' Before BOOT_MODE 3 only the framework scaling is done.
             If Not e.Cancel AndAlso GBL.BOOT_MODE >= 3 Then
@@ -694,7 +687,7 @@ Partial Public Class frmMain
             If Not applied Then
                 dpiChange.EndChange()
             End If
-            CM.DebOut(String.Format("[DPI-DIAG][ON][END ][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), 1073741824UI)
+            CM.DebOut(String.Format("[DPI-DIAG][ON][END ][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), LVL_DEBUG)
         End Try
         If applied Then
             DpiSchedulePostLayout(dpiChange.Info)
@@ -716,19 +709,19 @@ Partial Public Class frmMain
                 DpiScaleModule.ApplyToolStripDpi(Me, currentDpi)
                 Exit Sub
             End If
-            CM.DebOut(String.Format("[DPI-DIAG][BOOT][IN ][{0}->{1}][Dev:{2}][B:{3},{4},{5},{6}][C:{7},{8}]", designDpi, currentDpi, Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height), 1073741824UI)
+            CM.DebOut(String.Format("[DPI-DIAG][BOOT][IN ][{0}->{1}][Dev:{2}][B:{3},{4},{5},{6}][C:{7},{8}]", designDpi, currentDpi, Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height), LVL_DEBUG)
             dpiChange.BeginChange(Me, designDpi, currentDpi)
             Try
                 DpiScaleModule.ApplyToolStripInitialFrameworkDpi(Me, designDpi, currentDpi)
                 dpiChange.FrameworkChanged(Me)
-                CM.DebOut(String.Format("[DPI-DIAG][BOOT][BASE][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), 1073741824UI)
+                CM.DebOut(String.Format("[DPI-DIAG][BOOT][BASE][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), LVL_DEBUG)
                 DpiApplyChange()
                 applied = True
             Finally
                 If Not applied Then
                     dpiChange.EndChange()
                 End If
-                CM.DebOut(String.Format("[DPI-DIAG][BOOT][END ][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), 1073741824UI)
+                CM.DebOut(String.Format("[DPI-DIAG][BOOT][END ][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), LVL_DEBUG)
             End Try
             If applied Then
                 DpiSchedulePostLayout(dpiChange.Info)
@@ -738,9 +731,9 @@ Partial Public Class frmMain
 
     Private Sub DpiApplyChange()
         dpiChange.ApplyAfterFramework(Me)
-        CM.DebOut(String.Format("[DPI-DIAG][ON][APL ][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), 1073741824UI)
+        CM.DebOut(String.Format("[DPI-DIAG][ON][APL ][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), LVL_DEBUG)
         dpiChange.ApplicationChanged(Me)
-        CM.DebOut(String.Format("[DPI-DIAG][ON][APP ][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), 1073741824UI)
+        CM.DebOut(String.Format("[DPI-DIAG][ON][APP ][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), LVL_DEBUG)
     End Sub
 
     Private Sub DpiSchedulePostLayout(info As T_DPI_CHANGE_INFO)
@@ -754,19 +747,19 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub DpiPostLayout(info As T_DPI_CHANGE_INFO)
-        CM.DebOut(String.Format("[DPI-DIAG][POST][IN ][Info:{0}->{1}][Dev:{2}][B:{3},{4},{5},{6}][C:{7},{8}][Changing:{9}]", info.OldDpi, info.NewDpi, Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), 1073741824UI)
+        CM.DebOut(String.Format("[DPI-DIAG][POST][IN ][Info:{0}->{1}][Dev:{2}][B:{3},{4},{5},{6}][C:{7},{8}][Changing:{9}]", info.OldDpi, info.NewDpi, Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), LVL_DEBUG)
         ' The DPI moved again before this ran, so the refresh and the completion notice are
         ' skipped.
         If Me.DeviceDpi <> info.NewDpi Then
-            CM.DebOut(String.Format("[DPI-DIAG][POST][SKIP][InfoNew:{0}][Dev:{1}]", info.NewDpi, Me.DeviceDpi), 1073741824UI)
+            CM.DebOut(String.Format("[DPI-DIAG][POST][SKIP][InfoNew:{0}][Dev:{1}]", info.NewDpi, Me.DeviceDpi), LVL_DEBUG)
             Exit Sub
         End If
         Try
             DpiScaleModule.RefreshToolStripLayout(Me)
-            CM.DebOut(String.Format("[DPI-DIAG][POST][AFT][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), 1073741824UI)
+            CM.DebOut(String.Format("[DPI-DIAG][POST][AFT][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), LVL_DEBUG)
         Finally
             dpiChange.EndChange()
-            CM.DebOut(String.Format("[DPI-DIAG][POST][END][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), 1073741824UI)
+            CM.DebOut(String.Format("[DPI-DIAG][POST][END][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), LVL_DEBUG)
         End Try
         DpiChangeCompleted(info)
     End Sub
@@ -775,13 +768,13 @@ Partial Public Class frmMain
     ''' Order matters: tool strip sizes, then border width, then a layout pass that uses both.
     ''' </summary>
     Private Sub IDpiChangeClient_DpiApplyAfterFramework(info As T_DPI_CHANGE_INFO) Implements IDpiChangeClient.DpiApplyAfterFramework
-        CM.DebOut(String.Format("[DPI-DIAG][APL][IN ][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), 1073741824UI)
+        CM.DebOut(String.Format("[DPI-DIAG][APL][IN ][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), LVL_DEBUG)
         DpiScaleModule.ApplyToolStripDpi(Me, info.OldDpi, info.NewDpi)
-        CM.DebOut(String.Format("[DPI-DIAG][APL][TS ][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), 1073741824UI)
+        CM.DebOut(String.Format("[DPI-DIAG][APL][TS ][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), LVL_DEBUG)
         UpdateBorderWidth()
-        CM.DebOut(String.Format("[DPI-DIAG][APL][BOR][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), 1073741824UI)
+        CM.DebOut(String.Format("[DPI-DIAG][APL][BOR][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), LVL_DEBUG)
         Me.PerformLayout()
-        CM.DebOut(String.Format("[DPI-DIAG][APL][LAY][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), 1073741824UI)
+        CM.DebOut(String.Format("[DPI-DIAG][APL][LAY][Dev:{0}][B:{1},{2},{3},{4}][C:{5},{6}][Changing:{7}]", Me.DeviceDpi, Me.Left, Me.Top, Me.Width, Me.Height, Me.ClientSize.Width, Me.ClientSize.Height, dpiChange.IsChanging), LVL_DEBUG)
     End Sub
 
     ''' <summary>
@@ -819,7 +812,7 @@ Partial Public Class frmMain
     ''' After the post-layout pass: the overlays follow the rescaled window.
     ''' </summary>
     Public Sub DpiChangeCompleted(info As T_DPI_CHANGE_INFO) Implements IDpiChangeClient.DpiChangeCompleted
-        CM.DebOut(String.Format("[DPI-DIAG][CMP][{0}->{1}]", info.OldDpi, info.NewDpi), 1073741824UI)
+        CM.DebOut(String.Format("[DPI-DIAG][CMP][{0}->{1}]", info.OldDpi, info.NewDpi), LVL_DEBUG)
         GuideOverlaySync()
         PreviewOverlaySync()
     End Sub

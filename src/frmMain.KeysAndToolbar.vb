@@ -21,15 +21,15 @@ Partial Public Class frmMain
             ' drawing surface. The False argument passed to each drawing call matches the one used
             ' elsewhere for drawing that is not recorded again.
             Select Case prm.lmode
-                Case 45
+                Case LINE_MESH
                     ' A mesh trace entry keeps its offset in x1 (see mesh), so that value is
                     ' passed back to redraw the same grid.
                     mesh(prm.x1, BACK_COLOR, prm.lwidth, prm.lstyle, False)
-                Case 44
+                Case LINE_MARGIN
                     LineMargin(prm.x1, BACK_COLOR, prm.lwidth, prm.lstyle, False)
-                Case 42
+                Case LINE_EDGE
                     Edge(BACK_COLOR, prm.lwidth, prm.lstyle, False)
-                Case 40
+                Case LINE_CENTECROSS
                     CenterCross(BACK_COLOR, prm.lwidth, prm.lstyle, False)
                 Case Else
                     goLine(prm.lmode, prm.x1, prm.y1, prm.x2, prm.y2, prm.deg, BACK_COLOR, prm.lwidth, prm.lstyle, False, -1, False, False, False, True)
@@ -105,7 +105,7 @@ Partial Public Class frmMain
         Dim mouseButton As System.Windows.Forms.MouseButtons
         Dim mv_run As Integer = 1
         Dim step_x As Integer = 1
-        Dim slow As Integer = 0
+        Dim moveStep As Integer = 0
         Dim flgCLK_CTRL As Boolean = False
         Dim flgCLK_SHIFT As Boolean = False
         Dim flgCLK_ALT As Boolean = False
@@ -131,18 +131,18 @@ Partial Public Class frmMain
 
         ' This is the step size in pixels. No modifier gives 1, Ctrl or Alt gives 2, Shift gives
         ' 10, and Shift+Ctrl gives 20.
-        slow = step_x * mv_run
+        moveStep = step_x * mv_run
 
         Select Case e.KeyCode
 
             Case Keys.Up
-                py = py - slow
+                py = py - moveStep
             Case Keys.Down
-                py = py + slow
+                py = py + moveStep
             Case Keys.Left
-                px = px - slow
+                px = px - moveStep
             Case Keys.Right
-                px = px + slow
+                px = px + moveStep
             Case Keys.Space
                 ' Control takes precedence over Shift, so Ctrl+Shift+Space sends a right click.
                 If e.Control Then
@@ -162,7 +162,7 @@ Partial Public Class frmMain
                 If ppc Then
                     ppc = False
                     PreviewOverlayHide()
-                    stsUpdatePos("", 2)
+                    stsUpdatePos("", STS_POS_P2)
                     stsUpdateDraw("")
                 End If
                 _ESC_KEY_ = True
@@ -213,12 +213,10 @@ Partial Public Class frmMain
         DebOut("[INF][" & win_title & "] x:" & x0.ToString & " y:" & y0.ToString & " w:" & w0.ToString & " h:" & h0.ToString, CM.DebugFlag.debINF)
 
     End Sub
-    Sub FITing(win_title As String, wx As Integer, wy As Integer, ww As Integer, wh As Integer)
-
-        Dim targetTitle As String = win_title
+    Sub FitWindow(win_title As String, wx As Integer, wy As Integer, ww As Integer, wh As Integer)
 
         ' ウィンドウのハンドルを取得
-        Dim hWnd As IntPtr = FindWindow(Nothing, targetTitle)
+        Dim hWnd As IntPtr = FindWindow(Nothing, win_title)
 
         ' A missing window is reported to the user here, while WinPosInfo only logs it.
         If hWnd = IntPtr.Zero Then
@@ -249,7 +247,7 @@ Partial Public Class frmMain
     End Sub
     Private Sub MoveWindowToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles MoveWindowToolStripMenuItem.Click
         With OptionCore.opt.aftTarget
-            FITing(OptionCore.opt.aftTargetTitle, .pos_x, .pos_y, .siz_w, .siz_h)
+            FitWindow(OptionCore.opt.aftTargetTitle, .pos_x, .pos_y, .siz_w, .siz_h)
         End With
     End Sub
     Private Sub PosSizeToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles PosSizeToolStripMenuItem.Click
@@ -287,7 +285,7 @@ Partial Public Class frmMain
 
         MenuCheckSet(DEFAULT_LINE, True)
         ' 10 is the horizontal mode value, as GetDrawMode returns for mnuHorizontal.
-        WlineCtrl(DEFAULT_LINE = 10 OrElse DEFAULT_LINE = LINE_V)
+        WlineCtrl(DEFAULT_LINE = LINE_H OrElse DEFAULT_LINE = LINE_V)
         MenuCheckSet(DEFAULT_TYPE, True)
         MenuCheckSet(DEFAULT_COLOR, True)
         MenuCheckSet(DEFAULT_WIDTH, True)
@@ -315,7 +313,7 @@ Partial Public Class frmMain
             ' The timer is disabled before its interval changes so that the first 100 ms delay
             ' starts from now. AutoFitMode later switches it to the configured cycle.
             timAutoFit.Enabled = False
-            timAutoFit.Interval = 100
+            timAutoFit.Interval = AUTOFIT_1ST_DELAY
             timAutoFit.Enabled = True
         End If
 
@@ -353,7 +351,7 @@ Partial Public Class frmMain
         Return GetDrawColorCode(n)
     End Function
 
-    Private Sub ToolStripButton1_Click(sender As Object, e As EventArgs) Handles tbbHorizontal.Click
+    Private Sub tbbHorizontal_Click(sender As Object, e As EventArgs) Handles tbbHorizontal.Click
         ' Each toolbar button is gated by the license table and then reuses the matching menu
         ' handler, with that menu item passed as sender.
         If MenuTable.AllowTbb(TBB_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
@@ -391,61 +389,61 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub ToolStripButton1_Click_1(sender As Object, e As EventArgs) Handles tbbColorBlack.Click
+    Private Sub tbbColorBlack_Click(sender As Object, e As EventArgs) Handles tbbColorBlack.Click
         If MenuTable.AllowTbb(TBB_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
             LineColor(mnuBlack, e)
         End If
     End Sub
 
-    Private Sub ToolStripButton2_Click(sender As Object, e As EventArgs) Handles tbbColorRed.Click
+    Private Sub tbbColorRed_Click(sender As Object, e As EventArgs) Handles tbbColorRed.Click
         If MenuTable.AllowTbb(TBB_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
             LineColor(mnuRed, e)
         End If
     End Sub
 
-    Private Sub ToolStripButton3_Click(sender As Object, e As EventArgs) Handles tbbColorBlue.Click
+    Private Sub tbbColorBlue_Click(sender As Object, e As EventArgs) Handles tbbColorBlue.Click
         If MenuTable.AllowTbb(TBB_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
             LineColor(mnuBlue, e)
         End If
     End Sub
 
-    Private Sub ToolStripButton4_Click(sender As Object, e As EventArgs) Handles tbbColorWhite.Click
+    Private Sub tbbColorWhite_Click(sender As Object, e As EventArgs) Handles tbbColorWhite.Click
         If MenuTable.AllowTbb(TBB_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
             LineColor(mnuWhite, e)
         End If
     End Sub
 
-    Private Sub ToolStripButton5_Click(sender As Object, e As EventArgs) Handles tbbSolid.Click
+    Private Sub tbbSolid_Click(sender As Object, e As EventArgs) Handles tbbSolid.Click
         If MenuTable.AllowTbb(TBB_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
             LineType(mnuSolid, e)
         End If
     End Sub
 
-    Private Sub ToolStripButton6_Click(sender As Object, e As EventArgs) Handles tbbDash.Click
+    Private Sub tbbDash_Click(sender As Object, e As EventArgs) Handles tbbDash.Click
         If MenuTable.AllowTbb(TBB_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
             LineType(mnuDash, e)
         End If
     End Sub
 
-    Private Sub ToolStripButton7_Click(sender As Object, e As EventArgs) Handles tbbDot.Click
+    Private Sub tbbDot_Click(sender As Object, e As EventArgs) Handles tbbDot.Click
         If MenuTable.AllowTbb(TBB_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
             LineType(mnuDot, e)
         End If
     End Sub
 
-    Private Sub ToolStripButton8_Click(sender As Object, e As EventArgs) Handles tbbW1.Click
+    Private Sub tbbW1_Click(sender As Object, e As EventArgs) Handles tbbW1.Click
         If MenuTable.AllowTbb(TBB_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
             LineWidth(mnuW1, e)
         End If
     End Sub
 
-    Private Sub ToolStripButton9_Click(sender As Object, e As EventArgs) Handles tbbW3.Click
+    Private Sub tbbW3_Click(sender As Object, e As EventArgs) Handles tbbW3.Click
         If MenuTable.AllowTbb(TBB_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
             LineWidth(mnuW3, e)
         End If
     End Sub
 
-    Private Sub ToolStripButton10_Click(sender As Object, e As EventArgs) Handles tbbW2.Click
+    Private Sub tbbW2_Click(sender As Object, e As EventArgs) Handles tbbW2.Click
         If MenuTable.AllowTbb(TBB_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
             LineWidth(mnuW2, e)
         End If
@@ -474,12 +472,12 @@ Partial Public Class frmMain
 
 #Region "MESH"
 
-    Private Sub ToolStripMenuItem29_Click(sender As Object, e As EventArgs) Handles ToolStripMenuItem29.Click, ToolStripMenuItem30.Click, ToolStripMenuItem31.Click, ToolStripMenuItem32.Click
+    Private Sub MeshClick(sender As Object, e As EventArgs) Handles ToolStripMenuItem29.Click, ToolStripMenuItem30.Click, ToolStripMenuItem31.Click, ToolStripMenuItem32.Click
         If MenuTable.AllowMenu(MENU_TABLE_MAIN, mnuMesh, LicenseManager.LICENSE_MODE) = False Then
             Return
         End If
-        Dim object_puped_down As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
-        Dim item As String = object_puped_down.Text
+        Dim mitem As ToolStripMenuItem = CType(sender, ToolStripMenuItem)
+        Dim item As String = mitem.Text
         ' The item text itself is the mesh offset, so these menu texts must parse as integers.
         mesh(Integer.Parse(item), LineGetColor, LineGetWidth, LineGetDashStyle, True)
     End Sub
@@ -503,7 +501,7 @@ Partial Public Class frmMain
             goLine(LINE_V, x, pbx_y2, 0, 0, 0, lcolor, lwidth, lstyle, True, 0, False, False, False, True)
         Next
         For y = (pbx_y2 + offset) To pbx_h Step offset
-            goLine(10, pbx_x2, y, 0, 0, 0, lcolor, lwidth, lstyle, True, 0, False, False, False, True)
+            goLine(LINE_H, pbx_x2, y, 0, 0, 0, lcolor, lwidth, lstyle, True, 0, False, False, False, True)
         Next
         ' The whole mesh is recorded as a single trace entry, so one Undo removes every line at
         ' once.
@@ -514,7 +512,7 @@ Partial Public Class frmMain
 #End Region
     Private Function GetDrawMode() As Integer
         If mnuHorizontal.Checked Then
-            Return 10
+            Return LINE_H
         ElseIf mnuVertical.Checked Then
             Return LINE_V
         ElseIf mnuAngle.Checked Then
@@ -526,7 +524,7 @@ Partial Public Class frmMain
         ElseIf mnuPP.Checked Then
             Return LINE_P
         ElseIf mnuCross.Checked Then
-            Return 16
+            Return LINE_C
         End If
         ' -1 means no draw mode item is checked.
         Return -1
@@ -544,30 +542,30 @@ Partial Public Class frmMain
         fi = opt.fit(idx)
         ' A slot with an empty title counts as unused and moves nothing.
         If (fi.title <> "") Then
-            FITing(fi.title, fi.rect.X, fi.rect.Y, fi.rect.Width, fi.rect.Height)
+            FitWindow(fi.title, fi.rect.X, fi.rect.Y, fi.rect.Width, fi.rect.Height)
         End If
 
     End Sub
 
-    Private Sub ToolStripButton11_Click(sender As Object, e As EventArgs) Handles tbbW4.Click
+    Private Sub tbbW4_Click(sender As Object, e As EventArgs) Handles tbbW4.Click
         If MenuTable.AllowTbb(TBB_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
             LineWidth(mnuW4, e)
         End If
     End Sub
 
-    Private Sub ToolStripButton12_Click(sender As Object, e As EventArgs) Handles tbbW5.Click
+    Private Sub tbbW5_Click(sender As Object, e As EventArgs) Handles tbbW5.Click
         If MenuTable.AllowTbb(TBB_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
             LineWidth(mnuW5, e)
         End If
     End Sub
 
-    Private Sub ToolStripButton13_Click(sender As Object, e As EventArgs) Handles tbbW8.Click
+    Private Sub tbbW8_Click(sender As Object, e As EventArgs) Handles tbbW8.Click
         If MenuTable.AllowTbb(TBB_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
             LineWidth(mnuW8, e)
         End If
     End Sub
 
-    Private Sub ToolStripButton14_Click(sender As Object, e As EventArgs) Handles tbbW10.Click
+    Private Sub tbbW10_Click(sender As Object, e As EventArgs) Handles tbbW10.Click
         If MenuTable.AllowTbb(TBB_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
             LineWidth(mnuW10, e)
         End If
@@ -577,7 +575,7 @@ Partial Public Class frmMain
         If ppc = True Then
             ppc = False
         End If
-        stsUpdatePos("", 2)
+        stsUpdatePos("", STS_POS_P2)
         PreviewOverlayHide()
 
         If flgImgSkip = False Then
@@ -632,7 +630,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub ToolStripButton1_Click_2(sender As Object, e As EventArgs) Handles tbbClr.Click
+    Private Sub tbbClr_Click(sender As Object, e As EventArgs) Handles tbbClr.Click
         If MenuTable.AllowTbb(TBB_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
             ClearToolStripMenuItem_Click(mnuClear, e)
         End If
@@ -694,7 +692,7 @@ Partial Public Class frmMain
     End Sub
 #Region "CHILD FORM"
 
-    Private Sub DebugToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles mnuDebug.Click
+    Private Sub mnuDebug_Click(sender As Object, e As EventArgs) Handles mnuDebug.Click
         frmChildOpen(frmDebug, False)
     End Sub
     Private Sub TraceAdd(x1 As Integer, y1 As Integer, x2 As Integer, y2 As Integer, deg As Single, mode As Integer, lwidth As Integer, lstyle As Integer, lcolor As Color)
@@ -789,13 +787,13 @@ Partial Public Class frmMain
         ImagePaste()
     End Sub
 
-    Private Sub ToolStripMenuItem36_Click(sender As Object, e As EventArgs) Handles mnuFitNow.Click
+    Private Sub mnuFitNow_Click(sender As Object, e As EventArgs) Handles mnuFitNow.Click
         If MenuTable.AllowMenu(MENU_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
             ExecuteAutoFitNow()
         End If
     End Sub
 
-    Private Sub ToolStripMenuItem37_Click(sender As Object, e As EventArgs) Handles mnuAutoFit.Click
+    Private Sub mnuAutoFit_Click(sender As Object, e As EventArgs) Handles mnuAutoFit.Click
         If MenuTable.AllowMenu(MENU_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
             ' チェック状態をトグルして反映
             AutoFitMode(Not mnuAutoFit.Checked)
@@ -815,19 +813,19 @@ Partial Public Class frmMain
 
 
 
-    Private Sub ToolStripMenuItem38_Click(sender As Object, e As EventArgs) Handles mnuTargetInfo.Click
+    Private Sub mnuTargetInfo_Click(sender As Object, e As EventArgs) Handles mnuTargetInfo.Click
         If MenuTable.AllowMenu(MENU_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
             frmChildOpen(frmTargetInfomation, True)
         End If
     End Sub
 
-    Private Sub TraceToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles mnuTrace.Click
+    Private Sub mnuTrace_Click(sender As Object, e As EventArgs) Handles mnuTrace.Click
         If MenuTable.AllowMenu(MENU_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
             frmChildOpen(frmTrace, False)
         End If
     End Sub
 
-    Private Sub ToolStripMenuItem17_Click(sender As Object, e As EventArgs) Handles mnuAlwaysTop.Click
+    Private Sub mnuAlwaysTop_Click(sender As Object, e As EventArgs) Handles mnuAlwaysTop.Click
         If MenuTable.AllowMenu(MENU_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
             ' The check mark is toggled before AlwaysTopProc runs, which is where the new state is
             ' read.
@@ -866,9 +864,8 @@ Partial Public Class frmMain
     End Function
     Private Function GetPointStatus(pos As Point) As String
 
-        Dim targetScreenPos = pbx.PointToScreen(pos)
         ' ここでMove先のスクリーン座標を使って色を取得
-        Dim col = GetColorAt(targetScreenPos)
+        Dim col = GetColorAt(pbx.PointToScreen(pos))
         ' The status text looks like "X:12 Y:34 #FF8000", with the colour as two hex digits each
         ' for R, G and B.
         Return $"X:{pos.X:D} Y:{pos.Y:D} #{col.R:X2}{col.G:X2}{col.B:X2}"
@@ -877,9 +874,8 @@ Partial Public Class frmMain
     Private Sub movemouse(e As MouseEventArgs)
         ' The offset is applied before the status is built, so the reported position and colour
         ' are those of the offset point.
-        Dim pPP As Point = ApplyCursorOffset(e.Location)
-        Dim str_pp As String = GetPointStatus(pPP)
-        stsUpdatePos(str_pp, 0)
+        Dim adjPos As Point = ApplyCursorOffset(e.Location)
+        stsUpdatePos(GetPointStatus(adjPos), STS_POS_AUTO)
     End Sub
 #End Region
     Private Sub GuideMouseMove(e As MouseEventArgs)

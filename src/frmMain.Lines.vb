@@ -4,8 +4,6 @@ Imports System.IO
 Imports System.Runtime.InteropServices
 Imports TGL.Diag
 Imports TGL.CM
-Imports TGL.FontAwesome.Sharp
-Imports System.Windows.Forms.VisualStyles.VisualStyleElement.ProgressBar
 
 
 Partial Public Class frmMain
@@ -224,7 +222,7 @@ Partial Public Class frmMain
         wx = CInt((pbx.Width / 2))
         wy = CInt((pbx.Height / 2))
 
-        CM.DebOut(String.Format("[CNT]W:{0}({1}) H:{2}({3})", pbx.Width.ToString, wx.ToString, pbx.Height.ToString, wy.ToString), &H40000000UI)
+        CM.DebOut(String.Format("[CNT]W:{0}({1}) H:{2}({3})", pbx.Width.ToString, wx.ToString, pbx.Height.ToString, wy.ToString), LVL_DEBUG)
 
         If lstyle = LINE_STYLE_DOT Then
             DrawCenterCrossDot(wx, wy, lcolor, lwidth)
@@ -258,8 +256,8 @@ Partial Public Class frmMain
                 g.Dispose()
                 Exit Sub
             Else
-                Dim px As Integer = cx - CInt(lwidth \ 2)
-                Dim py As Integer = cy - CInt(lwidth \ 2)
+                Dim px As Integer = cx - (lwidth \ 2)
+                Dim py As Integer = cy - (lwidth \ 2)
 
                 Dim dx As Integer = 0
                 Dim dy As Integer = lwidth * 2
@@ -335,7 +333,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub SizePostionToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles mnuPositionSize.Click
+    Private Sub mnuPositionSize_Click(sender As Object, e As EventArgs) Handles mnuPositionSize.Click
 
         If (IsGuideModeExtended() = True) Then
             Exit Sub
@@ -424,7 +422,7 @@ Partial Public Class frmMain
             Clipboard.SetDataObject(text, True, 10, 50)
             Return True
         Catch e As ExternalException
-            DebOut($"[ERR][CLIPBOARD][{e.Message}]", &H40000000UI)
+            DebOut($"[ERR][CLIPBOARD][{e.Message}]", LVL_DEBUG)
             Return False
         End Try
     End Function
@@ -516,14 +514,14 @@ Partial Public Class frmMain
                     p1.Y = y1
                     ppc = True
                     tr.flgSkip = True
-                    stsUpdatePos(GetPointStatus(p1), 1)
+                    stsUpdatePos(GetPointStatus(p1), STS_POS_P1)
                     PreviewOverlayDraw(p1)
                     stsUpdateDraw(String.Format("{0} A({1},{2})", strDraw, p1.X.ToString, p1.Y.ToString))
                     DebOut(String.Format("[INF][{0}][A][{1},{2}]", strDraw, p1.X.ToString, p1.Y.ToString), INF.UTIL)
                 Else
                     ppc = False
                     PreviewOverlayHide()
-                    stsUpdatePos("", 2)
+                    stsUpdatePos("", STS_POS_P2)
                     Dim r As Rectangle
                     GetTwoPointRectangle(p1, New Point(x1, y1), kShift, r)
                     ' A rectangle with zero width or height, such as two clicks on the same row,
@@ -547,30 +545,30 @@ Partial Public Class frmMain
             ' angle is recomputed from the points instead.
             stsUpdateDraw(String.Format("{0} ({1},{2})-({3},{4}) {5}°", strDraw, x1.ToString, y1.ToString, x2.ToString, y2.ToString, deg.ToString("F2")))
             If (flgInteractiveDraw = False) Then
-                Dim ss As Single = CalcAngleDeg(x1, y1, x2, y2, False)
+                Dim angle As Single = CalcAngleDeg(x1, y1, x2, y2, False)
                 If OptionCore.opt.p2pMode = 1 Then
-                    DrawLinePBX(x1, y1, x2, y2, ss, LINE_P, lwidth, lstyle, lcolor, False)
+                    DrawLinePBX(x1, y1, x2, y2, angle, LINE_P, lwidth, lstyle, lcolor, False)
                 Else
-                    DrawLinePBX(x1, y1, NOT_USED_POINT, NOT_USED_POINT, ss, AdjustALINE(x1, y1, x2, y2), lwidth, lstyle, lcolor, False)
+                    DrawLinePBX(x1, y1, NOT_USED_POINT, NOT_USED_POINT, angle, AdjustALINE(x1, y1, x2, y2), lwidth, lstyle, lcolor, False)
                 End If
-                tr.deg = ss
+                tr.deg = angle
             Else
                 If (ppc = False) Then
                     p1.X = x1
                     p1.Y = y1
                     ppc = True
                     tr.flgSkip = True
-                    stsUpdatePos(GetPointStatus(p1), 1)
+                    stsUpdatePos(GetPointStatus(p1), STS_POS_P1)
                     PreviewOverlayDraw(p1)
                     stsUpdateDraw(String.Format("{0} A({1},{2})", strDraw, p1.X.ToString, p1.Y.ToString))
                     DebOut(String.Format("[INF][P-P][P1][{0},{1}]", p1.X.ToString, p1.Y.ToString), INF.UTIL)
                 Else
 
                     ' The angle is taken from the stored p1 before ppc is cleared.
-                    Dim ss As Single = CalcAngleDeg(p1.X, p1.Y, x1, y1, False)
+                    Dim angle As Single = CalcAngleDeg(p1.X, p1.Y, x1, y1, False)
                     ppc = False
                     PreviewOverlayHide()
-                    stsUpdatePos("", 2)
+                    stsUpdatePos("", STS_POS_P2)
                     Dim p2 As Point
                     p2.X = x1
                     p2.Y = y1
@@ -578,38 +576,38 @@ Partial Public Class frmMain
                     ' 0.1234 is displayed as 12.
                     Dim dgap As Single = DiffGapColor(GetColorClient(p1), GetColorClient(p2))
                     DebOut(String.Format("[INF][P-P][P1][{0},{1}][P2][{2},{3}][{4}][{5}]", p1.X.ToString, p1.Y.ToString,
-                                                                   x1.ToString, y1.ToString, ss.ToString("F"), dgap.ToString("F4")), &H40000000UI)
+                                                                   x1.ToString, y1.ToString, angle.ToString("F"), dgap.ToString("F4")), LVL_DEBUG)
 
                     Dim newDeg As Single
                     ' newDeg goes only to the debug line below.
-                    If (ss > ANGLE_ZERO) Then newDeg = (ss - ANGLE_90) * ANGLE_MINUS_1 Else newDeg = (ss + ANGLE_90) * ANGLE_MINUS_1
-                    DebOut(String.Format("★★★ {0} ★★★", (newDeg).ToString), &H40000000UI)
+                    If (angle > ANGLE_ZERO) Then newDeg = (angle - ANGLE_90) * ANGLE_MINUS_1 Else newDeg = (angle + ANGLE_90) * ANGLE_MINUS_1
+                    DebOut(String.Format("★★★ {0} ★★★", (newDeg).ToString), LVL_DEBUG)
                     stsUpdateDraw(String.Format("{0} ({1},{2})-({3},{4}) {5}° ({6}%)", strDraw, p1.X.ToString, p1.Y.ToString,
-                                                                x1.ToString, y1.ToString, ss.ToString("F2"), CInt(dgap * 100.0F).ToString))
+                                                                x1.ToString, y1.ToString, angle.ToString("F2"), CInt(dgap * 100.0F).ToString))
                     If flgClipboard Then
                         If (CopyAngle = COPY_ANGLE_NORMAL) Then
-                            SetClipboardText(ss.ToString("F4"))
+                            SetClipboardText(angle.ToString("F4"))
                         ElseIf CopyAngle = COPY_ANGLE_LIGHTROOM Then
                             Dim lrDeg As Double
                             ' Positive and negative angles are shifted by ANGLE_90 in opposite
                             ' directions. ANGLE_ZERO itself takes the Else branch.
-                            If ss > ANGLE_ZERO Then lrDeg = ss - ANGLE_90 Else lrDeg = ss + ANGLE_90
+                            If angle > ANGLE_ZERO Then lrDeg = angle - ANGLE_90 Else lrDeg = angle + ANGLE_90
                             SetClipboardText((lrDeg).ToString("F4"))
                         End If
                     End If
                     ' p2pMode 0 draws an axis or angled line through the second point. Any other
                     ' value draws the segment between the two points.
                     If OptionCore.opt.p2pMode = 0 Then
-                        DrawLinePBX(x1, y1, NOT_USED_POINT, NOT_USED_POINT, ss, AdjustALINE(p1.X, p1.Y, x1, y1), lwidth, lstyle, lcolor, outLine)
+                        DrawLinePBX(x1, y1, NOT_USED_POINT, NOT_USED_POINT, angle, AdjustALINE(p1.X, p1.Y, x1, y1), lwidth, lstyle, lcolor, outLine)
                     Else
-                        DrawLinePBX(p1.X, p1.Y, x1, y1, ss, LINE_P, lwidth, lstyle, lcolor, outLine)
+                        DrawLinePBX(p1.X, p1.Y, x1, y1, angle, LINE_P, lwidth, lstyle, lcolor, outLine)
                     End If
 
                     tr.x1 = p1.X
                     tr.y1 = p1.Y
                     tr.x2 = x1
                     tr.y2 = y1
-                    tr.deg = ss
+                    tr.deg = angle
                 End If
             End If
         Else If dmode = LINE_C Then
@@ -620,7 +618,7 @@ Partial Public Class frmMain
 
         ' The primary guide is recorded before the mirrored one, so a full trace keeps the
         ' primary.
-        If (tflg = TRACE_LINE_ADD AndAlso CBool(tr.flgSkip) = False) Then
+        If (tflg = TRACE_LINE_ADD AndAlso tr.flgSkip = False) Then
             TraceAdd(tr.x1, tr.y1, tr.x2, tr.y2, tr.deg, tr.lmode, tr.lwidth, tr.lstyle, tr.lcolor)
         End If
         ' Adds a copy reflected about the centre of pbx, reusing tr so the same style is traced.
@@ -650,7 +648,7 @@ Partial Public Class frmMain
                 tr.y1 = y1
             End If
             ' The mirrored entry keeps the primary's x2, y2 and deg. Only H and V lines are mirrored.
-            If (tflg = TRACE_LINE_ADD AndAlso CBool(tr.flgSkip) = False AndAlso (dmode = LINE_H Or dmode = LINE_V)) Then
+            If (tflg = TRACE_LINE_ADD AndAlso tr.flgSkip = False AndAlso (dmode = LINE_H Or dmode = LINE_V)) Then
                 TraceAdd(tr.x1, tr.y1, tr.x2, tr.y2, tr.deg, tr.lmode, tr.lwidth, tr.lstyle, tr.lcolor)
             End If
         End If
@@ -742,11 +740,11 @@ Partial Public Class frmMain
             hw = FindWindow(Nothing, win_title)
             ' The error code is read straight after FindWindow, before the logging calls below
             ' run.
-            Dim x As Integer = Marshal.GetLastWin32Error()
+            Dim errCode As Integer = Marshal.GetLastWin32Error()
             If hw = IntPtr.Zero Then
                 DebOut(String.Format("[ERR][TGT][{0}]Not Found", win_title), ERR.UI And DF.TGL)
             End If
-            DebOut(String.Format("[DBG][TGT][ERR][{0}]", x), INF.UTIL)
+            DebOut(String.Format("[DBG][TGT][ERR][{0}]", errCode), INF.UTIL)
             ' With flg True, a minimised target is restored.
             If Not (flg = False) Then
                 If (IsIconic(hw) = True) Then

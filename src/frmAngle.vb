@@ -4,7 +4,7 @@ Option Explicit On
 Public Class frmAngle
 
     Private Sub frmLoad()
-        Call DebOut($"[INF][AGL][{frmMain.degDiagonal.ToString}]", &H40000000UI)
+        Call DebOut($"[INF][AGL][{frmMain.degDiagonal.ToString}]", LVL_DEBUG)
 
         ' The designer range is whole degrees 1 to 89; these lines widen it to 0.01–89.99 and must
         ' run before Value is set, because Value must lie between Minimum and Maximum.
@@ -49,7 +49,7 @@ Public Class frmAngle
 
     Public Sub NumUpDnLeaveProc(sender As Object, e As EventArgs) Handles numAngle.Leave
         Call NumUndo(CType(sender, NumericUpDown))
-        Call DebOut($"[DEB][NUM][{CType(sender, NumericUpDown).Value.ToString}]", &H40000000UI)
+        Call DebOut($"[DEB][NUM][{CType(sender, NumericUpDown).Value.ToString}]", LVL_DEBUG)
     End Sub
 
     Private Sub frmAngle_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing

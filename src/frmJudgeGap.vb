@@ -19,7 +19,7 @@ Public Class frmJudgeGap
 
     Public Sub NumUpDnLeaveProc(sender As Object, e As EventArgs) Handles numJudgeGap.Leave
         CM.NumUndo(CType(sender, NumericUpDown))
-        CM.DebOut($"[DEB][NUM][{CType(sender, NumericUpDown).Value.ToString}]", &H40000000UI)
+        CM.DebOut($"[DEB][NUM][{CType(sender, NumericUpDown).Value.ToString}]", CM.LVL_DEBUG)
     End Sub
 
     Private Sub frmJudgeGap_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing

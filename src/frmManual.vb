@@ -1,6 +1,6 @@
 ''' <summary>
 ''' One trace entry set by its numbers: position, angle, mode, width, style and colour.
-''' ManulEdit opens it modally on a row of the trace list and hands the result to
+''' ManualEdit opens it modally on a row of the trace list and hands the result to
 ''' frmTrace.TraceEditUpdate. Opened plainly (the debug menu's Manual), OK adds the entry to the
 ''' trace list as a new row.
 ''' </summary>
@@ -48,7 +48,7 @@ Public Class frmManual
     ''' Modal. On OK the edited entry goes to frmTrace.TraceEditUpdate, which writes it to the row
     ''' frmTrace.wIdx names; on Cancel nothing changes.
     ''' </summary>
-    Public Sub ManulEdit(ByVal trc As frmTrace.T_TRACE)
+    Public Sub ManualEdit(ByVal trc As frmTrace.T_TRACE)
         CM.DebOut("[DEB][MAN][EDT]", CM.DP_DEB_USER)
         ParamToForm(trc)
         ' A form left open from the debug menu cannot be shown modally while visible.
@@ -112,7 +112,7 @@ Public Class frmManual
     End Sub
 
     ''' <summary>
-    ''' Modal, the button's DialogResult closes the form and ManulEdit hands the entry on. Opened
+    ''' Modal, the button's DialogResult closes the form and ManualEdit hands the entry on. Opened
     ''' plainly, OK adds the entry as frmTrace's Add would.
     ''' </summary>
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click

@@ -43,10 +43,10 @@ Public Class frmPosSize
     ''' <summary>
     ''' Callers must clear flgUpdateTGL first, because every Value assignment here raises
     ''' ValueChanged. Each value must lie within its control's range, or the assignment throws. When
-    ''' flg is True, Owner must be set. For example, an owner at (100,100) sized 800x600 places this
+    ''' centerOnOwner is True, Owner must be set. For example, an owner at (100,100) sized 800x600 places this
     ''' 749x376 dialog at (125,212).
     ''' </summary>
-    Public Sub inzPosSizeTGL(flg As Boolean)
+    Public Sub inzPosSizeTGL(centerOnOwner As Boolean)
         Dim rect As Rectangle
         Call WindowPositionManager.GetVisibleWindowBounds(frmMain.Handle, rect)
         ' The gaps are the window size minus the draw-area size, as measured at this moment.
@@ -58,7 +58,7 @@ Public Class frmPosSize
         numHeightTGL.Value = rect.Height
         numPbxWidth.Value = frmMain.pbx.Width
         numPbxHeight.Value = frmMain.pbx.Height
-        If flg Then
+        If centerOnOwner Then
             Me.TopMost = frmMain.TopMost
             Me.Location = New Point(Me.Owner.Location.X + (Me.Owner.Width - Me.Width) \ 2, Me.Owner.Location.Y + (Me.Owner.Height - Me.Height) \ 2)
         End If
@@ -86,8 +86,7 @@ Public Class frmPosSize
         If frmMain.prmAFT.AFT_TARGET_TITLE = "" Then
             grpTarget.Enabled = False
         Else
-            Dim hwnd = frmMain.isExitTarget(frmMain.prmAFT.AFT_TARGET_TITLE, True)
-            PosSizeTarget(hwnd)
+            PosSizeTarget(frmMain.isExitTarget(frmMain.prmAFT.AFT_TARGET_TITLE, True))
         End If
     End Sub
 
@@ -99,7 +98,7 @@ Public Class frmPosSize
     Private Sub frmLoad()
         flgUpdateTGL = False
         flgUpdateTarget = False
-        DebOut("[DEB][POS]Load", &H40000000)
+        DebOut("[DEB][POS]Load", LVL_DEBUG)
         If LicenseManager.JudgeLicense(3) Then
             btnFileOpen.Enabled = True
             btnFileSave.Enabled = True
@@ -114,7 +113,7 @@ Public Class frmPosSize
         tip.SetToolTip(btnOptStart, "Set Current Values in Options")
         tip.SetToolTip(btnRev, "Invert Background Color")
         AdjustDPI()
-        DebOut($"[BTN][WIDTH:{btnFileOpen.Width}][HEIGHT:{btnFileOpen.Height}]", &H40000000)
+        DebOut($"[BTN][WIDTH:{btnFileOpen.Width}][HEIGHT:{btnFileOpen.Height}]", LVL_DEBUG)
         flgUpdateTGL = True
         flgUpdateTarget = True
     End Sub
@@ -167,19 +166,19 @@ Public Class frmPosSize
         End If
     End Sub
 
-    Private Sub numPosX_ValueChanged(sender As Object, e As EventArgs) Handles numLeftTGL.ValueChanged
+    Private Sub numLeftTGL_ValueChanged(sender As Object, e As EventArgs) Handles numLeftTGL.ValueChanged
         UpdateSizePosTGL()
     End Sub
 
-    Private Sub numPosY_ValueChanged(sender As Object, e As EventArgs) Handles numTopTGL.ValueChanged
+    Private Sub numTopTGL_ValueChanged(sender As Object, e As EventArgs) Handles numTopTGL.ValueChanged
         UpdateSizePosTGL()
     End Sub
 
-    Private Sub numSizeWidth_ValueChanged(sender As Object, e As EventArgs) Handles numWidthTGL.ValueChanged
+    Private Sub numWidthTGL_ValueChanged(sender As Object, e As EventArgs) Handles numWidthTGL.ValueChanged
         UpdateSizePosTGL()
     End Sub
 
-    Private Sub numSizeHeight_ValueChanged(sender As Object, e As EventArgs) Handles numHeightTGL.ValueChanged
+    Private Sub numHeightTGL_ValueChanged(sender As Object, e As EventArgs) Handles numHeightTGL.ValueChanged
         UpdateSizePosTGL()
     End Sub
 
@@ -198,7 +197,7 @@ Public Class frmPosSize
         sfdSave.AddExtension = True
         If sfdSave.ShowDialog(Me) = DialogResult.OK Then
             Dim fname = sfdSave.FileName
-            DebOut("[INF][POS][FIL][SAV][" & fname & "]", 1)
+            DebOut("[INF][POS][FIL][SAV][" & fname & "]", LVL_INFO)
             If Not SaveDataJson(fname) Then
                 ErrMsg("Failed to save the position file.", "")
             End If
@@ -212,7 +211,7 @@ Public Class frmPosSize
         ofdLoad.AddExtension = True
         If ofdLoad.ShowDialog(Me) = DialogResult.OK Then
             Dim fname = ofdLoad.FileName
-            DebOut("[INF][POS][FIL][LOD][" & fname & "]", 1)
+            DebOut("[INF][POS][FIL][LOD][" & fname & "]", LVL_INFO)
             If Not LoadDataJson(fname, errText) Then
                 ' LoadDataJson sets errText on every False return. This fallback covers an empty
                 ' text.
@@ -253,26 +252,26 @@ Public Class frmPosSize
             jrecord.DATA = jdata
 
             Dim json As String = JsonConvert.SerializeObject(jrecord, Formatting.Indented)
-            DebOut("[DEB][POS][SAV][JSN][" & json & "]", &H40000000)
+            DebOut("[DEB][POS][SAV][JSN][" & json & "]", LVL_DEBUG)
             File.WriteAllText(fname, json)
 
             Return True
         Catch ex As JsonSerializationException
-            DebOut("[ERR][POS][SAV]シリアライズ中にエラーが発生しました: " & ex.Message, &H80)
+            DebOut("[ERR][POS][SAV]シリアライズ中にエラーが発生しました: " & ex.Message, LVL_ERR)
         Catch ex As UnauthorizedAccessException
-            DebOut("[ERR][POS][SAV]アクセス権限エラー: " & ex.Message, &H80)
+            DebOut("[ERR][POS][SAV]アクセス権限エラー: " & ex.Message, LVL_ERR)
         Catch ex As ArgumentException
-            DebOut("[ERR][POS][SAV]無効なファイルパス: " & ex.Message, &H80)
+            DebOut("[ERR][POS][SAV]無効なファイルパス: " & ex.Message, LVL_ERR)
         Catch ex As PathTooLongException
-            DebOut("[ERR][POS][SAV]ファイルパスが長すぎます: " & ex.Message, &H80)
+            DebOut("[ERR][POS][SAV]ファイルパスが長すぎます: " & ex.Message, LVL_ERR)
         Catch ex As DirectoryNotFoundException
-            DebOut("[ERR][POS][SAV]ディレクトリが見つかりません: " & ex.Message, &H80)
+            DebOut("[ERR][POS][SAV]ディレクトリが見つかりません: " & ex.Message, LVL_ERR)
         Catch ex As IOException
-            DebOut("[ERR][POS][SAV]入出力エラー: " & ex.Message, &H80)
+            DebOut("[ERR][POS][SAV]入出力エラー: " & ex.Message, LVL_ERR)
         Catch ex As Security.SecurityException
-            DebOut("[ERR][POS][SAV]セキュリティエラー: " & ex.Message, &H80)
+            DebOut("[ERR][POS][SAV]セキュリティエラー: " & ex.Message, LVL_ERR)
         Catch ex As Exception
-            DebOut("[ERR][POS][SAV]予期しないエラーが発生しました: " & ex.Message, &H80)
+            DebOut("[ERR][POS][SAV]予期しないエラーが発生しました: " & ex.Message, LVL_ERR)
         End Try
 
         Return False
@@ -282,12 +281,12 @@ Public Class frmPosSize
         errText = ""
         Try
             Dim json As String = File.ReadAllText(fname)
-            DebOut("[DEB][POS][LOD][JSN][" & json & "]", &H40000000)
+            DebOut("[DEB][POS][LOD][JSN][" & json & "]", LVL_DEBUG)
             Dim jrecord = JsonConvert.DeserializeObject(Of T_POSITION_JSON_ROOT)(json)
 
             ' DeserializeObject gives Nothing for empty or "null" JSON text.
             If jrecord Is Nothing Then
-                DebOut("[ERR][POS][LOD]JSON root is null.", &H80)
+                DebOut("[ERR][POS][LOD]JSON root is null.", LVL_ERR)
                 errText = "Invalid position data."
                 Return False
             End If
@@ -295,13 +294,13 @@ Public Class frmPosSize
             ' The comparison is ordinal, so the FileType must match exactly, including case. A
             ' missing Version deserializes as 0 and is rejected.
             If Not String.Equals(jrecord.FileType, JSON_FILE_TYPE, StringComparison.Ordinal) Then
-                DebOut($"[ERR][POS][LOD]Invalid FileType.({jrecord.FileType})", &H80)
+                DebOut($"[ERR][POS][LOD]Invalid FileType.({jrecord.FileType})", LVL_ERR)
                 errText = "Not a Turbo Guide Line position file."
                 Return False
             End If
 
             If jrecord.Version <> JSON_VERSION Then
-                DebOut($"[ERR][POS][LOD]Invalid Version.({jrecord.Version.ToString()})", &H80)
+                DebOut($"[ERR][POS][LOD]Invalid Version.({jrecord.Version.ToString()})", LVL_ERR)
                 errText = "Unsupported position file version."
                 Return False
             End If
@@ -317,28 +316,28 @@ Public Class frmPosSize
 
             Return True
         Catch ex As JsonReaderException
-            DebOut("[ERR][POS][LOD]JSON形式が無効です: " & ex.Message, &H80)
+            DebOut("[ERR][POS][LOD]JSON形式が無効です: " & ex.Message, LVL_ERR)
         Catch ex As JsonSerializationException
-            DebOut("[ERR][POS][LOD]デシリアライズ中にエラーが発生しました: " & ex.Message, &H80)
+            DebOut("[ERR][POS][LOD]デシリアライズ中にエラーが発生しました: " & ex.Message, LVL_ERR)
         Catch ex As FileNotFoundException
-            DebOut("[ERR][POS][LOD]ファイルが見つかりません: " & ex.Message, &H80)
+            DebOut("[ERR][POS][LOD]ファイルが見つかりません: " & ex.Message, LVL_ERR)
         Catch ex As UnauthorizedAccessException
-            DebOut("[ERR][POS][LOD]アクセス権限エラー: " & ex.Message, &H80)
+            DebOut("[ERR][POS][LOD]アクセス権限エラー: " & ex.Message, LVL_ERR)
         Catch ex As ArgumentException
-            DebOut("[ERR][POS][LOD]無効なファイルパス: " & ex.Message, &H80)
+            DebOut("[ERR][POS][LOD]無効なファイルパス: " & ex.Message, LVL_ERR)
         Catch ex As PathTooLongException
-            DebOut("[ERR][POS][LOD]ファイルパスが長すぎます: " & ex.Message, &H80)
+            DebOut("[ERR][POS][LOD]ファイルパスが長すぎます: " & ex.Message, LVL_ERR)
         Catch ex As DirectoryNotFoundException
             ' DirectoryNotFoundException, PathTooLongException and FileNotFoundException derive
             ' from IOException. Their Catch blocks must stay above the IOException one, or they
             ' are never reached.
-            DebOut("[ERR][POS][LOD]ディレクトリが見つかりません: " & ex.Message, &H80)
+            DebOut("[ERR][POS][LOD]ディレクトリが見つかりません: " & ex.Message, LVL_ERR)
         Catch ex As IOException
-            DebOut("[ERR][POS][LOD]ファイル読み込み中にエラーが発生しました: " & ex.Message, &H80)
+            DebOut("[ERR][POS][LOD]ファイル読み込み中にエラーが発生しました: " & ex.Message, LVL_ERR)
         Catch ex As Security.SecurityException
-            DebOut("[ERR][POS][LOD]セキュリティエラー: " & ex.Message, &H80)
+            DebOut("[ERR][POS][LOD]セキュリティエラー: " & ex.Message, LVL_ERR)
         Catch ex As Exception
-            DebOut("[ERR][POS][LOD]予期しないエラーが発生しました: " & ex.Message, &H80)
+            DebOut("[ERR][POS][LOD]予期しないエラーが発生しました: " & ex.Message, LVL_ERR)
         End Try
 
         errText = "Failed to load the position file."
@@ -347,7 +346,7 @@ Public Class frmPosSize
 
     Private Function CheckValidate(jdata As T_POSITION_JSON_DATA) As Boolean
         If jdata Is Nothing Then
-            DebOut("[ERR][POS][LOD]DATA is null.", &H80)
+            DebOut("[ERR][POS][LOD]DATA is null.", LVL_ERR)
             Return False
         End If
 
@@ -364,7 +363,7 @@ Public Class frmPosSize
 
     Private Function CheckRectValidate(jrect As T_POSITION_JSON_RECT, numLeft As NumericUpDown, numTop As NumericUpDown, numWidth As NumericUpDown, numHeight As NumericUpDown, dataName As String) As Boolean
         If jrect Is Nothing Then
-            DebOut($"[ERR][POS][LOD]{dataName} is null.", &H80)
+            DebOut($"[ERR][POS][LOD]{dataName} is null.", LVL_ERR)
             Return False
         End If
 
@@ -394,7 +393,7 @@ Public Class frmPosSize
     ''' </summary>
     Private Function CheckNumericRange(value As Integer, num As NumericUpDown, dataName As String) As Boolean
         If value < num.Minimum OrElse value > num.Maximum Then
-            DebOut($"[ERR][POS][LOD]Out of range {dataName}.({value.ToString()})", &H80)
+            DebOut($"[ERR][POS][LOD]Out of range {dataName}.({value.ToString()})", LVL_ERR)
             Return False
         End If
 
@@ -466,24 +465,24 @@ Public Class frmPosSize
         frmOption.flgFromPS = False
     End Sub
 
-    Private Sub numPosLeftTarget_ValueChanged(sender As Object, e As EventArgs) Handles numLeftTarget.ValueChanged
+    Private Sub numLeftTarget_ValueChanged(sender As Object, e As EventArgs) Handles numLeftTarget.ValueChanged
         UpdateSizePosTarget()
     End Sub
 
-    Private Sub numPosTopTarget_ValueChanged(sender As Object, e As EventArgs) Handles numTopTarget.ValueChanged
+    Private Sub numTopTarget_ValueChanged(sender As Object, e As EventArgs) Handles numTopTarget.ValueChanged
         UpdateSizePosTarget()
     End Sub
 
-    Private Sub numSizeWidthTarget_ValueChanged(sender As Object, e As EventArgs) Handles numWidthTarget.ValueChanged
+    Private Sub numWidthTarget_ValueChanged(sender As Object, e As EventArgs) Handles numWidthTarget.ValueChanged
         UpdateSizePosTarget()
     End Sub
 
-    Private Sub numSizeHeightTarget_ValueChanged(sender As Object, e As EventArgs) Handles numHeightTarget.ValueChanged
+    Private Sub numHeightTarget_ValueChanged(sender As Object, e As EventArgs) Handles numHeightTarget.ValueChanged
         UpdateSizePosTarget()
     End Sub
 
     Private Sub frmPosSize_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
-        DebOut("[DEB][POS]Show", &H40000000)
+        DebOut("[DEB][POS]Show", LVL_DEBUG)
         flgShow = True
         ShowFormSize(Me)
         ' BeginInvoke defers the focus until Shown has finished. CanFocus skips it when the
@@ -500,7 +499,7 @@ Public Class frmPosSize
     ''' </summary>
     Public Sub NumUpDnLeaveProc(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles numLeftTGL.Leave, numLeftTarget.Leave, numTopTGL.Leave, numTopTarget.Leave, numWidthTGL.Leave, numWidthTarget.Leave, numHeightTGL.Leave, numHeightTarget.Leave
         NumUndo(DirectCast(sender, NumericUpDown))
-        DebOut($"[DEB][NUM][{DirectCast(sender, NumericUpDown).Value.ToString()}]", &H40000000)
+        DebOut($"[DEB][NUM][{DirectCast(sender, NumericUpDown).Value.ToString()}]", LVL_DEBUG)
     End Sub
 
     Private Sub frmPosSize_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing

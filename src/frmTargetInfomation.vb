@@ -30,7 +30,7 @@ Public Class frmTargetInfomation
         Dim hWnd As IntPtr
         Dim rc As New RECT()
 
-        Call DebOut($"[INF][TGT][{frmMain.prmAFT.AFT_TARGET_TITLE}]", 1UI)
+        Call DebOut($"[INF][TGT][{frmMain.prmAFT.AFT_TARGET_TITLE}]", LVL_INFO)
 
         ' Both early exits return before TopMost is copied from frmMain.
         If (frmMain.prmAFT.AFT_TARGET_TITLE = "") Then

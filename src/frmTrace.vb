@@ -49,7 +49,7 @@ Public Class frmTrace
     End Class
 
     ' JSON root structure for Trace data.
-    Private Class T_TRACEJASON_ROOT
+    Private Class T_TRACEJSON_ROOT
         Public Property FileType As String
         Public Property Version As Integer
         Public Property DATA As List(Of T_TRACEJSON)
@@ -88,7 +88,7 @@ Public Class frmTrace
     Private Const CHK_COLOR_LO = 0
     Private Const CHK_COLOR_HI = 9
 
-    <System.Runtime.InteropServices.DllImport("Kerdnel32.dll", EntryPoint:="GetPrivateProfileString")>
+    <System.Runtime.InteropServices.DllImport("Kernel32.dll", EntryPoint:="GetPrivateProfileString")>
     Public Shared Function GetPrivateProfileString(ByVal lpAppName As String, ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As System.Text.StringBuilder, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
     End Function
 
@@ -479,10 +479,10 @@ Public Class frmTrace
 
             CM.DebOut("[DEB][TRC][LOD][JSN][" & JSON_STR & "]", CM.DP_DEB_USER)
 
-            Dim TRACE_ROOT As T_TRACEJASON_ROOT
+            Dim TRACE_ROOT As T_TRACEJSON_ROOT
 
             Try
-                TRACE_ROOT = Newtonsoft.Json.JsonConvert.DeserializeObject(Of T_TRACEJASON_ROOT)(JSON_STR)
+                TRACE_ROOT = Newtonsoft.Json.JsonConvert.DeserializeObject(Of T_TRACEJSON_ROOT)(JSON_STR)
 
                 If TRACE_ROOT Is Nothing Then
                     CM.DebOut("[ERR][TRC][LOD]JSON root is null.", CM.DP_ERR)
@@ -640,7 +640,7 @@ Public Class frmTrace
             End If
         Next
 
-        Dim w_root As New T_TRACEJASON_ROOT
+        Dim w_root As New T_TRACEJSON_ROOT
 
         w_root.FileType = JSON_FILE_TYPE
         w_root.Version = JSON_VERSION
@@ -758,13 +758,13 @@ Public Class frmTrace
                 ' Modes 45, 44, 42 and 40 have dedicated drawers that take no end point. Mesh and
                 ' margin use only x1. Every other mode goes through goLine with both points and
                 ' the angle.
-                If wTRC.lmode = 45 Then
+                If wTRC.lmode = frmMain.LINE_MESH Then
                     frmMain.mesh(wTRC.x1, wTRC.lcolor, wTRC.lwidth, wTRC.lstyle, False)
-                ElseIf wTRC.lmode = 44 Then
+                ElseIf wTRC.lmode = frmMain.LINE_MARGIN Then
                     frmMain.LineMargin(wTRC.x1, wTRC.lcolor, wTRC.lwidth, wTRC.lstyle, False)
-                ElseIf wTRC.lmode = 42 Then
+                ElseIf wTRC.lmode = frmMain.LINE_EDGE Then
                     frmMain.Edge(wTRC.lcolor, wTRC.lwidth, wTRC.lstyle, False)
-                ElseIf wTRC.lmode = 40 Then
+                ElseIf wTRC.lmode = frmMain.LINE_CENTECROSS Then
                     frmMain.CenterCross(wTRC.lcolor, wTRC.lwidth, wTRC.lstyle, False)
                 Else
                     frmMain.goLine(wTRC.lmode, wTRC.x1, wTRC.y1, wTRC.x2, wTRC.y2, wTRC.deg, wTRC.lcolor, wTRC.lwidth, wTRC.lstyle, False, -1, False, False, False, True)
@@ -883,15 +883,15 @@ Public Class frmTrace
     End Sub
 
     ''' <summary>
-    ''' wIdx holds the target row only while frmManual.ManulEdit runs. TraceEditUpdate reads it then
+    ''' wIdx holds the target row only while frmManual.ManualEdit runs. TraceEditUpdate reads it then
     ''' to choose between appending and overwriting. It returns to -1 afterwards.
     ''' </summary>
     Public Sub TraceEditSub(ByVal idx As Integer, ByVal trc As T_TRACE)
 
         CM.DebOut($"[TRC][EDT][SUB]idx:{idx.ToString()}", CM.DP_DEB_USER)
         wIdx = idx
-        frmManual.ManulEdit(trc)
-        wIdx = -1
+        frmManual.ManualEdit(trc)
+        wIdx = TRACE_NOT_EDIT
     End Sub
 
     ''' <summary>
@@ -906,7 +906,7 @@ Public Class frmTrace
         Else
             TracePutListeView(wIdx, trc)
         End If
-        wIdx = -1
+        wIdx = TRACE_NOT_EDIT
     End Sub
 
     ''' <summary>
@@ -925,7 +925,7 @@ Public Class frmTrace
         trc.deg = 0
         trc.lmode = frmMain.DEFAULT_LINE
         trc.lwidth = 3
-        trc.lstyle = 0
+        trc.lstyle = LINE_STYLE_SOLID
         trc.lcolor = frmMain.GetDrawColorCode(0)
 
         TraceEditSub(TRACE_ADD_EDIT, trc)
@@ -1011,27 +1011,27 @@ Public Class frmTrace
         Dim ret As String
 
         Select Case lmode
-            Case 10
+            Case frmMain.LINE_H
                 ret = "HLINE"
-            Case 11
+            Case frmMain.LINE_V
                 ret = "VLINE"
-            Case 12
+            Case frmMain.LINE_A
                 ret = "ANGLE"
-            Case 13
+            Case frmMain.LINE_R
                 ret = "RECTANGLE"
-            Case 14
+            Case frmMain.LINE_M
                 ret = "CIRCLE"
-            Case 15
+            Case frmMain.LINE_P
                 ret = "P2P"
-            Case 16
+            Case frmMain.LINE_C
                 ret = "CROSS"
-            Case 40
+            Case frmMain.LINE_CENTECROSS
                 ret = "CENTER_CROSS"
-            Case 42
+            Case frmMain.LINE_EDGE
                 ret = "EDGE"
-            Case 44
+            Case frmMain.LINE_MARGIN
                 ret = "MARGIN"
-            Case 45
+            Case frmMain.LINE_MESH
                 ret = "MESH"
             Case Else
                 ret = "***"
@@ -1051,27 +1051,27 @@ Public Class frmTrace
 
         Select Case mode.Trim().ToUpperInvariant()
             Case "HLINE"
-                lmode = 10
+                lmode = frmMain.LINE_H
             Case "VLINE"
-                lmode = 11
+                lmode = frmMain.LINE_V
             Case "ANGLE"
-                lmode = 12
+                lmode = frmMain.LINE_A
             Case "RECTANGLE"
-                lmode = 13
+                lmode = frmMain.LINE_R
             Case "CIRCLE"
-                lmode = 14
+                lmode = frmMain.LINE_M
             Case "P2P"
-                lmode = 15
+                lmode = frmMain.LINE_P
             Case "CROSS"
-                lmode = 16
+                lmode = frmMain.LINE_C
             Case "CENTER_CROSS"
-                lmode = 40
+                lmode = frmMain.LINE_CENTECROSS
             Case "EDGE"
-                lmode = 42
+                lmode = frmMain.LINE_EDGE
             Case "MARGIN"
-                lmode = 44
+                lmode = frmMain.LINE_MARGIN
             Case "MESH"
-                lmode = 45
+                lmode = frmMain.LINE_MESH
             Case Else
                 Return False
         End Select
@@ -1082,11 +1082,11 @@ Public Class frmTrace
         Dim ret As String
 
         Select Case lstyle
-            Case 0
+            Case LINE_STYLE_SOLID
                 ret = "SOLID"
-            Case 1
+            Case LINE_STYLE_DASH
                 ret = "DASH"
-            Case 2
+            Case LINE_STYLE_DOT
                 ret = "DOT"
             Case Else
                 ret = "***"
@@ -1106,11 +1106,11 @@ Public Class frmTrace
 
         Select Case style.Trim().ToUpperInvariant()
             Case "SOLID"
-                lstyle = 0
+                lstyle = LINE_STYLE_SOLID
             Case "DASH"
-                lstyle = 1
+                lstyle = LINE_STYLE_DASH
             Case "DOT"
-                lstyle = 2
+                lstyle = LINE_STYLE_DOT
             Case Else
                 Return False
         End Select

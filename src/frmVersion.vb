@@ -33,8 +33,8 @@ Public Class frmVersion
         Dim fileVersion As String = asm.GetCustomAttribute(Of AssemblyFileVersionAttribute)()?.Version ' AssemblyFileVersion
         Dim copyright As String = asm.GetCustomAttribute(Of AssemblyCopyrightAttribute)()?.Copyright
 
-        Dim VersionInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(System.Windows.Forms.Application.ExecutablePath)
-        Dim version As String = $"{VersionInfo.FileMajorPart}.{VersionInfo.FileMinorPart}.{VersionInfo.FileBuildPart}"
+        Dim exeVersionInfo = System.Diagnostics.FileVersionInfo.GetVersionInfo(System.Windows.Forms.Application.ExecutablePath)
+        Dim version As String = $"{exeVersionInfo.FileMajorPart}.{exeVersionInfo.FileMinorPart}.{exeVersionInfo.FileBuildPart}"
         ' ===== 表示 =====
         txtVersion.Clear()
         lblTitle.Text = $"{title}"

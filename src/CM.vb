@@ -10,7 +10,7 @@ Module CM
     ' Debug/Log output lvl
     Public Const LVL_LOG As UInteger = &H80000000UI
     Public Const LVL_DEBUG As UInteger = &H40000000UI
-    Public Const LVL_ERR_CRTICAL As UInteger = &H10UI
+    Public Const LVL_ERR_CRITICAL As UInteger = &H10UI
     Public Const LVL_ERR_HIGH As UInteger = &H20UI
     Public Const LVL_ERR_LOW As UInteger = &H40UI
     Public Const LVL_ERR As UInteger = &H80UI
@@ -71,17 +71,17 @@ Module CM
         ' Title is Nothing when the assembly has no AssemblyTitleAttribute, and the caption then
         ' starts with " - ". A Nothing title argument compares equal to "" below, so it gets the
         ' default suffix.
-        Dim debout_title As String = asm.GetCustomAttribute(Of System.Reflection.AssemblyTitleAttribute)()?.Title
+        Dim caption As String = asm.GetCustomAttribute(Of System.Reflection.AssemblyTitleAttribute)()?.Title
 
         ' キャプション設定
         If title <> "" Then
-            debout_title = $"{debout_title} - {title}"
+            caption = $"{caption} - {title}"
         Else
-            debout_title = $"{debout_title} - Confirm"
+            caption = $"{caption} - Confirm"
         End If
 
         ' Button2 is No, so pressing Enter declines.
-        Dim res = MessageBox.Show(msg, $"{debout_title}", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
+        Dim res = MessageBox.Show(msg, $"{caption}", MessageBoxButtons.YesNo, MessageBoxIcon.Question, MessageBoxDefaultButton.Button2)
         DebOut(msg, LVL_DEBUG)
         Return res
     End Function
@@ -89,32 +89,32 @@ Module CM
     Public Sub ErrMsg(msg As String, Optional title As String = "")
         ' AppBase名を取得
         Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-        Dim debout_title As String = asm.GetCustomAttribute(Of System.Reflection.AssemblyTitleAttribute)()?.Title
+        Dim caption As String = asm.GetCustomAttribute(Of System.Reflection.AssemblyTitleAttribute)()?.Title
 
         ' キャプション設定
         If title <> "" Then
-            debout_title = $"{debout_title} - {title}"
+            caption = $"{caption} - {title}"
         Else
-            debout_title = $"{debout_title} - Error"
+            caption = $"{caption} - Error"
         End If
 
-        MessageBox.Show(msg, $"{debout_title}", MessageBoxButtons.OK, MessageBoxIcon.Error)
+        MessageBox.Show(msg, $"{caption}", MessageBoxButtons.OK, MessageBoxIcon.Error)
         DebOut(msg, LVL_ERR)
     End Sub
 
     Public Sub InfoMsg(msg As String, Optional title As String = "")
         ' AppBase名を取得
         Dim asm As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
-        Dim debout_title As String = asm.GetCustomAttribute(Of System.Reflection.AssemblyTitleAttribute)()?.Title
+        Dim caption As String = asm.GetCustomAttribute(Of System.Reflection.AssemblyTitleAttribute)()?.Title
 
         ' キャプション設定
         If title <> "" Then
-            debout_title = $"{debout_title} - {title}"
+            caption = $"{caption} - {title}"
         Else
-            debout_title = $"{debout_title} - Infomation"
+            caption = $"{caption} - Infomation"
         End If
 
-        MessageBox.Show(msg, $"{debout_title}", MessageBoxButtons.OK, MessageBoxIcon.Information)
+        MessageBox.Show(msg, $"{caption}", MessageBoxButtons.OK, MessageBoxIcon.Information)
         DebOut(msg, LVL_INFO)
     End Sub
 
@@ -289,9 +289,8 @@ Module CM
     Public Function GetExeExtFileName(ext As String) As String
         Dim app As String = GetAppName()
 
-        Dim data_folder As String = GetAppDataFolder()
         ' ext is passed without a dot: app "Tool" with ext "ini" gives "<data folder>\Tool.ini".
-        Return Path.Combine(data_folder, app & "." & ext)
+        Return Path.Combine(GetAppDataFolder(), app & "." & ext)
     End Function
 
     Public Sub ValueWithinRange(nud As NumericUpDown, targetValue As Single, defaultValue As Single)

@@ -66,7 +66,7 @@ Module DEMO
     End Function
     Private Function isBreak() As Boolean
         If frmMain._ESC_KEY_ = True Then
-            CM.DebOut("[DEM]Break", &H40000000UI)
+            CM.DebOut("[DEM]Break", LVL_DEBUG)
             ' Clearing the flag means one Esc press is reported by exactly one isBreak call. The
             ' True result must be passed up for the demo to stop.
             frmMain._ESC_KEY_ = False
@@ -77,18 +77,18 @@ Module DEMO
     End Function
 
     Public Sub demoGo()
-        Dim ts1 As String = frmMain.stsCount.Text
-        Dim bc1 As Color = frmMain.stsCount.BackColor
-        Dim fc1 As Color = frmMain.stsCount.ForeColor
+        Dim savedText As String = frmMain.stsCount.Text
+        Dim savedBackColor As Color = frmMain.stsCount.BackColor
+        Dim savedForeColor As Color = frmMain.stsCount.ForeColor
         frmMain.stsCount.BackColor = Color.Blue
         frmMain.stsCount.ForeColor = Color.White
         frmMain.stsCount.Text = "DEMO"
         ' play sets opt.p2pMode to 0 and later to 1. The caller's value is kept here and put back
         ' after the loop, and the status label is restored the same way.
-        Dim pp As Integer = OptionCore.opt.p2pMode
+        Dim savedP2pMode As Integer = OptionCore.opt.p2pMode
         Application.UseWaitCursor = True
         Application.DoEvents()
-        CM.DebOut("[DEB][DEM]Start", &H40000000UI)
+        CM.DebOut("[DEB][DEM]Start", LVL_DEBUG)
         '-----------------------------------
         demoWindowSize(DEMO_LEFT, DEMO_TOP, DEMO_WIDTH, DEMO_HEIGHT)
         ' Two 100 ms passes give the resize time to show before the first image.
@@ -99,12 +99,12 @@ Module DEMO
             If play() Then Exit Do
             brk = WAIT(5000)
         Loop
-        CM.DebOut("[DEB][DEM]Finish", &H40000000UI)
+        CM.DebOut("[DEB][DEM]Finish", LVL_DEBUG)
         '-----------------------------------
-        frmMain.stsCount.Text = ts1
-        frmMain.stsCount.BackColor = bc1
-        frmMain.stsCount.ForeColor = fc1
-        OptionCore.opt.p2pMode = pp
+        frmMain.stsCount.Text = savedText
+        frmMain.stsCount.BackColor = savedBackColor
+        frmMain.stsCount.ForeColor = savedForeColor
+        OptionCore.opt.p2pMode = savedP2pMode
         ' With False this waits a single 100 ms step before the wait cursor is removed.
         ClearImage(False)
         Application.UseWaitCursor = False
@@ -127,15 +127,14 @@ Module DEMO
             GetManifestResourceStream(img_name)
             ' pbxに図を表示する
             ' The copy keeps no hold on the stream, which is closed when the Using block ends.
-            Dim img = New Bitmap(System.Drawing.Image.FromStream(stream))
-            frmMain.pbx.Image = img
+            frmMain.pbx.Image = New Bitmap(System.Drawing.Image.FromStream(stream))
             ' Normal mode draws the image unscaled from the top-left corner of pbx.
             frmMain.pbx.SizeMode = PictureBoxSizeMode.Normal
             Application.DoEvents()
         End Using
     End Sub
 
-    Private Function screnn_clear(ByVal flg As Boolean) As Boolean
+    Private Function screen_clear(ByVal flg As Boolean) As Boolean
         frmMain.ClearClient(False, False, False)
         If flg = True Then
             ' Both branches go through WAIT so the cleared screen repaints. True adds a 500 ms
@@ -162,13 +161,13 @@ Module DEMO
             ' Modes 45 and 44 use only x1, modes 42 and 40 use no coordinates, and every other
             ' mode goes to goLine with all fields.
             Select Case dt.lmode
-                Case 45
+                Case frmMain.LINE_MESH
                     frmMain.mesh(dt.x1, frmMain.GetDrawColorCode(dt.lcolor), dt.lwidth, dt.lstyle, False)
-                Case 44
+                Case frmMain.LINE_MARGIN
                     frmMain.LineMargin(dt.x1, frmMain.GetDrawColorCode(dt.lcolor), dt.lwidth, dt.lstyle, False)
-                Case 42
+                Case frmMain.LINE_EDGE
                     frmMain.Edge(frmMain.GetDrawColorCode(dt.lcolor), dt.lwidth, dt.lstyle, False)
-                Case 40
+                Case frmMain.LINE_CENTECROSS
                     frmMain.CenterCross(frmMain.GetDrawColorCode(dt.lcolor), dt.lwidth, dt.lstyle, False)
                 Case Else
                     '15,10,11,13,14
@@ -304,8 +303,8 @@ Module DEMO
     New T_DEMODATA With {.x1 = 211, .y1 = 594, .x2 = 241, .y2 = 628, .deg = 49, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 3000}
     }
     Public Function play() As Boolean
-        CM.DebOut("[DEM][1/6]", &H40000000UI)
-        If screnn_clear(True) Then Return True
+        CM.DebOut("[DEM][1/6]", LVL_DEBUG)
+        If screen_clear(True) Then Return True
         ' The name must match the embedded resource's manifest name exactly. An unknown name makes
         ' GetManifestResourceStream return Nothing, and Image.FromStream then throws.
         LoadImage("TGL.demo_img.jpg")
@@ -315,10 +314,10 @@ Module DEMO
             Return True
         End If
 
-        CM.DebOut("[DEM][2/6]", &H40000000UI)
+        CM.DebOut("[DEM][2/6]", LVL_DEBUG)
         ' This step runs with 0 and step 5 runs with 1; demoGo restores the caller's value
         ' afterwards.
-        OptionCore.opt.p2pMode = 0
+        OptionCore.opt.p2pMode = P2PMODE_FULL
         If ClearImage(False) Then Return True
         LoadImage("TGL.demo_img.jpg")
         If WAIT(3000) Then Return True
@@ -327,7 +326,7 @@ Module DEMO
             Return True
         End If
 
-        CM.DebOut("[DEM][3/6]", &H40000000UI)
+        CM.DebOut("[DEM][3/6]", LVL_DEBUG)
         If ClearImage(False) Then Return True
         LoadImage("TGL.demo_img2.jpg")
         frmMain.chgOpacity(0.8, False)
@@ -343,7 +342,7 @@ Module DEMO
         frmMain.chgOpacity(1, False)
         If brk OrElse WAIT(1000) Then Return True
 
-        CM.DebOut("[DEM][4/6]", &H40000000UI)
+        CM.DebOut("[DEM][4/6]", LVL_DEBUG)
         If ClearImage(False) Then Return True
         LoadImage("TGL.demo_img2.jpg")
         If playdemo(demodata5) Then
@@ -351,15 +350,15 @@ Module DEMO
         End If
         If WAIT(3000) Then Return True
 
-        CM.DebOut("[DEM][5/6]", &H40000000UI)
-        If screnn_clear(False) Then Return True
+        CM.DebOut("[DEM][5/6]", LVL_DEBUG)
+        If screen_clear(False) Then Return True
         LoadImage("TGL.demo_img.jpg")
-        OptionCore.opt.p2pMode = 1
+        OptionCore.opt.p2pMode = P2PMODE_SHORT
         If playdemo(demodata1) Then
             Return True
         End If
 
-        CM.DebOut("[DEM][6/6]", &H40000000UI)
+        CM.DebOut("[DEM][6/6]", LVL_DEBUG)
         If ClearImage(False) Then Return True
         LoadImage("TGL.demo_img2.jpg")
         If playdemo(demodata3) Then

@@ -486,13 +486,12 @@ Public Module DpiScaleModule
             ' A fixed label with no recorded width is logged and left unchanged rather than scaled
             ' from its current width.
             If Not fixedStatusSize.TryGetValue(targetStatusLabel, existing) Then
-                CM.DebOut(String.Format("[DPI][STS][SCL][ERR][Name:{0}][Base:NotCaptured]", targetStatusLabel.Name), 128UI)
+                CM.DebOut(String.Format("[DPI][STS][SCL][ERR][Name:{0}][Base:NotCaptured]", targetStatusLabel.Name), LVL_ERR)
                 Continue For
             End If
 
             ' Example: a width of 120 designed at 192 becomes 90 at 144, with a minimum of 1.
-            Dim scaledWidth As Integer = Math.Max(1, CInt(CDbl(existing.DesignWidth) * currentDpi / designDpi))
-            targetStatusLabel.Width = scaledWidth
+            targetStatusLabel.Width = Math.Max(1, CInt(CDbl(existing.DesignWidth) * currentDpi / designDpi))
         Next
 
         If performLayout Then
@@ -560,17 +559,17 @@ Public Module DpiScaleModule
         method = GetType(ToolStrip).GetMethod("RescaleConstantsForDpi", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic,
                                               Nothing, New Type() {GetType(Integer), GetType(Integer)}, Nothing)
         If method Is Nothing Then
-            CM.DebOut(String.Format("[DPI][TS][RSC][ERR][Name:{0}][Method:NotFound]", target.Name), 128UI)
+            CM.DebOut(String.Format("[DPI][TS][RSC][ERR][Name:{0}][Method:NotFound]", target.Name), LVL_ERR)
             Return False
         End If
 
         Try
             method.Invoke(target, New Object() {oldDpi, newDpi})
             target.PerformLayout()
-            CM.DebOut(String.Format("[DPI][TS][RSC][Name:{0}][Old:{1}][New:{2}]", target.Name, oldDpi, newDpi), 1073741824UI)
+            CM.DebOut(String.Format("[DPI][TS][RSC][Name:{0}][Old:{1}][New:{2}]", target.Name, oldDpi, newDpi), LVL_DEBUG)
             Return True
         Catch ex As Exception
-            CM.DebOut(String.Format("[DPI][TS][RSC][ERR][Name:{0}][{1}:{2}]", target.Name, ex.GetType.Name, ex.Message), 128UI)
+            CM.DebOut(String.Format("[DPI][TS][RSC][ERR][Name:{0}][{1}:{2}]", target.Name, ex.GetType.Name, ex.Message), LVL_ERR)
             Return False
         End Try
     End Function
@@ -649,7 +648,7 @@ Public Module DpiScaleModule
 
     Public Function GetDPI(frm As Form) As Integer
         Dim currentDpi As Integer = frm.DeviceDpi
-        CM.DebOut(String.Format("[DPI][Name:{0}][DPI:{1}]", frm.Name, currentDpi), 1073741824UI)
+        CM.DebOut(String.Format("[DPI][Name:{0}][DPI:{1}]", frm.Name, currentDpi), LVL_DEBUG)
         Return currentDpi
     End Function
 End Module

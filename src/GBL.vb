@@ -1,5 +1,3 @@
-Imports System.Net.Http.Headers
-
 Module GBL
     ''' <summary>
     ''' The phase values rise in startup order, and BOOT_MODE starts at BOOT_STARTUP.

@@ -37,7 +37,7 @@ Public Class INIFile
     ''' </summary>
     Sub New(ByVal iniFilePath As String)
         If String.IsNullOrWhiteSpace(iniFilePath) Then
-            Call DebOut(String.Format("[ERR][INI][File Not Found][{0}]", iniFilePath), 1073741824UI)
+            Call DebOut(String.Format("[ERR][INI][File Not Found][{0}]", iniFilePath), LVL_DEBUG)
             ' VB compares Nothing as equal to "", so the message box appears only for a
             ' whitespace-only path, while a null or empty path is only logged.
             If iniFilePath <> "" Then
@@ -55,10 +55,10 @@ Public Class INIFile
 
         ' The capacity limits what the API can return, so values longer than the buffer come back
         ' truncated.
-        Dim keyName As New StringBuilder(BUF_SIZE)
-        keyName.Clear()
-        GetPrivateProfileString(section, key, defaultValue, keyName, keyName.Capacity, filePath)
-        Return keyName.ToString()
+        Dim valueBuffer As New StringBuilder(BUF_SIZE)
+        valueBuffer.Clear()
+        GetPrivateProfileString(section, key, defaultValue, valueBuffer, valueBuffer.Capacity, filePath)
+        Return valueBuffer.ToString()
     End Function
 
     Function ReadValueInt(
@@ -75,16 +75,16 @@ Public Class INIFile
     ByVal key As String,
     ByVal defaultValue As Single) As Single
 
-        Dim keyName As New StringBuilder(BUF_SIZE)
-        keyName.Clear()
+        Dim valueBuffer As New StringBuilder(BUF_SIZE)
+        valueBuffer.Clear()
 
         ' defaultValue is passed as text, so a missing key returns it as a string that is trimmed
         ' and parsed below like a stored value.
-        Call GetPrivateProfileString(section, key, defaultValue, keyName, keyName.Capacity, filePath)
+        Call GetPrivateProfileString(section, key, defaultValue, valueBuffer, valueBuffer.Capacity, filePath)
 
-        Dim Tmp As String = keyName.ToString().Trim()
+        Dim valueText As String = valueBuffer.ToString().Trim()
 
-        If String.IsNullOrEmpty(Tmp) Then
+        If String.IsNullOrEmpty(valueText) Then
             Return defaultValue
         End If
 
@@ -93,7 +93,7 @@ Public Class INIFile
 
         ' The invariant culture reads "1.5" the same under any locale, matching the format
         ' WriteValueSingle writes. Text that fails to parse falls back to defaultValue.
-        If Single.TryParse(Tmp, NumberStyles.Float, culture, result) Then
+        If Single.TryParse(valueText, NumberStyles.Float, culture, result) Then
             Return result
         Else
             Return defaultValue ' 無効な文字列の場合、デフォルト値を返す
@@ -105,27 +105,27 @@ Public Class INIFile
     ByVal key As String,
     ByVal defaultValue As Boolean) As Boolean
 
-        Dim keyName As New StringBuilder(BUF_SIZE)
-        keyName.Clear()
+        Dim valueBuffer As New StringBuilder(BUF_SIZE)
+        valueBuffer.Clear()
 
         ' defaultValue becomes "True" or "False" here, which Boolean.TryParse accepts, so a
         ' missing key returns the default.
-        Call GetPrivateProfileString(section, key, defaultValue, keyName, keyName.Capacity, filePath)
+        Call GetPrivateProfileString(section, key, defaultValue, valueBuffer, valueBuffer.Capacity, filePath)
 
         Dim BoolVal As Boolean
-        Dim Tmp As String = keyName.ToString().Trim()
+        Dim valueText As String = valueBuffer.ToString().Trim()
 
-        If String.IsNullOrEmpty(Tmp) Then
+        If String.IsNullOrEmpty(valueText) Then
             Return defaultValue
         End If
 
         ' Accepts "true" and "false" in any letter case, and also "1" and "0". Any other text
         ' returns defaultValue.
-        If Boolean.TryParse(Tmp, BoolVal) Then
+        If Boolean.TryParse(valueText, BoolVal) Then
             Return BoolVal
-        ElseIf Tmp = "1" Then
+        ElseIf valueText = "1" Then
             Return True
-        ElseIf Tmp = "0" Then
+        ElseIf valueText = "0" Then
             Return False
         Else
             ' 無効な文字列の場合、デフォルト値を返す
@@ -138,12 +138,12 @@ Public Class INIFile
     ByVal key As String,
     ByVal value As String)
 
-        Dim cx As Integer = WritePrivateProfileString(section, key, value, Me.filePath)
+        Dim writeResult As Integer = WritePrivateProfileString(section, key, value, Me.filePath)
         ' A zero return means the write failed. The failure is logged and shown, but no exception
         ' reaches the caller.
-        If cx = 0 Then
+        If writeResult = 0 Then
             Dim msg As String = "[ERR][INI][WWRI][" + Me.filePath + "][" + section + "][" + key + "][" + value + "]"
-            Call DebOut(msg, 1073741824UI)
+            Call DebOut(msg, LVL_DEBUG)
             Call ErrMsg(msg)
         End If
     End Sub
@@ -161,8 +161,7 @@ Public Class INIFile
     ByVal value As Integer)
 
         ' 数値を文字列に変換
-        Dim valueString As String = value.ToString(Globalization.CultureInfo.InvariantCulture)
-        Call WriteValueEx(section, key, valueString)
+        Call WriteValueEx(section, key, value.ToString(Globalization.CultureInfo.InvariantCulture))
     End Sub
 
     Sub WriteValueSingle(
@@ -173,8 +172,7 @@ Public Class INIFile
         Dim culture As CultureInfo = CultureInfo.InvariantCulture
         ' Invariant formatting keeps the decimal separator a dot, so ReadValueSingle can parse the
         ' value back.
-        Dim valueString As String = value.ToString(culture)
-        Call WriteValueEx(section, key, valueString)
+        Call WriteValueEx(section, key, value.ToString(culture))
     End Sub
 
     Sub WriteValueBool(
@@ -183,7 +181,6 @@ Public Class INIFile
     ByVal value As Boolean)
 
         ' Writes "True" or "False", which ReadValueBool reads back.
-        Dim valueString As String = value.ToString()
-        Call WriteValueEx(section, key, valueString)
+        Call WriteValueEx(section, key, value.ToString())
     End Sub
 End Class

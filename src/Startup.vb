@@ -1,5 +1,3 @@
-Imports SCRIPTAUTO.Commands
-
 Module Startup
     Public DpiModeSetResult As Boolean
 
@@ -15,17 +13,15 @@ Module Startup
     End Sub
 
     Private Sub PreArgsProc()
-        Dim prms As System.Collections.ObjectModel.ReadOnlyCollection(Of String) = My.Application.CommandLineArgs
-
-        Dim argv As Dictionary(Of String, String) = CM.ParseArguments("/", prms)
+        Dim argv As Dictionary(Of String, String) = CM.ParseArguments("/", My.Application.CommandLineArgs)
 
         If argv.Count > 0 Then
-            For Each as1 As KeyValuePair(Of String, String) In argv
-                CM.DebOut(String.Format("[DEB][ARG][KEY][{0}]", as1.Key), &H40000000UI)
-                Select Case as1.Key
+            For Each arg As KeyValuePair(Of String, String) In argv
+                CM.DebOut(String.Format("[DEB][ARG][KEY][{0}]", arg.Key), LVL_DEBUG)
+                Select Case arg.Key
                     Case "CALIBRATION"
                 End Select
-                CM.DebOut(String.Format("[ARG][{0}][{1}]", as1.Key, as1.Value), &H40000000UI)
+                CM.DebOut(String.Format("[ARG][{0}][{1}]", arg.Key, arg.Value), LVL_DEBUG)
             Next
         End If
 

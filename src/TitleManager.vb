@@ -43,64 +43,64 @@ Public Class TitleManager
 
     ''' <summary>
     ''' Example: AppTitle "App", LicenseTitle "Pro", stored status "Run", TITLE_ADD with msg "x"
-    ''' gives "App Pro &lt;Run x&gt;". Kflg False drops the brackets.
+    ''' gives "App Pro &lt;Run x&gt;". useBrackets False drops the brackets.
     ''' </summary>
-    Public Sub UpdateTitle(msg As String, mode As Integer, Optional Kflg As Boolean = True)
-        Dim text1 As String = ""
-        Dim text2 As String = ""
-        Dim text3 As String = ""
-        Dim text4 As String = ""
-        Dim text5 As String = ""
-        Dim LT As String = ""
+    Public Sub UpdateTitle(msg As String, mode As Integer, Optional useBrackets As Boolean = True)
+        Dim fixedPart As String = ""
+        Dim statusPart As String = ""
+        Dim infoPart As String = ""
+        Dim posPart As String = ""
+        Dim bracketPart As String = ""
+        Dim licensePart As String = ""
 
-        ' --- LicenseTitleをLTに格納（空でない場合にスペース追加）---
-        If titleMsg.LicenseTitle <> "" Then LT = " " & titleMsg.LicenseTitle
+        ' --- LicenseTitleをlicensePartに格納（空でない場合にスペース追加）---
+        If titleMsg.LicenseTitle <> "" Then licensePart = " " & titleMsg.LicenseTitle
         ' --- 必ず表示するタイトル部 ---
-        text1 = titleMsg.AppTitle & LT
+        fixedPart = titleMsg.AppTitle & licensePart
 
         ' --- 可変部を生成 ---
         Select Case mode
             Case TITLE_UPDATE
-                text2 = msg
-                text3 = ""
-                text4 = ""
+                statusPart = msg
+                infoPart = ""
+                posPart = ""
             Case TITLE_KEEP
-                text2 = titleMsg.main
-                text3 = ""
-                text4 = ""
+                statusPart = titleMsg.main
+                infoPart = ""
+                posPart = ""
             Case TITLE_ADD
-                text2 = titleMsg.main
+                statusPart = titleMsg.main
                 ' The leading space is stored with the info, so it separates status and info when
                 ' they are joined.
-                text3 = " " & msg
-                text4 = ""
+                infoPart = " " & msg
+                posPart = ""
             Case TITLE_MPOSINFO
-                text2 = titleMsg.main
-                text3 = titleMsg.info
-                text4 = msg
+                statusPart = titleMsg.main
+                infoPart = titleMsg.info
+                posPart = msg
             Case Else
-                text2 = titleMsg.main
-                text3 = titleMsg.info
-                text4 = ""
+                statusPart = titleMsg.main
+                infoPart = titleMsg.info
+                posPart = ""
         End Select
 
         ' --- 〈〉でくくる部分 ---
-        titleMsg.main = text2
-        titleMsg.info = text3
-        text5 = text2 & text3
-        If text5 <> "" Then
-            If Kflg = True Then
-                text5 = "<" & text5 & ">"
+        titleMsg.main = statusPart
+        titleMsg.info = infoPart
+        bracketPart = statusPart & infoPart
+        If bracketPart <> "" Then
+            If useBrackets = True Then
+                bracketPart = "<" & bracketPart & ">"
             End If
         End If
 
         ' --- 最終連結 ---
-        If text4 = "" AndAlso text5 = "" Then
-            targetForm.Text = text1
+        If posPart = "" AndAlso bracketPart = "" Then
+            targetForm.Text = fixedPart
         Else
-            Dim result As String = text1
-            If text4 <> "" Then result &= " " & text4
-            If text5 <> "" Then result &= " " & text5
+            Dim result As String = fixedPart
+            If posPart <> "" Then result &= " " & posPart
+            If bracketPart <> "" Then result &= " " & bracketPart
             targetForm.Text = result
         End If
     End Sub

@@ -90,8 +90,8 @@ Public Module common_declare
 	Public Const IMAGE_SKIP_YES = True
 	Public Const IMAGE_SKIP_NO = False
 
-	Public Const CLEAR_TRACSE_YES = True
-	Public Const CLEAR_TRACSE_NO = False
+	Public Const CLEAR_TRACE_YES = True
+	Public Const CLEAR_TRACE_NO = False
 
 	Public Const IMAGE_MODE_NONE = 0       '画像を伸縮しない。ウィンドウを画像ジャストサイズに
 	Public Const IMAGE_MDOE_STRETCH = 1    '画像を伸縮する。

@@ -731,11 +731,11 @@ Public Module CmdFwBuilder
 
         Select Case text.Trim().ToUpperInvariant()
             Case "SOLID"
-                value = 0
+                value = LINE_STYLE_SOLID
             Case "DASH"
-                value = 1
+                value = LINE_STYLE_DASH
             Case "DOT"
-                value = 2
+                value = LINE_STYLE_DOT
             Case Else
                 Return False
         End Select
@@ -752,13 +752,13 @@ Public Module CmdFwBuilder
 
         Select Case text.Trim().ToUpperInvariant()
             Case "NORMAL"
-                value = 0
+                value = IMAGE_MODE_NONE
             Case "STRETCH"
-                value = 1
+                value = IMAGE_MDOE_STRETCH
             Case "CENTER"
-                value = 2
+                value = IMAGE_MDOE_CENTER
             Case "ZOOM"
-                value = 3
+                value = IMAGE_MODE_ZOOM
             Case Else
                 Return False
         End Select
@@ -775,9 +775,9 @@ Public Module CmdFwBuilder
 
         Select Case text.Trim().ToUpperInvariant()
             Case "FULL"
-                value = 0
+                value = P2PMODE_FULL
             Case "SHORT"
-                value = 1
+                value = P2PMODE_SHORT
             Case Else
                 Return False
         End Select

@@ -30,7 +30,7 @@ Public Module CmdFwExecute
 
         Dim filePath = NormalizeExistingFilePath(inputPath)
         If filePath = "" Then
-            CM.DebOut($"[ERR][CMD][LOAD][PATH][{inputPath}]", 128)
+            CM.DebOut($"[ERR][CMD][LOAD][PATH][{inputPath}]", LVL_ERR)
             CM.ErrMsg($"The command file was not found or the path is invalid.{vbCrLf}Please check the file path and try again.", "")
             Return
         End If
@@ -45,9 +45,9 @@ Public Module CmdFwExecute
         Try
             Dim loadResult = CmdFwFileLoader.Load(filePath)
             If loadResult.Success = False Then
-                CM.DebOut($"[ERR][CMD][LOAD][{filePath}][{loadResult.ErrorMessage}]", 128)
+                CM.DebOut($"[ERR][CMD][LOAD][{filePath}][{loadResult.ErrorMessage}]", LVL_ERR)
                 If loadResult.Exception IsNot Nothing Then
-                    CM.DebOut(loadResult.Exception.ToString(), 128)
+                    CM.DebOut(loadResult.Exception.ToString(), LVL_ERR)
                 End If
                 CM.ErrMsg(loadResult.ErrorMessage, "")
                 Return
@@ -63,7 +63,7 @@ Public Module CmdFwExecute
             End If
 
             Dim idx As Integer
-            Dim i As Integer
+            Dim traceCount As Integer
 
             idx = 0
             While (idx < totalLines)
@@ -74,7 +74,7 @@ Public Module CmdFwExecute
                     If parseResult.Status = CmdFwCommon.CMDFW_PARSE_STATUS.SKIP Then Continue While
 
                     If parseResult.Status = CmdFwCommon.CMDFW_PARSE_STATUS.INVALID Then
-                        CM.DebOut($"[ERR][CMD][PAR][L{idx + 1}][{parseResult.ErrorMessage}][{loadResult.Lines(idx).Text}]", 128)
+                        CM.DebOut($"[ERR][CMD][PAR][L{idx + 1}][{parseResult.ErrorMessage}][{loadResult.Lines(idx).Text}]", LVL_ERR)
 
                         parseErrors.Add($"Line {idx + 1}: {parseResult.ErrorMessage}")
                         Continue While
@@ -84,7 +84,7 @@ Public Module CmdFwExecute
                     ' directory.
                     Dim buildResult = CmdFwBuilder.Build(parseResult.Command, Path.GetDirectoryName(filePath))
                     If buildResult.Success = False Then
-                        CM.DebOut($"[ERR][CMD][VAL][L{idx + 1}][{parseResult.Command.CommandName}][{buildResult.ErrorMessage}]", 128)
+                        CM.DebOut($"[ERR][CMD][VAL][L{idx + 1}][{parseResult.Command.CommandName}][{buildResult.ErrorMessage}]", LVL_ERR)
 
                         parseErrors.Add($"Line {idx + 1}: {buildResult.ErrorMessage}")
                         Continue While
@@ -94,10 +94,10 @@ Public Module CmdFwExecute
                     ' but errors collected so far are still shown with the limit message.
                     If CmdFwDispatcher.IsTraceCommand(buildResult.Command.CommandType) AndAlso _
                         frmTrace.isTraceEntry() = False Then
-                        i = frmTrace.TraceCountGet()
+                        traceCount = frmTrace.TraceCountGet()
                         Dim traceLimit = frmTrace.TraceLimitGet()
 
-                        CM.DebOut($"[ERR][CMD][TRC][L{idx + 1}][{parseResult.Command.CommandName}][CNT:{i}/{traceLimit}]", 128)
+                        CM.DebOut($"[ERR][CMD][TRC][L{idx + 1}][{parseResult.Command.CommandName}][CNT:{traceCount}/{traceLimit}]", LVL_ERR)
 
                         limitMessage = $"Guide line limit reached at line {idx + 1}.{vbCrLf}Command execution was stopped."
                         Exit While
@@ -137,8 +137,8 @@ Public Module CmdFwExecute
 
             Return
         Catch ex As Exception
-            CM.DebOut($"[ERR][CMD][EXC][{filePath}]", 128)
-            CM.DebOut(ex.ToString(), 128)
+            CM.DebOut($"[ERR][CMD][EXC][{filePath}]", LVL_ERR)
+            CM.DebOut(ex.ToString(), LVL_ERR)
 
             If parseErrors.Count > 0 Then
                 CM.ErrMsg($"An error occurred while executing the command file.{vbCrLf}{vbCrLf}" & BuildCommandErrorMessage(parseErrors), "")

@@ -27,7 +27,7 @@ Public Module CmdFwFileLoader
 
                     ' Checked only when more data remains. Exactly 2000 lines load; the 2001st
                     ' line fails the whole file.
-                    If result.Lines.Count >= 2000 Then
+                    If result.Lines.Count >= CmdFwCommon.CMDFW_MAX_LINES Then
                         result.ErrorMessage =
                             $"The command file contains too many lines.{vbCrLf}" &
                             $"Maximum: 2000 lines."
@@ -41,7 +41,7 @@ Public Module CmdFwFileLoader
 
                     ' Length counts UTF-16 characters, not bytes. An over-long line rejects the
                     ' entire file rather than being skipped.
-                    If text.Length > 1024 Then
+                    If text.Length > CmdFwCommon.CMDFW_MAX_LINE_LENGTH Then
                         result.ErrorMessage =
                             $"Line {result.Lines.Count + 1} is too long.{vbCrLf}" &
                             $"Maximum: 1024 characters per line."

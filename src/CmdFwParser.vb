@@ -24,7 +24,7 @@ Public Module CmdFwParser
         End If
 
         ' A comment must start the trimmed line. A "#" later in the line is ordinary text.
-        If text(0) = "#"c Then
+        If text(0) = CmdFwCommon.CMDFW_COMMENT_PREFIX Then
             result.Status = CmdFwCommon.CMDFW_PARSE_STATUS.SKIP
             Return result
         End If

@@ -53,7 +53,7 @@ Public Module CmdFwValueCheck
 
     Public Function IsValidFitNo(ByVal value As Integer) As Boolean
         If value < 1 Then Return False
-        If value > 9 Then Return False
+        If value > FIT_MAX Then Return False
         Return True
     End Function
 
@@ -66,7 +66,7 @@ Public Module CmdFwValueCheck
 
     Public Function IsValidLineStyle(ByVal value As Integer) As Boolean
         Select Case value
-            Case 0, 1, 2
+            Case LINE_STYLE_SOLID, LINE_STYLE_DASH, LINE_STYLE_DOT
                 Return True
             Case Else
                 Return False
@@ -74,7 +74,7 @@ Public Module CmdFwValueCheck
     End Function
 
     Public Function IsValidP2PMode(ByVal value As Integer) As Boolean
-        Return value = 0 OrElse value = 1
+        Return value = P2PMODE_FULL OrElse value = P2PMODE_SHORT
     End Function
 
     ''' <summary>

@@ -16,7 +16,7 @@ Public Module CmdTgl
     End Sub
 
     Public Sub CmdExtended(ByVal frm As frmMain, ByVal prm As CmdFwCommon.T_CMDFW_BOOL_PARAM)
-        frm.SetGuideMode(If(prm.Value, 1, 0), False)
+        frm.SetGuideMode(If(prm.Value, frmMain.GUIDE_MODE_EXTENDED, frmMain.GUIDE_MODE_NORMAL), False)
     End Sub
 
     Public Sub CmdTransparent(ByVal frm As frmMain, ByVal prm As CmdFwCommon.T_CMDFW_INT_PARAM)
@@ -33,22 +33,22 @@ Public Module CmdTgl
 
         Select Case commandType
             Case CmdFwCommon.CMDFW_COMMAND_TYPE.VLINE
-                mode = 11
+                mode = frmMain.LINE_V
             Case CmdFwCommon.CMDFW_COMMAND_TYPE.HLINE
-                mode = 10
+                mode = frmMain.LINE_H
             Case CmdFwCommon.CMDFW_COMMAND_TYPE.CROSS
-                mode = 16
+                mode = frmMain.LINE_C
             ' An unexpected type throws here, and Execute rethrows it with the line number
             ' attached.
             Case Else
                 Throw New InvalidOperationException("Invalid point-line command type.")
         End Select
 
-        frm.goLine(mode, prm.X, prm.Y, 0, 0, 0.0!, prm.Color, prm.Width, prm.Style, False, 1, False, False, False, True)
+        frm.goLine(mode, prm.X, prm.Y, 0, 0, 0.0!, prm.Color, prm.Width, prm.Style, False, TRACE_LINE_ADD, False, False, False, True)
     End Sub
 
     Public Sub CmdAngle(ByVal frm As frmMain, ByVal prm As CmdFwCommon.T_CMDFW_ANGLE_LINE_PARAM)
-        frm.goLine(12, prm.X, prm.Y, 0, 0, prm.Angle, prm.Color, prm.Width, prm.Style, False, 1, False, False, False, True)
+        frm.goLine(frmMain.LINE_A, prm.X, prm.Y, 0, 0, prm.Angle, prm.Color, prm.Width, prm.Style, False, TRACE_LINE_ADD, False, False, False, True)
     End Sub
 
     Public Sub CmdAreaLine(ByVal frm As frmMain, ByVal commandType As CmdFwCommon.CMDFW_COMMAND_TYPE, ByVal prm As CmdFwCommon.T_CMDFW_AREA_LINE_PARAM)
@@ -56,15 +56,15 @@ Public Module CmdTgl
 
         Select Case commandType
             Case CmdFwCommon.CMDFW_COMMAND_TYPE.RECT
-                mode = 13
+                mode = frmMain.LINE_R
             Case CmdFwCommon.CMDFW_COMMAND_TYPE.CIRCLE
-                mode = 14
+                mode = frmMain.LINE_M
             Case Else
                 Throw New InvalidOperationException("Invalid area-line command type.")
         End Select
 
         ' Equal is passed only for rectangle and circle commands.
-        frm.goLine(mode, prm.X1, prm.Y1, prm.X2, prm.Y2, 0.0!, prm.Color, prm.Width, prm.Style, False, 1, False, prm.Equal, False, True)
+        frm.goLine(mode, prm.X1, prm.Y1, prm.X2, prm.Y2, 0.0!, prm.Color, prm.Width, prm.Style, False, TRACE_LINE_ADD, False, prm.Equal, False, True)
     End Sub
 
     Public Sub CmdPointPoint(ByVal frm As frmMain, ByVal prm As CmdFwCommon.T_CMDFW_P2P_LINE_PARAM)
@@ -74,7 +74,7 @@ Public Module CmdTgl
 
         Try
             OptionCore.opt.p2pMode = prm.Mode
-            frm.goLine(15, prm.X1, prm.Y1, prm.X2, prm.Y2, 0.0!, prm.Color, prm.Width, prm.Style, False, 1, False, False, False, False)
+            frm.goLine(frmMain.LINE_P, prm.X1, prm.Y1, prm.X2, prm.Y2, 0.0!, prm.Color, prm.Width, prm.Style, False, TRACE_LINE_ADD, False, False, False, False)
         Finally
             OptionCore.opt.p2pMode = previousMode
         End Try

@@ -134,7 +134,7 @@ Public Class GuideOverlayForm
         If Bounds <> rc Then
             Bounds = rc
         End If
-        CM.DebOut(String.Format("[DEB][GOL][BND][{0}][{1}]", Text, rc.ToString()), &H40000000UI)
+        CM.DebOut(String.Format("[DEB][GOL][BND][{0}][{1}]", Text, rc.ToString()), LVL_DEBUG)
     End Sub
 
     Private Sub CreateBitmaps(ByVal w As Integer, ByVal h As Integer)

@@ -61,21 +61,21 @@ Friend NotInheritable Class MouseZoomForm
 		ShowInTaskbar = False
 		StartPosition = Windows.Forms.FormStartPosition.Manual
 		DoubleBuffered = True
-		ClientSize = New System.Drawing.Size(320I, 320I)
-		BackColor = System.Drawing.Color.FromArgb(&HFF000000)
+		ClientSize = New System.Drawing.Size(MOUSE_ZOOM_FORM_WIDTH, MOUSE_ZOOM_FORM_HEIGHT)
+		BackColor = System.Drawing.Color.FromArgb(MOUSE_ZOOM_BACKGROUND_COLOR)
 		Text = "Mouse Zoom"
 
-		Me.zoomScale = 4
+		Me.zoomScale = MOUSE_ZOOM_DEFAULT_SCALE
 		Me.zoomPosition = MouseZoomPosition.TopRight
 		Me.invertCross = False
 		Me.cursorOffsetX = 0I
 		Me.cursorOffsetY = 0I
-		Me.zoomMargin = 8I
-		Me.zoomBorderWidth = 2.0F
+		Me.zoomMargin = MOUSE_ZOOM_MARGIN
+		Me.zoomBorderWidth = MOUSE_ZOOM_BORDER_WIDTH
 
 		Me.timUpdate = New Timer()
 		' 16 ms gives roughly 60 updates per second.
-		Me.timUpdate.Interval = 16I
+		Me.timUpdate.Interval = MOUSE_ZOOM_UPDATE_INTERVAL
 		AddHandler Me.timUpdate.Tick, AddressOf Me.timUpdate_Tick
 	End Sub
 
@@ -284,11 +284,11 @@ Friend NotInheritable Class MouseZoomForm
 			dpi = Me.ownerForm.DeviceDpi
 		End If
 
-		Dim clientSz As System.Drawing.Size = New System.Drawing.Size(Me.ScaleIntegerByDpi(320I, dpi), Me.ScaleIntegerByDpi(320I, dpi))
+		Dim clientSz As System.Drawing.Size = New System.Drawing.Size(Me.ScaleIntegerByDpi(MOUSE_ZOOM_FORM_WIDTH, dpi), Me.ScaleIntegerByDpi(MOUSE_ZOOM_FORM_HEIGHT, dpi))
 
 		If Me.ClientSize <> clientSz Then Me.ClientSize = clientSz
-		Me.zoomMargin = Me.ScaleIntegerByDpi(8I, dpi)
-		Me.zoomBorderWidth = Me.ScaleSingleByDpi(2.0F, dpi)
+		Me.zoomMargin = Me.ScaleIntegerByDpi(MOUSE_ZOOM_MARGIN, dpi)
+		Me.zoomBorderWidth = Me.ScaleSingleByDpi(MOUSE_ZOOM_BORDER_WIDTH, dpi)
 	End Sub
 
 	Private Function ScaleIntegerByDpi(ByVal value As Integer, ByVal dpi As Integer) As Integer
@@ -403,7 +403,7 @@ Friend NotInheritable Class MouseZoomForm
 			Using g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(Me.frameImage)
 				' Clearing first stops areas outside the capture from keeping content from the
 				' previous frame.
-				g.Clear(System.Drawing.Color.FromArgb(&HFF000000))
+				g.Clear(System.Drawing.Color.FromArgb(MOUSE_ZOOM_BACKGROUND_COLOR))
 
 				If visibleRect.Width > 0I AndAlso visibleRect.Height > 0I Then
 					Dim destX As Integer = visibleRect.X - sourceRect.X
@@ -460,9 +460,9 @@ Friend NotInheritable Class MouseZoomForm
 	Private Sub DrawNormalCenterCross(ByVal g As System.Drawing.Graphics)
 		Dim centerX As Integer = Me.ClientSize.Width \ 2I
 		Dim centerY As Integer = Me.ClientSize.Height \ 2I
-		Dim crossColor As System.Drawing.Color = System.Drawing.Color.FromArgb(&HFF000000)
+		Dim crossColor As System.Drawing.Color = System.Drawing.Color.FromArgb(MOUSE_ZOOM_CROSS_COLOR)
 
-		Using p As Pen = New Pen(crossColor, 1.0F)
+		Using p As Pen = New Pen(crossColor, MOUSE_ZOOM_CROSS_WIDTH)
 
 			p.DashStyle = Drawing2D.DashStyle.Dot
 			g.SmoothingMode = Drawing2D.SmoothingMode.None
@@ -549,7 +549,7 @@ Friend NotInheritable Class MouseZoomForm
 	Private Sub DrawPanelBorder(ByVal g As System.Drawing.Graphics)
 		If Me.ClientSize.Width <= 0I OrElse Me.ClientSize.Height <= 0I Then Return
 
-		Dim borderColor As System.Drawing.Color = System.Drawing.Color.FromArgb(&HFF000000)
+		Dim borderColor As System.Drawing.Color = System.Drawing.Color.FromArgb(MOUSE_ZOOM_BORDER_COLOR)
 		' The pen is centred on the path, so the half-width inset keeps the whole stroke inside
 		' the client. Example: width 2 on 320 gives x1 = 1 and x2 = 318, covering pixels 0 to 319.
 		Dim borderOffset As Single = Me.zoomBorderWidth / 2.0F

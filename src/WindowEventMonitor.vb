@@ -25,14 +25,14 @@ Public Module WindowEventMonitor
     Private lastBounds As Rectangle
 
     ''' <summary>
-    ''' Starts watching the window whose title is title, every n ms (0: every DEFAULT_INTERVAL ms).
-    ''' Callers stop the watch before starting another.
+    ''' Starts watching the window whose title is title, every intervalMs ms (0: every
+    ''' DEFAULT_INTERVAL ms). Callers stop the watch before starting another.
     ''' </summary>
-    Public Sub StartMonitoring(n As Integer, title As String)
+    Public Sub StartMonitoring(intervalMs As Integer, title As String)
         monTitle = title
         lastBounds = Rectangle.Empty
         timMonitor = New System.Windows.Forms.Timer()
-        timMonitor.Interval = If(n > 0, n, DEFAULT_INTERVAL)
+        timMonitor.Interval = If(intervalMs > 0, intervalMs, DEFAULT_INTERVAL)
         AddHandler timMonitor.Tick, AddressOf timMonitor_Tick
         timMonitor.Start()
         CM.DebOut($"[DEB][MON][STA][{title}][{timMonitor.Interval}]", DF.AFT)

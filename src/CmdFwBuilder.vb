@@ -754,9 +754,9 @@ Public Module CmdFwBuilder
             Case "NORMAL"
                 value = IMAGE_MODE_NONE
             Case "STRETCH"
-                value = IMAGE_MDOE_STRETCH
+                value = IMAGE_MODE_STRETCH
             Case "CENTER"
-                value = IMAGE_MDOE_CENTER
+                value = IMAGE_MODE_CENTER
             Case "ZOOM"
                 value = IMAGE_MODE_ZOOM
             Case Else

@@ -167,7 +167,7 @@ Module DEMO
                     frmMain.LineMargin(dt.x1, frmMain.GetDrawColorCode(dt.lcolor), dt.lwidth, dt.lstyle, False)
                 Case frmMain.LINE_EDGE
                     frmMain.Edge(frmMain.GetDrawColorCode(dt.lcolor), dt.lwidth, dt.lstyle, False)
-                Case frmMain.LINE_CENTECROSS
+                Case frmMain.LINE_CENTERCROSS
                     frmMain.CenterCross(frmMain.GetDrawColorCode(dt.lcolor), dt.lwidth, dt.lstyle, False)
                 Case Else
                     '15,10,11,13,14

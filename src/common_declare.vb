@@ -94,8 +94,8 @@ Public Module common_declare
 	Public Const CLEAR_TRACE_NO = False
 
 	Public Const IMAGE_MODE_NONE = 0       '画像を伸縮しない。ウィンドウを画像ジャストサイズに
-	Public Const IMAGE_MDOE_STRETCH = 1    '画像を伸縮する。
-	Public Const IMAGE_MDOE_CENTER = 2     '画像は伸縮されず、中央に配置
+	Public Const IMAGE_MODE_STRETCH = 1    '画像を伸縮する。
+	Public Const IMAGE_MODE_CENTER = 2     '画像は伸縮されず、中央に配置
 	Public Const IMAGE_MODE_ZOOM = 3       '画像はアスペクトを維持し、ウィンドウ内にピッタリに配置
 
 	Public Const ZERO = 0
@@ -103,7 +103,7 @@ Public Module common_declare
 	''' <summary>
 	''' Status text for a shape that ends without being drawn.
 	''' </summary>
-	Public Const ED As String = ""
+	Public Const NOT_DRAWN_STATUS As String = ""
 	Public Const ANGLE_ZERO = 0
 	Public Const ANGLE_90 = 90
 	Public Const ANGLE_MINUS_1 = -1
@@ -132,7 +132,7 @@ Public Module common_declare
 	''' </summary>
 	Public Const DEFAULT_BACKCOLOR = "#FFFFFF"
 	Public Const DEFAULT_ALWAYSTOP = False
-	Public Const DEFAULT_AUTOTRPAINT = True
+	Public Const DEFAULT_AUTOREPAINT = True
 
 	''' <summary>
 	''' 0 is IMAGE_MODE_NONE.
@@ -189,7 +189,7 @@ Public Module common_declare
 	Public Const DEFAULT_AFT_W_TGL = 0
 	Public Const DEFAULT_AFT_H_TGL = 0
 
-	Public Const DEFAULT_FIT_TTITLE = ""
+	Public Const DEFAULT_FIT_TITLE = ""
 	Public Const DEFAULT_FIT_MENU = ""
 	Public Const DEFAULT_FIT_X_TARGET = 0
 	Public Const DEFAULT_FIT_Y_TARGET = 0
@@ -200,7 +200,7 @@ Public Module common_declare
 	Public Const DEFAULT_GTK_CTRL = False
 	Public Const DEFAULT_GTK_SHIFT = False
 	Public Const DEFAULT_GTK_ALT = False
-	Public Const DEFAULT_GTk_KEY = ""
+	Public Const DEFAULT_GTK_KEY = ""
 
 	Public Const DEFAULT_MOUSE_RIGHT = 0
 	Public Const DEFAULT_MOUSE_CENTER = 0

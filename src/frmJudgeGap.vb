@@ -1,14 +1,14 @@
 Public Class frmJudgeGap
     Private Sub frmLoad()
         ' Assigning a Value outside Minimum (1) and Maximum (default 100) throws.
-        numJudgeGap.Value = frmMain.JadgeGap
+        numJudgeGap.Value = frmMain.JudgeGap
         Me.TopMost = frmMain.TopMost
         CM.ShowFormSize(Me)
     End Sub
 
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
         ' The control's Minimum of 1 keeps the stored gap at 1 or more.
-        frmMain.JadgeGap = Convert.ToDouble(numJudgeGap.Value)
+        frmMain.JudgeGap = Convert.ToDouble(numJudgeGap.Value)
         Me.Close()
     End Sub
 

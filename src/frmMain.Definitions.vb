@@ -67,7 +67,7 @@ Partial Public Class frmMain
         {LINE_MESH, "Mesh"},
         {LINE_MARGIN, "Margin"},
         {LINE_EDGE, "Edge"},
-        {LINE_CENTECROSS, "CenterCross"}}
+        {LINE_CENTERCROSS, "CenterCross"}}
 
     Public Property DrawModeR As New Dictionary(Of String, Integer) From {
         {"Horizontal", LINE_H},
@@ -80,7 +80,7 @@ Partial Public Class frmMain
         {"Mesh", LINE_MESH},
         {"Margin", LINE_MARGIN},
         {"Edge", LINE_EDGE},
-        {"CenterCross", LINE_CENTECROSS}}
+        {"CenterCross", LINE_CENTERCROSS}}
 
     ''' <summary>
     ''' Pen styles are numbered 0 to 2 here, not by the menu idx numbers 18 to 20 that DEFAULT_TYPE
@@ -241,7 +241,7 @@ Partial Public Class frmMain
         New MenuTable.T_MENU_CTRL(37, True, "mnuW5", "5(&5)", 2, True, "tbbW5"),                                ' W5
         New MenuTable.T_MENU_CTRL(38, True, "mnuW8", "8(&8)", 2, True, "tbbW8"),                                ' W8
         New MenuTable.T_MENU_CTRL(39, True, "mnuW10", "10(&0)", 2, True, "tbbW10"),                             ' W10
-        New MenuTable.T_MENU_CTRL(LINE_CENTECROSS, True, "mnuCenterCross", "CenterCross(&X)", 3, True, ""),
+        New MenuTable.T_MENU_CTRL(LINE_CENTERCROSS, True, "mnuCenterCross", "CenterCross(&X)", 3, True, ""),
         New MenuTable.T_MENU_CTRL(LINE_EDGE, True, "mnuEdge", "Edge(&E)", 3, True, ""),
         New MenuTable.T_MENU_CTRL(LINE_MARGIN, True, "mnuMargin", "Margin(&G)", 3, True, ""),
         New MenuTable.T_MENU_CTRL(LINE_MESH, True, "mnuMesh", "Mesh(&M)", 3, True, ""),

@@ -1035,7 +1035,7 @@ Partial Public Class frmMain
         Call ModeChange(CType(sender, ToolStripMenuItem))
 
     End Sub
-    Private Sub mneuColorAllOff()
+    Private Sub menuColorAllOff()
         menuLineColor(False)
         tbbLineColor(False)
     End Sub

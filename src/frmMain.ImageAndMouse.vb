@@ -98,9 +98,9 @@ Partial Public Class frmMain
         Select Case OptionCore.opt.imageMode
             Case IMAGE_MODE_NONE
                 pbx.SizeMode = PictureBoxSizeMode.Normal
-            Case IMAGE_MDOE_STRETCH
+            Case IMAGE_MODE_STRETCH
                 pbx.SizeMode = PictureBoxSizeMode.StretchImage
-            Case IMAGE_MDOE_CENTER
+            Case IMAGE_MODE_CENTER
                 pbx.SizeMode = PictureBoxSizeMode.CenterImage
             Case IMAGE_MODE_ZOOM
                 pbx.SizeMode = PictureBoxSizeMode.Zoom

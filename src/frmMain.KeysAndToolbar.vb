@@ -29,7 +29,7 @@ Partial Public Class frmMain
                     LineMargin(prm.x1, BACK_COLOR, prm.lwidth, prm.lstyle, False)
                 Case LINE_EDGE
                     Edge(BACK_COLOR, prm.lwidth, prm.lstyle, False)
-                Case LINE_CENTECROSS
+                Case LINE_CENTERCROSS
                     CenterCross(BACK_COLOR, prm.lwidth, prm.lstyle, False)
                 Case Else
                     goLine(prm.lmode, prm.x1, prm.y1, prm.x2, prm.y2, prm.deg, BACK_COLOR, prm.lwidth, prm.lstyle, False, -1, False, False, False, True)
@@ -293,8 +293,8 @@ Partial Public Class frmMain
 
         flgDisplayMode = True
 
-        If TRC_FIleName <> "" Then
-            frmTrace.LoadDataJson(TRC_FIleName)
+        If TRC_FileName <> "" Then
+            frmTrace.LoadDataJson(TRC_FileName)
             frmTrace.TraceRepaint(False)
         End If
         If DEMO_FLAG = True Then
@@ -650,7 +650,7 @@ Partial Public Class frmMain
     End Sub
     Private Sub UpdateAutoRepaint()
         Dim flgSave As Boolean = flgAutoRepaint
-        Dim ini = New iniFile(INI_FIleName)
+        Dim ini = New iniFile(INI_FileName)
         flgAutoRepaint = ini.ReadValueBool("SETTING", "auto_repaint", True)
 
         ' A repaint happens only when auto repaint changes from off to on. The setting defaults to

@@ -34,7 +34,7 @@ Partial Public Class frmMain
     ''' Radio behaviour: all colour items are cleared, then only the clicked one is checked.
     ''' </summary>
     Private Sub LineColorSub(item As System.Windows.Forms.ToolStripMenuItem)
-        mneuColorAllOff()
+        menuColorAllOff()
         MenuCheckSet(item, True)
     End Sub
     Private Sub LineColor(sender As Object, e As EventArgs) Handles mnuBlack.Click, mnuRed.Click, mnuBlue.Click, mnuWhite.Click, mnuGreen.Click
@@ -232,8 +232,8 @@ Partial Public Class frmMain
         End If
 
         If flgTrace Then
-            ' The trace stores only style and LINE_CENTECROSS, with no coordinates.
-            TraceAdd(0, 0, 0, 0, 0, LINE_CENTECROSS, lwidth, lstyle, lcolor)
+            ' The trace stores only style and LINE_CENTERCROSS, with no coordinates.
+            TraceAdd(0, 0, 0, 0, 0, LINE_CENTERCROSS, lwidth, lstyle, lcolor)
         End If
     End Sub
 
@@ -528,7 +528,7 @@ Partial Public Class frmMain
                     ' is neither drawn nor traced.
                     If (r.Width <= 0 Or r.Height <= 0) Then
                         tr.flgSkip = True
-                        stsUpdateDraw(ED)
+                        stsUpdateDraw(NOT_DRAWN_STATUS)
                     Else
                         DrawRectCirclePBX(p1.X, p1.Y, x1, y1, ZERO, LINE_A, lcolor, lwidth, lstyle, dmode, kShift)
                         tr.x1 = SaveDrawPoint.st.X
@@ -718,7 +718,7 @@ Partial Public Class frmMain
     ''' </summary>
     Public Sub UpdateMainSizePosTarget(xx As Integer, yy As Integer, ww As Integer, hh As Integer, hw As IntPtr)
         If (hw = IntPtr.Zero) Then
-            hw = isExitTarget(opt.aftTargetTitle, True)
+            hw = isExistTarget(opt.aftTargetTitle, True)
             If (hw = IntPtr.Zero) Then
                 Exit Sub
             End If
@@ -731,7 +731,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' Returns IntPtr.Zero for an empty title or when no window has that exact title.
     ''' </summary>
-    Public Function isExitTarget(win_title As String, flg As Boolean) As IntPtr
+    Public Function isExistTarget(win_title As String, flg As Boolean) As IntPtr
         Dim hw As IntPtr
         hw = IntPtr.Zero
         If (win_title = EMPTY) Then
@@ -814,7 +814,7 @@ Partial Public Class frmMain
             Exit Sub
         End If
 
-        Dim hw As IntPtr = isExitTarget(prmAFT.AFT_TARGET_TITLE, False)
+        Dim hw As IntPtr = isExistTarget(prmAFT.AFT_TARGET_TITLE, False)
         If (hw = IntPtr.Zero) Then
             Exit Sub
         End If

@@ -20,7 +20,7 @@ Partial Public Class frmMain
         ' The third button is always the line function, whatever the file says.
         mfBotton(2) = MOUSE_FUNC_LINE
         P2Pmode = opt.p2pMode
-        JadgeGap = opt.judgeGap
+        JudgeGap = opt.judgeGap
         IMAGE_MODE = opt.imageMode
 
         ' The license check runs after opt is filled, so opt keeps the saved button functions.
@@ -202,7 +202,7 @@ Partial Public Class frmMain
 
     Public Sub ApplyAutoFitSetting(title As String, cycleSeconds As Integer, detect As Boolean,
                                    targetRect As Rectangle, tglRect As Rectangle)
-        Dim ini As New iniFile(INI_FIleName)
+        Dim ini As New iniFile(INI_FileName)
         Dim wkTitle As String = opt.aftTargetTitle
         Dim targetPos As T_POSSIZE
         Dim tglPos As T_POSSIZE
@@ -272,7 +272,7 @@ Partial Public Class frmMain
         opt.SetFit(fitNo, menu, title, rect)
         ' opt.fit is zero-based, so FIT1 is at index 0.
         fit = opt.fit(fitNo - 1)
-        ini = New iniFile(INI_FIleName)
+        ini = New iniFile(INI_FileName)
         ' The section names FIT1 to FIT9 must match the ones LoadINI_Fit reads.
         secName = $"FIT{fitNo.ToString}"
         ini.WriteValueString(secName, "title", fit.title)
@@ -446,7 +446,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub SaveCursorCalibration()
-        Dim ini As New iniFile(INI_FIleName)
+        Dim ini As New iniFile(INI_FileName)
 
         ini.WriteValueInt(CALIBRATION_SECTION, CALIBRATION_KEY_OFFSET_X, offset_X)
         ini.WriteValueInt(CALIBRATION_SECTION, CALIBRATION_KEY_OFFSET_Y, offset_Y)
@@ -454,7 +454,7 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' This runs before LoadINI in frmLoad. Trial mode (1) clears INI_FIleName, so the later loads
+    ''' This runs before LoadINI in frmLoad. Trial mode (1) clears INI_FileName, so the later loads
     ''' run with an empty file name. Any value other than 1, 2 or 3 ends the process.
     ''' </summary>
     Private Sub ChangeLicenseMode(lic As Integer)
@@ -462,7 +462,7 @@ Partial Public Class frmMain
         SetCursorOffset(0, 0)
         Select Case lic
             Case 1
-                INI_FIleName = ""
+                INI_FileName = ""
                 InfoMsg("INI file are not supported in trial mode.", "")
             Case 2
             Case 3
@@ -636,9 +636,9 @@ Partial Public Class frmMain
         RedoMenuUpdate()
 
         Call UpdateBorderWidth()
-        ret = LoadINI(INI_FIleName)
+        ret = LoadINI(INI_FileName)
         If (isPROMODE(LicenseManager.LICENSE_MODE)) Then
-            LoadCursorCalibration(INI_FIleName)
+            LoadCursorCalibration(INI_FileName)
         End If
 
         ' ret is the sum of the section loaders' return values. The hotkey is registered only in
@@ -693,7 +693,7 @@ Partial Public Class frmMain
                                 CopyAngle = COPY_ANGLE_NONE
                         End Select
                     Case "T"
-                        TRC_FIleName = kvp.Value
+                        TRC_FileName = kvp.Value
                     Case "B"
                         Try
                             ' B takes hex digits without "#", e.g. FF0000. A bad code keeps the
@@ -724,8 +724,8 @@ Partial Public Class frmMain
         ' Defaults are set before ArgsProc, so command-line values override them.
         backFileName = ""
         CopyAngle = COPY_ANGLE_NONE
-        INI_FIleName = CM.GetExeExtFileName("ini")
-        TRC_FIleName = ""
+        INI_FileName = CM.GetExeExtFileName("ini")
+        TRC_FileName = ""
         CMD_FileName = ""
 
         AddHandler frmTrace.RedoStatusChanged, AddressOf RedoMenuUpdate

@@ -89,7 +89,7 @@ Partial Public Class frmMain
     Public Const LINE_MARGIN = 44
     Public Const LINE_EDGE = 42
 
-    Public Const LINE_CENTECROSS = 40
+    Public Const LINE_CENTERCROSS = 40
     ''' <summary>
     ''' INZ_IDX_MAX is one past the last index. It gives a count of 3 for indices 0 to 2.
     ''' </summary>
@@ -214,14 +214,14 @@ Partial Public Class frmMain
     Private lastMouseEvent As MouseEventArgs
     Private fDefault As String
     Public P2Pmode As Integer
-    Public JadgeGap As Double
+    Public JudgeGap As Double
     Private backFileName As String
 
     ''' <summary>
     ''' Shared, so one INI path is used by all instances of the form.
     ''' </summary>
-    Public Shared INI_FIleName As String
-    Private TRC_FIleName As String
+    Public Shared INI_FileName As String
+    Private TRC_FileName As String
     Private CMD_FileName As String
 
     '--- カーソル ---

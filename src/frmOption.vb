@@ -129,7 +129,7 @@ Partial Public Class frmOption
     ''' eight Auto Fit rectangle values it set beforehand are kept.
     ''' </summary>
     Private Sub frmLoad()
-        DebOut($"[INF][OPT][LOD][PS:{flgFromPS}][{frmMain.INI_FIleName}]", LVL_INFO)
+        DebOut($"[INF][OPT][LOD][PS:{flgFromPS}][{frmMain.INI_FileName}]", LVL_INFO)
         ' The angle range in the designer is -89.99 to 89.99, so it is shown with two decimals.
         numDefAngle.DecimalPlaces = 2
         ' As in Position and Size, the file buttons are for tier 3 only.
@@ -140,7 +140,7 @@ Partial Public Class frmOption
         EndFitEdit()
 
         InzList()
-        LoadSetting(frmMain.INI_FIleName)
+        LoadSetting(frmMain.INI_FileName)
         If Not flgFromPS Then
             tbcOption.SelectedIndex = 0
         End If
@@ -178,8 +178,8 @@ Partial Public Class frmOption
 
         SetList(cmbImageMode, New List(Of T_LISTITEM) From {
             New T_LISTITEM(IMAGE_MODE_NONE, "None"),
-            New T_LISTITEM(IMAGE_MDOE_STRETCH, "Stretch"),
-            New T_LISTITEM(IMAGE_MDOE_CENTER, "Center"),
+            New T_LISTITEM(IMAGE_MODE_STRETCH, "Stretch"),
+            New T_LISTITEM(IMAGE_MODE_CENTER, "Center"),
             New T_LISTITEM(IMAGE_MODE_ZOOM, "Zoom")})
 
         ' The Margin menu items (mnuM50 to mnuM95) and the Mesh menu items; 0 draws none.
@@ -255,7 +255,7 @@ Partial Public Class frmOption
         CM.ValueWithinRange(numWinPosHeight, ini.ReadValueInt(sec, "height", DEFAULT_WINDOW_HEIGHT), DEFAULT_WINDOW_HEIGHT)
         SelectList(cmbTrans, ini.ReadValueInt(sec, "transparent", DEFAULT_TRANSPARENT), DEFAULT_TRANSPARENT)
         chkAlwaysTop.Checked = ini.ReadValueBool(sec, "alwaystop", DEFAULT_ALWAYSTOP)
-        chkAutoRepaint.Checked = ini.ReadValueBool(sec, "auto_repaint", DEFAULT_AUTOTRPAINT)
+        chkAutoRepaint.Checked = ini.ReadValueBool(sec, "auto_repaint", DEFAULT_AUTOREPAINT)
         ' As in frmAngle, the box holds the size of the angle and chkRev its sign.
         angle = ini.ReadValueSingle(sec, "angle", DEFAULT_ANGLE)
         CM.ValueWithinRange(numDefAngle, Math.Abs(angle), DEFAULT_ANGLE)
@@ -298,7 +298,7 @@ Partial Public Class frmOption
         For nFit As Integer = 1 To 9
             sec = "FIT" & nFit.ToString
             fit.no = nFit
-            fit.title = ini.ReadValueString(sec, "title", DEFAULT_FIT_TTITLE)
+            fit.title = ini.ReadValueString(sec, "title", DEFAULT_FIT_TITLE)
             fit.menu = ini.ReadValueString(sec, "menu", DEFAULT_FIT_MENU)
             fit.rect = New Rectangle(ini.ReadValueInt(sec, "left", DEFAULT_FIT_X_TARGET),
                                      ini.ReadValueInt(sec, "top", DEFAULT_FIT_Y_TARGET),
@@ -312,7 +312,7 @@ Partial Public Class frmOption
         chkGHKCtrl.Checked = ini.ReadValueBool(sec, "ctrl", DEFAULT_GTK_CTRL)
         chkGHKSft.Checked = ini.ReadValueBool(sec, "sft", DEFAULT_GTK_SHIFT)
         chkGHKAlt.Checked = ini.ReadValueBool(sec, "alt", DEFAULT_GTK_ALT)
-        keyName = ini.ReadValueString(sec, "key", DEFAULT_GTk_KEY)
+        keyName = ini.ReadValueString(sec, "key", DEFAULT_GTK_KEY)
         If [Enum].TryParse(Of Keys)(keyName, True, key) AndAlso cmbGHK.Items.Contains(key) Then
             cmbGHK.SelectedItem = key
         Else
@@ -363,7 +363,7 @@ Partial Public Class frmOption
     ''' </summary>
     Private Sub btnOK_Click(sender As Object, e As EventArgs) Handles btnOK.Click
         EndFitEdit()
-        SaveSetting(frmMain.INI_FIleName)
+        SaveSetting(frmMain.INI_FileName)
         ApplySetting()
         Close()
     End Sub
@@ -452,7 +452,7 @@ Partial Public Class frmOption
     Private Sub ApplySetting()
         Dim fit As T_FITITEM
 
-        frmMain.LoadINI_Option(frmMain.INI_FIleName)
+        frmMain.LoadINI_Option(frmMain.INI_FileName)
         frmMain.ApplyAutoFitSetting(txtTarget.Text, CInt(numAutoFitCyc.Value), chkAutoFitDetect.Checked,
             New Rectangle(CInt(numAftLeftTarget.Value), CInt(numAftTopTarget.Value), CInt(numAftWidthTarget.Value), CInt(numAftHeightTarget.Value)),
             New Rectangle(CInt(numAftLeftTGL.Value), CInt(numAftTopTGL.Value), CInt(numAftWidthTGL.Value), CInt(numAftHeightTGL.Value)))

@@ -86,7 +86,7 @@ Public Class frmPosSize
         If frmMain.prmAFT.AFT_TARGET_TITLE = "" Then
             grpTarget.Enabled = False
         Else
-            PosSizeTarget(frmMain.isExitTarget(frmMain.prmAFT.AFT_TARGET_TITLE, True))
+            PosSizeTarget(frmMain.isExistTarget(frmMain.prmAFT.AFT_TARGET_TITLE, True))
         End If
     End Sub
 

@@ -277,14 +277,14 @@ Public Class frmTrace
             lvwItems.SubItems.Add(y1.ToString())
             lvwItems.SubItems.Add(x2.ToString())
             lvwItems.SubItems.Add(y2.ToString())
-            ' The angle lives in the list view as two-decimal text, and TraceGetListeView parses
+            ' The angle lives in the list view as two-decimal text, and TraceGetListView parses
             ' that text back. Saving, editing and repaint therefore use the rounded value: 12.345
             ' becomes "12.35", which becomes 12.35. Formatting and parsing both use the current
             ' culture.
             lvwItems.SubItems.Add(deg.ToString("F2"))
             lvwItems.SubItems.Add(lwidth.ToString())
             lvwItems.SubItems.Add(frmMain.GetPenStyleString(lstyle))
-            ' The colour is kept only as its Name text. TraceGetListeView rebuilds it with
+            ' The colour is kept only as its Name text. TraceGetListView rebuilds it with
             ' Color.FromName, so a colour is recovered only when its Name is one that FromName
             ' knows.
             lvwItems.SubItems.Add(lcolor.Name)
@@ -306,7 +306,7 @@ Public Class frmTrace
     ''' the end and leaves trc unchanged. Otherwise it always returns True, and it throws if a
     ''' numeric cell does not parse.
     ''' </summary>
-    Public Function TraceGetListeView(ByVal idx As Integer, ByRef trc As T_TRACE) As Boolean
+    Public Function TraceGetListView(ByVal idx As Integer, ByRef trc As T_TRACE) As Boolean
         Dim ret As Boolean = True
 
         If idx >= lvwTrace.Items.Count Then
@@ -329,7 +329,7 @@ Public Class frmTrace
     ''' Overwrites only the data columns. The "No" text and the status count are untouched, and trc
     ''' is not modified.
     ''' </summary>
-    Public Function TracePutListeView(ByVal idx As Integer, ByRef trc As T_TRACE) As Boolean
+    Public Function TracePutListView(ByVal idx As Integer, ByRef trc As T_TRACE) As Boolean
         Dim ret As Boolean = True
 
         If idx >= lvwTrace.Items.Count Then
@@ -362,7 +362,7 @@ Public Class frmTrace
                 CM.DebOut("[DEB][TRC][SAV]End", CM.DP_DEB_USER)
                 Exit For
             End If
-            If frmTrace.TraceGetListeView(i, wTRC) = True Then
+            If frmTrace.TraceGetListView(i, wTRC) = True Then
 
                 WritePrivateProfileString(tsection & i.ToString(), "x1", wTRC.x1.ToString(), iniFile)
                 WritePrivateProfileString(tsection & i.ToString(), "y1", wTRC.y1.ToString(), iniFile)
@@ -622,7 +622,7 @@ Public Class frmTrace
                 Exit For
             End If
 
-            If TraceGetListeView(idx, wTRC) = True Then
+            If TraceGetListView(idx, wTRC) = True Then
 
                 Dim wtr As New T_TRACEJSON
                 wtr.x1 = wTRC.x1
@@ -734,7 +734,7 @@ Public Class frmTrace
             End If
             ' A False result means idx has passed the last row, so the loop ends at the list
             ' length even though it is bounded by TRACE_MAX.
-            If TraceGetListeView(idx, wTRC) <> True Then
+            If TraceGetListView(idx, wTRC) <> True Then
                 If flgUiUpdate = False Then
                     Exit For
                 End If
@@ -764,7 +764,7 @@ Public Class frmTrace
                     frmMain.LineMargin(wTRC.x1, wTRC.lcolor, wTRC.lwidth, wTRC.lstyle, False)
                 ElseIf wTRC.lmode = frmMain.LINE_EDGE Then
                     frmMain.Edge(wTRC.lcolor, wTRC.lwidth, wTRC.lstyle, False)
-                ElseIf wTRC.lmode = frmMain.LINE_CENTECROSS Then
+                ElseIf wTRC.lmode = frmMain.LINE_CENTERCROSS Then
                     frmMain.CenterCross(wTRC.lcolor, wTRC.lwidth, wTRC.lstyle, False)
                 Else
                     frmMain.goLine(wTRC.lmode, wTRC.x1, wTRC.y1, wTRC.x2, wTRC.y2, wTRC.deg, wTRC.lcolor, wTRC.lwidth, wTRC.lstyle, False, -1, False, False, False, True)
@@ -795,7 +795,7 @@ Public Class frmTrace
         Dim traceIdx As Integer = lvwTrace.Items.Count - 1
 
         If traceIdx >= 0 Then
-            TraceGetListeView(traceIdx, trc)
+            TraceGetListView(traceIdx, trc)
         End If
         Return traceIdx
     End Function
@@ -878,7 +878,7 @@ Public Class frmTrace
         Dim trc As New frmTrace.T_TRACE
 
         CM.DebOut("[TRC][EDT]", CM.DP_DEB_USER)
-        TraceGetListeView(idx, trc)
+        TraceGetListView(idx, trc)
         TraceEditSub(idx, trc)
     End Sub
 
@@ -904,7 +904,7 @@ Public Class frmTrace
         If wIdx = TRACE_ADD_EDIT Then
             TraceAdd(trc.x1, trc.y1, trc.x2, trc.y2, trc.deg, trc.lmode, trc.lwidth, trc.lstyle, trc.lcolor)
         Else
-            TracePutListeView(wIdx, trc)
+            TracePutListView(wIdx, trc)
         End If
         wIdx = TRACE_NOT_EDIT
     End Sub
@@ -1025,7 +1025,7 @@ Public Class frmTrace
                 ret = "P2P"
             Case frmMain.LINE_C
                 ret = "CROSS"
-            Case frmMain.LINE_CENTECROSS
+            Case frmMain.LINE_CENTERCROSS
                 ret = "CENTER_CROSS"
             Case frmMain.LINE_EDGE
                 ret = "EDGE"
@@ -1065,7 +1065,7 @@ Public Class frmTrace
             Case "CROSS"
                 lmode = frmMain.LINE_C
             Case "CENTER_CROSS"
-                lmode = frmMain.LINE_CENTECROSS
+                lmode = frmMain.LINE_CENTERCROSS
             Case "EDGE"
                 lmode = frmMain.LINE_EDGE
             Case "MARGIN"

@@ -90,7 +90,7 @@ Public Class MenuJobTests
                                                      Return trc
                                                  End Function
 
-                                      Assert.Equal(frmMain.LINE_CENTECROSS, draw(main.mnuCenterCross).lmode)
+                                      Assert.Equal(frmMain.LINE_CENTERCROSS, draw(main.mnuCenterCross).lmode)
                                       Assert.True(drawn(cx, 20) AndAlso drawn(20, cy) AndAlso Not drawn(cx + 1, 20))
                                       Assert.Equal(frmMain.LINE_EDGE, draw(main.mnuEdge).lmode)
                                       Assert.True(drawn(0, 20) AndAlso drawn(w - 1, 20) AndAlso drawn(20, h - 1) AndAlso Not drawn(1, 20))

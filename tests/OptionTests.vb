@@ -7,18 +7,18 @@ Imports TGL
 Public Class OptionTests
 
     ''' <summary>
-    ''' Runs test on the UI thread with frmMain.INI_FIleName pointed at a new temporary file (not yet
+    ''' Runs test on the UI thread with frmMain.INI_FileName pointed at a new temporary file (not yet
     ''' written), and puts the name back and deletes the file after.
     ''' </summary>
     Private Shared Sub WithTempIni(test As Action(Of String))
         Dim iniName As String = Path.Combine(Path.GetTempPath(), $"tgl_opt_{Guid.NewGuid():N}.ini")
         AppFixture.Run(Sub()
-                           Dim oldIni As String = frmMain.INI_FIleName
-                           frmMain.INI_FIleName = iniName
+                           Dim oldIni As String = frmMain.INI_FileName
+                           frmMain.INI_FileName = iniName
                            Try
                                test(iniName)
                            Finally
-                               frmMain.INI_FIleName = oldIni
+                               frmMain.INI_FileName = oldIni
                                File.Delete(iniName)
                            End Try
                        End Sub)

@@ -59,7 +59,7 @@ Public Class ZoomOverlayManualTests
                                                                  dlg.AcceptButton.PerformClick()
                                                              End Sub, Sub() trace.TraceEdit(0))
 
-                           Assert.True(trace.TraceGetListeView(0, trc))
+                           Assert.True(trace.TraceGetListView(0, trc))
                            Assert.Equal(50, trc.x1)
                            Assert.Equal(2, trc.y1)
                            Assert.Equal(Color.Red.ToArgb(), trc.lcolor.ToArgb())

@@ -92,12 +92,12 @@ Module DEMO
         '-----------------------------------
         demoWindowSize(DEMO_LEFT, DEMO_TOP, DEMO_WIDTH, DEMO_HEIGHT)
         ' Two 100 ms passes give the resize time to show before the first image.
-        Dim brk As Boolean = WAIT(100)
+        Dim brk As Boolean = WAIT(DEMO_DELAY1)
         Do Until brk
             ' Esc, seen by play or by the waits here, ends the loop. Otherwise the whole sequence
             ' repeats after a pause of about 5 s.
             If play() Then Exit Do
-            brk = WAIT(5000)
+            brk = WAIT(DEMO_DELAY50)
         Loop
         CM.DebOut("[DEB][DEM]Finish", LVL_DEBUG)
         '-----------------------------------
@@ -139,18 +139,18 @@ Module DEMO
         If flg = True Then
             ' Both branches go through WAIT so the cleared screen repaints. True adds a 500 ms
             ' pause, which is 6 passes. WAIT's True, after Esc, is passed on.
-            Return WAIT(500)
+            Return WAIT(DEMO_DELAY5)
         Else
-            Return WAIT(0)
+            Return WAIT(DEMO_DELAY0)
         End If
     End Function
     Private Function ClearImage(ByVal flg As Boolean) As Boolean
         frmMain.ImageClear()
         If flg = True Then
             ' True holds the cleared image for about 5 s; False only pumps messages once.
-            Return WAIT(5000)
+            Return WAIT(DEMO_DELAY50)
         Else
-            Return WAIT(0)
+            Return WAIT(DEMO_DELAY0)
         End If
     End Function
     Public Function playdemo(ByVal pdt() As T_DEMODATA) As Boolean
@@ -188,119 +188,119 @@ Module DEMO
     ''' pause.
     ''' </summary>
     Private demodata1() As T_DEMODATA = {
-    New T_DEMODATA With {.x1 = 876, .y1 = 514, .x2 = 876, .y2 = 659, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 867, .y1 = 492, .x2 = 876, .y2 = 514, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 709, .y1 = 302, .x2 = 867, .y2 = 492, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 582, .y1 = 272, .x2 = 709, .y2 = 302, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 552, .y1 = 271, .x2 = 582, .y2 = 272, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 222, .y1 = 329, .x2 = 552, .y2 = 271, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 217, .y1 = 339, .x2 = 222, .y2 = 329, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 211, .y1 = 351, .x2 = 217, .y2 = 339, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 214, .y1 = 366, .x2 = 212, .y2 = 351, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 161, .y1 = 388, .x2 = 214, .y2 = 366, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 149, .y1 = 398, .x2 = 161, .y2 = 388, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 149, .y1 = 518, .x2 = 149, .y2 = 398, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 240, .y1 = 629, .x2 = 149, .y2 = 518, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 240, .y1 = 629, .x2 = 285, .y2 = 655, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 285, .y1 = 655, .x2 = 332, .y2 = 678, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 332, .y1 = 704, .x2 = 332, .y2 = 678, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 359, .y1 = 749, .x2 = 332, .y2 = 704, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 445, .y1 = 747, .x2 = 359, .y2 = 749, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 445, .y1 = 747, .x2 = 876, .y2 = 659, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 853, .y1 = 494, .x2 = 703, .y2 = 306, .deg = 0, .lmode = 15, .lcolor = 4, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 588, .y1 = 280, .x2 = 703, .y2 = 306, .deg = 0, .lmode = 15, .lcolor = 4, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 545, .y1 = 279, .x2 = 588, .y2 = 280, .deg = 0, .lmode = 15, .lcolor = 4, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 217, .y1 = 336, .x2 = 545, .y2 = 279, .deg = 0, .lmode = 15, .lcolor = 4, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 214, .y1 = 366, .x2 = 267, .y2 = 481, .deg = 0, .lmode = 15, .lcolor = 4, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 327, .y1 = 534, .x2 = 267, .y2 = 481, .deg = 0, .lmode = 15, .lcolor = 4, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 356, .y1 = 600, .x2 = 326, .y2 = 534, .deg = 0, .lmode = 15, .lcolor = 4, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 448, .y1 = 599, .x2 = 356, .y2 = 600, .deg = 0, .lmode = 15, .lcolor = 4, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 530, .y1 = 581, .x2 = 448, .y2 = 599, .deg = 0, .lmode = 15, .lcolor = 4, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 522, .y1 = 558, .x2 = 530, .y2 = 581, .deg = 0, .lmode = 15, .lcolor = 4, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 522, .y1 = 558, .x2 = 853, .y2 = 494, .deg = 0, .lmode = 15, .lcolor = 4, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 332, .y1 = 678, .x2 = 353, .y2 = 686, .deg = 0, .lmode = 15, .lcolor = 4, .lwidth = 3, .lstyle = 0, .delay = 300},
-    New T_DEMODATA With {.x1 = 353, .y1 = 686, .x2 = 353, .y2 = 598, .deg = 0, .lmode = 15, .lcolor = 4, .lwidth = 3, .lstyle = 0, .delay = 300}
+    New T_DEMODATA With {.x1 = 876, .y1 = 514, .x2 = 876, .y2 = 659, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 867, .y1 = 492, .x2 = 876, .y2 = 514, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 709, .y1 = 302, .x2 = 867, .y2 = 492, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 582, .y1 = 272, .x2 = 709, .y2 = 302, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 552, .y1 = 271, .x2 = 582, .y2 = 272, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 222, .y1 = 329, .x2 = 552, .y2 = 271, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 217, .y1 = 339, .x2 = 222, .y2 = 329, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 211, .y1 = 351, .x2 = 217, .y2 = 339, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 214, .y1 = 366, .x2 = 212, .y2 = 351, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 161, .y1 = 388, .x2 = 214, .y2 = 366, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 149, .y1 = 398, .x2 = 161, .y2 = 388, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 149, .y1 = 518, .x2 = 149, .y2 = 398, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 240, .y1 = 629, .x2 = 149, .y2 = 518, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 240, .y1 = 629, .x2 = 285, .y2 = 655, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 285, .y1 = 655, .x2 = 332, .y2 = 678, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 332, .y1 = 704, .x2 = 332, .y2 = 678, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 359, .y1 = 749, .x2 = 332, .y2 = 704, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 445, .y1 = 747, .x2 = 359, .y2 = 749, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 445, .y1 = 747, .x2 = 876, .y2 = 659, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 853, .y1 = 494, .x2 = 703, .y2 = 306, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_WHITE, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 588, .y1 = 280, .x2 = 703, .y2 = 306, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_WHITE, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 545, .y1 = 279, .x2 = 588, .y2 = 280, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_WHITE, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 217, .y1 = 336, .x2 = 545, .y2 = 279, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_WHITE, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 214, .y1 = 366, .x2 = 267, .y2 = 481, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_WHITE, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 327, .y1 = 534, .x2 = 267, .y2 = 481, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_WHITE, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 356, .y1 = 600, .x2 = 326, .y2 = 534, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_WHITE, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 448, .y1 = 599, .x2 = 356, .y2 = 600, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_WHITE, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 530, .y1 = 581, .x2 = 448, .y2 = 599, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_WHITE, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 522, .y1 = 558, .x2 = 530, .y2 = 581, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_WHITE, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 522, .y1 = 558, .x2 = 853, .y2 = 494, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_WHITE, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 332, .y1 = 678, .x2 = 353, .y2 = 686, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_WHITE, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+    New T_DEMODATA With {.x1 = 353, .y1 = 686, .x2 = 353, .y2 = 598, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_WHITE, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3}
     }
     ''' <summary>
     ''' For modes 10 and 11 only x1 and y1 carry values; x2 and y2 stay 0.
     ''' </summary>
     Private demodata2() As T_DEMODATA = {
-        New T_DEMODATA With {.x1 = 874, .y1 = 527, .x2 = 0, .y2 = 0, .deg = 0, .lmode = 11, .lcolor = 1, .lwidth = 5, .lstyle = 2, .delay = 3000},
-        New T_DEMODATA With {.x1 = 150, .y1 = 527, .x2 = 0, .y2 = 0, .deg = 0, .lmode = 11, .lcolor = 1, .lwidth = 5, .lstyle = 2, .delay = 3000},
-        New T_DEMODATA With {.x1 = 361, .y1 = 750, .x2 = 0, .y2 = 0, .deg = 0, .lmode = 10, .lcolor = 3, .lwidth = 5, .lstyle = 2, .delay = 3000},
-        New T_DEMODATA With {.x1 = 361, .y1 = 274, .x2 = 0, .y2 = 0, .deg = 0, .lmode = 10, .lcolor = 3, .lwidth = 5, .lstyle = 2, .delay = 3000}
+        New T_DEMODATA With {.x1 = 874, .y1 = 527, .x2 = 0, .y2 = 0, .deg = 0, .lmode = frmMain.LINE_V, .lcolor = COLOR_RED, .lwidth = 5, .lstyle = LINE_STYLE_DOT, .delay = DEMO_DELAY30},
+        New T_DEMODATA With {.x1 = 150, .y1 = 527, .x2 = 0, .y2 = 0, .deg = 0, .lmode = frmMain.LINE_V, .lcolor = COLOR_RED, .lwidth = 5, .lstyle = LINE_STYLE_DOT, .delay = DEMO_DELAY30},
+        New T_DEMODATA With {.x1 = 361, .y1 = 750, .x2 = 0, .y2 = 0, .deg = 0, .lmode = frmMain.LINE_H, .lcolor = COLOR_BLUE, .lwidth = 5, .lstyle = LINE_STYLE_DOT, .delay = DEMO_DELAY30},
+        New T_DEMODATA With {.x1 = 361, .y1 = 274, .x2 = 0, .y2 = 0, .deg = 0, .lmode = frmMain.LINE_H, .lcolor = COLOR_BLUE, .lwidth = 5, .lstyle = LINE_STYLE_DOT, .delay = DEMO_DELAY30}
     }
     ''' <summary>
     ''' These are the same segments as demodata1, all in colour 0 and with no delay, so the whole
     ''' outline appears at once. Coordinate edits must be made in both lists.
     ''' </summary>
     Private demodata3() As T_DEMODATA = {
-        New T_DEMODATA With {.x1 = 876, .y1 = 514, .x2 = 876, .y2 = 659, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 867, .y1 = 492, .x2 = 876, .y2 = 514, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 709, .y1 = 302, .x2 = 867, .y2 = 492, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 582, .y1 = 272, .x2 = 709, .y2 = 302, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 552, .y1 = 271, .x2 = 582, .y2 = 272, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 222, .y1 = 329, .x2 = 552, .y2 = 271, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 217, .y1 = 339, .x2 = 222, .y2 = 329, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 211, .y1 = 351, .x2 = 217, .y2 = 339, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 214, .y1 = 366, .x2 = 212, .y2 = 351, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 161, .y1 = 388, .x2 = 214, .y2 = 366, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 149, .y1 = 398, .x2 = 161, .y2 = 388, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 149, .y1 = 518, .x2 = 149, .y2 = 398, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 240, .y1 = 629, .x2 = 149, .y2 = 518, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 240, .y1 = 629, .x2 = 285, .y2 = 655, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 285, .y1 = 655, .x2 = 332, .y2 = 678, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 332, .y1 = 704, .x2 = 332, .y2 = 678, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 359, .y1 = 749, .x2 = 332, .y2 = 704, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 445, .y1 = 747, .x2 = 359, .y2 = 749, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 445, .y1 = 747, .x2 = 876, .y2 = 659, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 853, .y1 = 494, .x2 = 703, .y2 = 306, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 588, .y1 = 280, .x2 = 703, .y2 = 306, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 545, .y1 = 279, .x2 = 588, .y2 = 280, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 217, .y1 = 336, .x2 = 545, .y2 = 279, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 214, .y1 = 366, .x2 = 267, .y2 = 481, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 327, .y1 = 534, .x2 = 267, .y2 = 481, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 356, .y1 = 600, .x2 = 326, .y2 = 534, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 448, .y1 = 599, .x2 = 356, .y2 = 600, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 530, .y1 = 581, .x2 = 448, .y2 = 599, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 522, .y1 = 558, .x2 = 530, .y2 = 581, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 522, .y1 = 558, .x2 = 853, .y2 = 494, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 332, .y1 = 678, .x2 = 353, .y2 = 686, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO},
-        New T_DEMODATA With {.x1 = 353, .y1 = 686, .x2 = 353, .y2 = 598, .deg = 0, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = DEMO_DELAY_NO}
+        New T_DEMODATA With {.x1 = 876, .y1 = 514, .x2 = 876, .y2 = 659, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 867, .y1 = 492, .x2 = 876, .y2 = 514, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 709, .y1 = 302, .x2 = 867, .y2 = 492, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 582, .y1 = 272, .x2 = 709, .y2 = 302, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 552, .y1 = 271, .x2 = 582, .y2 = 272, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 222, .y1 = 329, .x2 = 552, .y2 = 271, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 217, .y1 = 339, .x2 = 222, .y2 = 329, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 211, .y1 = 351, .x2 = 217, .y2 = 339, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 214, .y1 = 366, .x2 = 212, .y2 = 351, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 161, .y1 = 388, .x2 = 214, .y2 = 366, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 149, .y1 = 398, .x2 = 161, .y2 = 388, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 149, .y1 = 518, .x2 = 149, .y2 = 398, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 240, .y1 = 629, .x2 = 149, .y2 = 518, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 240, .y1 = 629, .x2 = 285, .y2 = 655, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 285, .y1 = 655, .x2 = 332, .y2 = 678, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 332, .y1 = 704, .x2 = 332, .y2 = 678, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 359, .y1 = 749, .x2 = 332, .y2 = 704, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 445, .y1 = 747, .x2 = 359, .y2 = 749, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 445, .y1 = 747, .x2 = 876, .y2 = 659, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 853, .y1 = 494, .x2 = 703, .y2 = 306, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 588, .y1 = 280, .x2 = 703, .y2 = 306, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 545, .y1 = 279, .x2 = 588, .y2 = 280, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 217, .y1 = 336, .x2 = 545, .y2 = 279, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 214, .y1 = 366, .x2 = 267, .y2 = 481, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 327, .y1 = 534, .x2 = 267, .y2 = 481, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 356, .y1 = 600, .x2 = 326, .y2 = 534, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 448, .y1 = 599, .x2 = 356, .y2 = 600, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 530, .y1 = 581, .x2 = 448, .y2 = 599, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 522, .y1 = 558, .x2 = 530, .y2 = 581, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 522, .y1 = 558, .x2 = 853, .y2 = 494, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 332, .y1 = 678, .x2 = 353, .y2 = 686, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO},
+        New T_DEMODATA With {.x1 = 353, .y1 = 686, .x2 = 353, .y2 = 598, .deg = 0, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY_NO}
     }
     ''' <summary>
     ''' Rows step down by 20 from y1 = 300. Widths run from 1 to 10, then colours 1 to 4 at width
     ''' 10, then styles 1 and 2.
     ''' </summary>
     Private demodata5() As T_DEMODATA = {
-        New T_DEMODATA With {.x1 = 10, .y1 = 300, .x2 = 0, .y2 = 0, .deg = 0, .lmode = 10, .lcolor = 0, .lwidth = 1, .lstyle = 0, .delay = 300},
-        New T_DEMODATA With {.x1 = 10, .y1 = 320, .x2 = 0, .y2 = 0, .deg = 0, .lmode = 10, .lcolor = 0, .lwidth = 2, .lstyle = 0, .delay = 300},
-        New T_DEMODATA With {.x1 = 10, .y1 = 340, .x2 = 0, .y2 = 0, .deg = 0, .lmode = 10, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 300},
-        New T_DEMODATA With {.x1 = 10, .y1 = 360, .x2 = 0, .y2 = 0, .deg = 0, .lmode = 10, .lcolor = 0, .lwidth = 4, .lstyle = 0, .delay = 300},
-        New T_DEMODATA With {.x1 = 10, .y1 = 380, .x2 = 0, .y2 = 0, .deg = 0, .lmode = 10, .lcolor = 0, .lwidth = 5, .lstyle = 0, .delay = 300},
-        New T_DEMODATA With {.x1 = 10, .y1 = 400, .x2 = 0, .y2 = 0, .deg = 0, .lmode = 10, .lcolor = 0, .lwidth = 8, .lstyle = 0, .delay = 300},
-        New T_DEMODATA With {.x1 = 10, .y1 = 420, .x2 = 0, .y2 = 0, .deg = 0, .lmode = 10, .lcolor = 0, .lwidth = 10, .lstyle = 0, .delay = 300},
-        New T_DEMODATA With {.x1 = 10, .y1 = 440, .x2 = 0, .y2 = 0, .deg = 0, .lmode = 10, .lcolor = 1, .lwidth = 10, .lstyle = 0, .delay = 300},
-        New T_DEMODATA With {.x1 = 10, .y1 = 460, .x2 = 0, .y2 = 0, .deg = 0, .lmode = 10, .lcolor = 2, .lwidth = 10, .lstyle = 0, .delay = 300},
-        New T_DEMODATA With {.x1 = 10, .y1 = 480, .x2 = 0, .y2 = 0, .deg = 0, .lmode = 10, .lcolor = 3, .lwidth = 10, .lstyle = 0, .delay = 300},
-        New T_DEMODATA With {.x1 = 10, .y1 = 500, .x2 = 0, .y2 = 0, .deg = 0, .lmode = 10, .lcolor = 4, .lwidth = 10, .lstyle = 0, .delay = 300},
-        New T_DEMODATA With {.x1 = 10, .y1 = 520, .x2 = 0, .y2 = 0, .deg = 0, .lmode = 10, .lcolor = 0, .lwidth = 10, .lstyle = 1, .delay = 300},
-        New T_DEMODATA With {.x1 = 10, .y1 = 540, .x2 = 0, .y2 = 0, .deg = 0, .lmode = 10, .lcolor = 0, .lwidth = 10, .lstyle = 2, .delay = 300}
+        New T_DEMODATA With {.x1 = 10, .y1 = 300, .x2 = 0, .y2 = 0, .deg = 0, .lmode = frmMain.LINE_H, .lcolor = COLOR_BLACK, .lwidth = 1, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+        New T_DEMODATA With {.x1 = 10, .y1 = 320, .x2 = 0, .y2 = 0, .deg = 0, .lmode = frmMain.LINE_H, .lcolor = COLOR_BLACK, .lwidth = 2, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+        New T_DEMODATA With {.x1 = 10, .y1 = 340, .x2 = 0, .y2 = 0, .deg = 0, .lmode = frmMain.LINE_H, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+        New T_DEMODATA With {.x1 = 10, .y1 = 360, .x2 = 0, .y2 = 0, .deg = 0, .lmode = frmMain.LINE_H, .lcolor = COLOR_BLACK, .lwidth = 4, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+        New T_DEMODATA With {.x1 = 10, .y1 = 380, .x2 = 0, .y2 = 0, .deg = 0, .lmode = frmMain.LINE_H, .lcolor = COLOR_BLACK, .lwidth = 5, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+        New T_DEMODATA With {.x1 = 10, .y1 = 400, .x2 = 0, .y2 = 0, .deg = 0, .lmode = frmMain.LINE_H, .lcolor = COLOR_BLACK, .lwidth = 8, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+        New T_DEMODATA With {.x1 = 10, .y1 = 420, .x2 = 0, .y2 = 0, .deg = 0, .lmode = frmMain.LINE_H, .lcolor = COLOR_BLACK, .lwidth = 10, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+        New T_DEMODATA With {.x1 = 10, .y1 = 440, .x2 = 0, .y2 = 0, .deg = 0, .lmode = frmMain.LINE_H, .lcolor = COLOR_RED, .lwidth = 10, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+        New T_DEMODATA With {.x1 = 10, .y1 = 460, .x2 = 0, .y2 = 0, .deg = 0, .lmode = frmMain.LINE_H, .lcolor = COLOR_GREEN, .lwidth = 10, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+        New T_DEMODATA With {.x1 = 10, .y1 = 480, .x2 = 0, .y2 = 0, .deg = 0, .lmode = frmMain.LINE_H, .lcolor = COLOR_BLUE, .lwidth = 10, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+        New T_DEMODATA With {.x1 = 10, .y1 = 500, .x2 = 0, .y2 = 0, .deg = 0, .lmode = frmMain.LINE_H, .lcolor = COLOR_WHITE, .lwidth = 10, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY3},
+        New T_DEMODATA With {.x1 = 10, .y1 = 520, .x2 = 0, .y2 = 0, .deg = 0, .lmode = frmMain.LINE_H, .lcolor = COLOR_BLACK, .lwidth = 10, .lstyle = LINE_STYLE_DASH, .delay = DEMO_DELAY3},
+        New T_DEMODATA With {.x1 = 10, .y1 = 540, .x2 = 0, .y2 = 0, .deg = 0, .lmode = frmMain.LINE_H, .lcolor = COLOR_BLACK, .lwidth = 10, .lstyle = LINE_STYLE_DOT, .delay = DEMO_DELAY3}
     }
     ''' <summary>
     ''' deg is non-zero only in the mode 15 entries.
     ''' </summary>
     Private demodata6() As T_DEMODATA = {
-    New T_DEMODATA With {.x1 = 80, .y1 = 0, .x2 = 0, .y2 = 0, .deg = 0, .lmode = 44, .lcolor = 1, .lwidth = 3, .lstyle = 2, .delay = 3000},
-    New T_DEMODATA With {.x1 = 0, .y1 = 0, .x2 = 0, .y2 = 0, .deg = 0, .lmode = 40, .lcolor = 4, .lwidth = 3, .lstyle = 2, .delay = 3000},
-    New T_DEMODATA With {.x1 = 200, .y1 = 0, .x2 = 0, .y2 = 0, .deg = 0, .lmode = 45, .lcolor = 9, .lwidth = 1, .lstyle = 2, .delay = 3000},
-    New T_DEMODATA With {.x1 = 875, .y1 = 750, .x2 = 0, .y2 = 0, .deg = 0, .lmode = 13, .lcolor = 2, .lwidth = 3, .lstyle = 0, .delay = 3000},
-    New T_DEMODATA With {.x1 = 965, .y1 = 764, .x2 = 0, .y2 = 0, .deg = 0, .lmode = 14, .lcolor = 3, .lwidth = 3, .lstyle = 0, .delay = 3000},
-    New T_DEMODATA With {.x1 = 726, .y1 = 318, .x2 = 820, .y2 = 433, .deg = 51, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 3000},
-    New T_DEMODATA With {.x1 = 588, .y1 = 716, .x2 = 720, .y2 = 690, .deg = -11, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 3000},
-    New T_DEMODATA With {.x1 = 462, .y1 = 288, .x2 = 337, .y2 = 311, .deg = -10, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 3000},
-    New T_DEMODATA With {.x1 = 149, .y1 = 437, .x2 = 149, .y2 = 482, .deg = -90, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 3000},
-    New T_DEMODATA With {.x1 = 211, .y1 = 594, .x2 = 241, .y2 = 628, .deg = 49, .lmode = 15, .lcolor = 0, .lwidth = 3, .lstyle = 0, .delay = 3000}
+    New T_DEMODATA With {.x1 = 80, .y1 = 0, .x2 = 0, .y2 = 0, .deg = 0, .lmode = frmMain.LINE_MARGIN, .lcolor = COLOR_RED, .lwidth = 3, .lstyle = LINE_STYLE_DOT, .delay = DEMO_DELAY30},
+    New T_DEMODATA With {.x1 = 0, .y1 = 0, .x2 = 0, .y2 = 0, .deg = 0, .lmode = frmMain.LINE_CENTERCROSS, .lcolor = COLOR_WHITE, .lwidth = 3, .lstyle = LINE_STYLE_DOT, .delay = DEMO_DELAY30},
+    New T_DEMODATA With {.x1 = 200, .y1 = 0, .x2 = 0, .y2 = 0, .deg = 0, .lmode = frmMain.LINE_MESH, .lcolor = COLOR_GRAY, .lwidth = 1, .lstyle = LINE_STYLE_DOT, .delay = DEMO_DELAY30},
+    New T_DEMODATA With {.x1 = 875, .y1 = 750, .x2 = 0, .y2 = 0, .deg = 0, .lmode = frmMain.LINE_R, .lcolor = COLOR_GREEN, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY30},
+    New T_DEMODATA With {.x1 = 965, .y1 = 764, .x2 = 0, .y2 = 0, .deg = 0, .lmode = frmMain.LINE_M, .lcolor = COLOR_BLUE, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY30},
+    New T_DEMODATA With {.x1 = 726, .y1 = 318, .x2 = 820, .y2 = 433, .deg = 51, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY30},
+    New T_DEMODATA With {.x1 = 588, .y1 = 716, .x2 = 720, .y2 = 690, .deg = -11, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY30},
+    New T_DEMODATA With {.x1 = 462, .y1 = 288, .x2 = 337, .y2 = 311, .deg = -10, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY30},
+    New T_DEMODATA With {.x1 = 149, .y1 = 437, .x2 = 149, .y2 = 482, .deg = -90, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY30},
+    New T_DEMODATA With {.x1 = 211, .y1 = 594, .x2 = 241, .y2 = 628, .deg = 49, .lmode = frmMain.LINE_P, .lcolor = COLOR_BLACK, .lwidth = 3, .lstyle = LINE_STYLE_SOLID, .delay = DEMO_DELAY30}
     }
     Public Function play() As Boolean
         CM.DebOut("[DEM][1/6]", LVL_DEBUG)
@@ -308,7 +308,7 @@ Module DEMO
         ' The name must match the embedded resource's manifest name exactly. An unknown name makes
         ' GetManifestResourceStream return Nothing, and Image.FromStream then throws.
         LoadImage("TGL.demo_img.jpg")
-        If WAIT(3000) Then Return True
+        If WAIT(DEMO_DELAY30) Then Return True
 
         If playdemo(demodata2) Then
             Return True
@@ -320,7 +320,7 @@ Module DEMO
         OptionCore.opt.p2pMode = P2PMODE_FULL
         If ClearImage(False) Then Return True
         LoadImage("TGL.demo_img.jpg")
-        If WAIT(3000) Then Return True
+        If WAIT(DEMO_DELAY30) Then Return True
 
         If playdemo(demodata6) Then
             Return True
@@ -330,17 +330,17 @@ Module DEMO
         If ClearImage(False) Then Return True
         LoadImage("TGL.demo_img2.jpg")
         frmMain.chgOpacity(0.8, False)
-        Dim brk As Boolean = WAIT(1000)
+        Dim brk As Boolean = WAIT(DEMO_DELAY10)
         frmMain.chgOpacity(0.5, False)
-        brk = brk OrElse WAIT(1000)
+        brk = brk OrElse WAIT(DEMO_DELAY10)
         frmMain.chgOpacity(0.3, False)
-        brk = brk OrElse WAIT(1000)
+        brk = brk OrElse WAIT(DEMO_DELAY10)
         frmMain.chgOpacity(0.1, False)
-        brk = brk OrElse WAIT(1000)
+        brk = brk OrElse WAIT(DEMO_DELAY10)
         ' Full opacity is restored before the next step, or before the demo stops after Esc, so
         ' this call must stay after the fades.
         frmMain.chgOpacity(1, False)
-        If brk OrElse WAIT(1000) Then Return True
+        If brk OrElse WAIT(DEMO_DELAY10) Then Return True
 
         CM.DebOut("[DEM][4/6]", LVL_DEBUG)
         If ClearImage(False) Then Return True
@@ -348,7 +348,7 @@ Module DEMO
         If playdemo(demodata5) Then
             Return True
         End If
-        If WAIT(3000) Then Return True
+        If WAIT(DEMO_DELAY30) Then Return True
 
         CM.DebOut("[DEM][5/6]", LVL_DEBUG)
         If screen_clear(False) Then Return True

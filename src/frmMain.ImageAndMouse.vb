@@ -13,7 +13,7 @@ Partial Public Class frmMain
     ''' while flgTransMode is 1.
     ''' </summary>
     Public Sub chgOpacity(opacityValue As Double, flgRepaint As Boolean)
-        If flgTransMode <> 1 Then
+        If flgTransMode <> TRANS_MODE_CLEAR Then
             ' In guide mode the form's own Opacity is left alone. The value is only stored, and
             ' the guide overlay layer is redrawn to show it.
             If guideMode = GUIDE_MODE_EXTENDED Then

@@ -668,7 +668,7 @@ Partial Public Class frmMain
         MouseZoomTool.Terminate()
         PreviewOverlayClose()
         GuideOverlayClose()
-        DelGlobalHotKey(1)
+        DelGlobalHotKey(HOTKEY_ID)
     End Sub
     Private Sub frmMain_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         TermProc()
@@ -680,9 +680,9 @@ Partial Public Class frmMain
     Protected Overrides Sub WndProc(ByRef m As Message)
         Select Case (m.Msg)
             Case WM_HOTKEY
-                ' A hot key id of 1 matches the id released by DelGlobalHotKey(1). The message
+                ' HOTKEY_ID is the id registered at start and released by TermProc. The message
                 ' still goes on to the base WndProc.
-                If m.WParam.ToInt32 = 1 Then
+                If m.WParam.ToInt32 = HOTKEY_ID Then
                     Me.Activate()
                     DebOut("[INF][HKY]PUSH!!")
                 End If

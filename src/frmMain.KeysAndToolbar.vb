@@ -371,7 +371,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-    Private Sub tbbSquareTool_Click(sender As Object, e As EventArgs) Handles tbbRectangle.Click
+    Private Sub tbbRectangleTool_Click(sender As Object, e As EventArgs) Handles tbbRectangle.Click
         If MenuTable.AllowTbb(TBB_TABLE_MAIN, sender, LicenseManager.LICENSE_MODE) Then
             LineMenuItem_Click(mnuRectangle, e)
         End If
@@ -834,7 +834,7 @@ Partial Public Class frmMain
         End If
     End Sub
 
-#Region "MOUSE CURSOL"
+#Region "MOUSE CURSOR"
 
     Private Function GetColorAt(position As Point) As Color
 

@@ -475,43 +475,43 @@ Public Class frmTrace
         Try
             ' Only ReadAllText is covered by the outer handler. Everything after it is caught by
             ' the inner handlers, which end in a catch-all.
-            Dim JSON_STR As String = System.IO.File.ReadAllText(fname)
+            Dim jsonText As String = System.IO.File.ReadAllText(fname)
 
-            CM.DebOut("[DEB][TRC][LOD][JSN][" & JSON_STR & "]", CM.DP_DEB_USER)
+            CM.DebOut("[DEB][TRC][LOD][JSN][" & jsonText & "]", CM.DP_DEB_USER)
 
-            Dim TRACE_ROOT As T_TRACEJSON_ROOT
+            Dim traceRoot As T_TRACEJSON_ROOT
 
             Try
-                TRACE_ROOT = Newtonsoft.Json.JsonConvert.DeserializeObject(Of T_TRACEJSON_ROOT)(JSON_STR)
+                traceRoot = Newtonsoft.Json.JsonConvert.DeserializeObject(Of T_TRACEJSON_ROOT)(jsonText)
 
-                If TRACE_ROOT Is Nothing Then
+                If traceRoot Is Nothing Then
                     CM.DebOut("[ERR][TRC][LOD]JSON root is null.", CM.DP_ERR)
                     Exit Sub
                 End If
 
                 ' Ordinal comparison: the file type must match exactly, including case.
-                If Not String.Equals(TRACE_ROOT.FileType, JSON_FILE_TYPE, StringComparison.Ordinal) Then
-                    CM.DebOut($"[ERR][TRC][LOD]Invalid FileType.({TRACE_ROOT.FileType})", CM.DP_ERR)
+                If Not String.Equals(traceRoot.FileType, JSON_FILE_TYPE, StringComparison.Ordinal) Then
+                    CM.DebOut($"[ERR][TRC][LOD]Invalid FileType.({traceRoot.FileType})", CM.DP_ERR)
                     Exit Sub
                 End If
 
-                If TRACE_ROOT.Version <> JSON_VERSION Then
-                    CM.DebOut($"[ERR][TRC][LOD]Invalid Version.({TRACE_ROOT.Version.ToString()})", CM.DP_ERR)
+                If traceRoot.Version <> JSON_VERSION Then
+                    CM.DebOut($"[ERR][TRC][LOD]Invalid Version.({traceRoot.Version.ToString()})", CM.DP_ERR)
                     Exit Sub
                 End If
 
-                If TRACE_ROOT.DATA Is Nothing Then
+                If traceRoot.DATA Is Nothing Then
                     CM.DebOut("[ERR][TRC][LOD]DATA is null.", CM.DP_ERR)
                     Exit Sub
                 End If
 
                 Dim progressTitle As String = "Trace Loading..."
-                ProgressHub.PROGRESS_BEGIN(progressTitle, False, "1", False)
+                ProgressHub.PROGRESS_BEGIN(progressTitle, False, PGS_MAIN, False)
 
                 ' idx advances only for accepted entries. Progress and the logged index therefore
                 ' count accepted lines, not positions in DATA.
                 Dim idx As Integer = 0
-                For Each tdt In TRACE_ROOT.DATA
+                For Each tdt In traceRoot.DATA
                     Dim w_mode As Integer
                     Dim w_style As Integer
                     Dim w_color As Color
@@ -520,14 +520,14 @@ Public Class frmTrace
 
                         Me.TraceAdd(tdt.x1, tdt.y1, tdt.x2, tdt.y2, tdt.deg, w_mode, tdt.width, w_style, w_color)
 
-                        ProgressHub.PROGRESS_UPDATEEX(idx, TRACE_ROOT.DATA.Count, progressTitle, 5, False, "1", False, 100)
+                        ProgressHub.PROGRESS_UPDATEEX(idx, traceRoot.DATA.Count, progressTitle, 5, False, PGS_MAIN, False, 100)
                         idx = idx + 1
                     Else
                         CM.DebOut($"[ERR][TRC][LOD]Invalid data.({idx.ToString()})", CM.DP_ERR)
                     End If
                 Next
 
-                ProgressHub.PROGRESS_END(progressTitle, False, "1", False)
+                ProgressHub.PROGRESS_END(progressTitle, False, PGS_MAIN, False)
 
             Catch jrex As Newtonsoft.Json.JsonReaderException
                 CM.DebOut("[ERR][TRC][LOD]Invalid JSON format: " & jrex.Message, CM.DP_ERR)
@@ -711,7 +711,7 @@ Public Class frmTrace
 
         If flgUiUpdate = True Then
             ' プログレスバー
-            ProgressHub.PROGRESS_BEGIN(progressTitle, False, "1", False)
+            ProgressHub.PROGRESS_BEGIN(progressTitle, False, PGS_MAIN, False)
 
             ' Trace描画
             InzBreak()
@@ -720,7 +720,7 @@ Public Class frmTrace
         For idx = 0 To TRACE_MAX - 1
 
             If flgUiUpdate = TRACE_REPAINT_UI_YES Then
-                ProgressHub.PROGRESS_UPDATEEX(idx, lvwTrace.Items.Count, progressTitle, 5, False, "1", False, 100)
+                ProgressHub.PROGRESS_UPDATEEX(idx, lvwTrace.Items.Count, progressTitle, 5, False, PGS_MAIN, False, 100)
             End If
 
             If flgUiUpdate = True Then
@@ -773,7 +773,7 @@ Public Class frmTrace
         Next
 
         If flgUiUpdate = True Then
-            ProgressHub.PROGRESS_END(progressTitle, False, "1", False)
+            ProgressHub.PROGRESS_END(progressTitle, False, PGS_MAIN, False)
         End If
 
         ' フレームワーク連携：入力ブロックOFF

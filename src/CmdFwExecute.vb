@@ -16,7 +16,6 @@ Public Module CmdFwExecute
     Public flgCmdNow As Boolean
 
     Public Sub Execute(ByVal frm As frmMain, ByVal inputPath As String)
-        Const PROGRESS_ID As String = "1"
 
         Dim progressVisible As Boolean
         Dim parseErrors As List(Of String)
@@ -57,7 +56,7 @@ Public Module CmdFwExecute
             ' An empty file shows no progress, leaves flgCmdNow False and ends without any
             ' message.
             If totalLines > 0 Then
-                ProgressHub.PROGRESS_BEGIN("Executing Commands...", False, PROGRESS_ID, False)
+                ProgressHub.PROGRESS_BEGIN("Executing Commands...", False, PGS_MAIN, False)
                 progressVisible = True
                 flgCmdNow = True
             End If
@@ -118,7 +117,7 @@ Public Module CmdFwExecute
                 Finally
                     idx += 1
                     If progressVisible Then
-                        ProgressHub.PROGRESS_UPDATEEX(idx, totalLines, "Executing Commands...", 5, False, PROGRESS_ID, False, 100)
+                        ProgressHub.PROGRESS_UPDATEEX(idx, totalLines, "Executing Commands...", 5, False, PGS_MAIN, False, 100)
                     End If
                 End Try
             End While
@@ -149,7 +148,7 @@ Public Module CmdFwExecute
             Return
         Finally
             Try
-                If progressVisible Then ProgressHub.PROGRESS_END("Executing Commands...", False, PROGRESS_ID, False)
+                If progressVisible Then ProgressHub.PROGRESS_END("Executing Commands...", False, PGS_MAIN, False)
             Finally
                 flgCmdNow = False
                 AppInputBlocker.Unblock("CMD")

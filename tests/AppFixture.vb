@@ -12,6 +12,8 @@ Public Class AppFixture
     Public Shared FileToOpen As String
     ''' <summary>While True, open boxes are left to the test.</summary>
     Public Shared Hold As Boolean
+    ''' <summary>Runs from the tick that first found the file dialog shown.</summary>
+    Private Shared dialogShown As Stopwatch
     Private Shared mainForm As TGL.frmMain
     ''' <summary>The names of the menu items checked when the start ended (tests change them later).</summary>
     Public Shared StartChecked As List(Of String)
@@ -53,7 +55,13 @@ Public Class AppFixture
             f.Close()
         Next
         ' Mono's file dialog: the file name box is the plain ComboBox left empty.
-        For Each f In Application.OpenForms.OfType(Of Form)().Where(Function(x) x.GetType().Name = "DialogForm").ToList()
+        ' Its file view makes thumbnails of the folder's images on a thread that holds a lock while it
+        ' waits for this thread, and closing the dialog takes that lock: it is answered only after a
+        ' second, as a user would, once the thumbnails are made.
+        For Each f In Application.OpenForms.OfType(Of Form)().Where(Function(x) x.GetType().Name = "DialogForm" AndAlso x.Visible).ToList()
+            If dialogShown Is Nothing Then dialogShown = Stopwatch.StartNew()
+            If dialogShown.ElapsedMilliseconds < 1000 Then Continue For
+            dialogShown = Nothing
             Dim all = AllControls(f).ToList()
             If FileToOpen IsNot Nothing Then
                 all.OfType(Of ComboBox)().First(Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle <> ComboBoxStyle.DropDownList).Text = FileToOpen
